@@ -1,0 +1,50 @@
+Partial Class FrmClip
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MnuRepertorise As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuMultiMedia As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuRemCB As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuRemAll As System.Windows.Forms.MenuItem
+    Friend WithEvents CheckBox4 As CheckBox
+    Friend WithEvents CheckBox3 As CheckBox
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents CheckBox2 As CheckBox
+    Friend WithEvents CheckBox5 As CheckBox
+    Friend WithEvents CheckBox6 As CheckBox
+    Friend WithEvents MnuMyRep As MenuItem
+    Friend WithEvents PrintDocument1 As Printing.PrintDocument
+    Friend WithEvents MnuUndo As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuEdit As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem72 As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuFindMM As System.Windows.Forms.MenuItem
+    Friend WithEvents PicRemPopup As Panel
+    Friend WithEvents PnlRPUTitle As Panel
+    Friend WithEvents VscRemPopup As VScrollBar
+    Friend WithEvents StatusStrip1 As StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Private WithEvents ToolStrip2 As ToolStrip
+    Private WithEvents TsbMoveUp As ToolStripButton
+    Private WithEvents TsbMoveDown As ToolStripButton
+    Private WithEvents TsbSelect As ToolStripSplitButton
+    Private WithEvents TsmSelect As ToolStripMenuItem
+    Private WithEvents TsmSelectAll As ToolStripMenuItem
+    Private WithEvents TsmSelectNone As ToolStripMenuItem
+    Private WithEvents TsbDelete As ToolStripSplitButton
+    Private WithEvents DeleteCurrentToolStripMenuItem As ToolStripMenuItem
+    Private WithEvents DeleteAllToolStripMenuItem As ToolStripMenuItem
+    Private WithEvents DeleteAllRubricsFromAllClipboardsToolStripMenuItem As ToolStripMenuItem
+    Private WithEvents TsbRep As ToolStripSplitButton
+    Private WithEvents ChartToolStripMenuItem As ToolStripMenuItem
+    Private WithEvents FamiliesToolStripMenuItem As ToolStripMenuItem
+    Private WithEvents TsbCopy As ToolStripSplitButton
+    Private WithEvents TsmCopy As ToolStripMenuItem
+    Private WithEvents TsmCopyRubric As ToolStripMenuItem
+    Private WithEvents TsbCombine As ToolStripButton
+    Private WithEvents TsbUncombine As ToolStripButton
+    Private WithEvents TsbCaus As ToolStripButton
+    Private WithEvents TsbElim As ToolStripButton
+    Private WithEvents TsbRuleOut As ToolStripButton
+    Private WithEvents TsbWt As ToolStripSplitButton
+    Private WithEvents TsmWt0 As ToolStripMenuItem
+End Class

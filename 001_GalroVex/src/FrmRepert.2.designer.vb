@@ -1,0 +1,51 @@
+Partial Class FrmRepert
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CheckBox7 As System.Windows.Forms.CheckBox
+    Public WithEvents SsBCK1 As System.Windows.Forms.Button
+    Public WithEvents SsBCK2 As System.Windows.Forms.Button
+    Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuCopytoWClip As System.Windows.Forms.MenuItem
+    Public WithEvents SsBCK3 As System.Windows.Forms.Button
+    Public WithEvents SsBck4 As System.Windows.Forms.Button
+    Public WithEvents SsBck5 As System.Windows.Forms.Button
+    Public WithEvents SsBCK8 As System.Windows.Forms.Button
+    Public WithEvents SsBCK9 As System.Windows.Forms.Button
+    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuOrientP As System.Windows.Forms.MenuItem
+    Friend WithEvents MnuOrientL As System.Windows.Forms.MenuItem
+    Friend WithEvents CmMnuRemedyInfo As System.Windows.Forms.MenuItem
+    Friend WithEvents CmMnuMatMed As System.Windows.Forms.MenuItem
+    Friend WithEvents CmMnuFamily As System.Windows.Forms.MenuItem
+    Friend WithEvents CheckBox8 As System.Windows.Forms.CheckBox
+    Friend WithEvents Splitter3 As System.Windows.Forms.Splitter
+    Public WithEvents HScroll2 As System.Windows.Forms.HScrollBar
+    Public WithEvents VScroll1 As System.Windows.Forms.VScrollBar
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
+    Friend WithEvents MnuFindMM As System.Windows.Forms.MenuItem
+    Public WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents PicRemPopup As System.Windows.Forms.Panel
+    Friend WithEvents PnlRPUTitle As System.Windows.Forms.Panel
+    Friend WithEvents VscRemPopup As System.Windows.Forms.VScrollBar
+    Friend WithEvents TmrPopup As System.Windows.Forms.Timer
+    Friend WithEvents CheckBox9 As System.Windows.Forms.CheckBox
+    Friend WithEvents CMnuSynergy As System.Windows.Forms.MenuItem
+    Public WithEvents SsBck10 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox10 As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolBar1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolBarButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripSplitButton1 As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents CheckBox11 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox12 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox13 As System.Windows.Forms.CheckBox
+    Friend WithEvents TmrKingdomKey As System.Windows.Forms.Timer
+    Friend WithEvents PnlKingdomKey As System.Windows.Forms.Panel
+    Friend WithEvents TsbCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbPrint As System.Windows.Forms.ToolStripButton
+End Class
