@@ -17,6 +17,11 @@ Partial Public Class FChart
     Friend aChData As List(Of RCRemedy)
     Friend nChartCategory As Integer
     Friend nMode As Integer
+    ''' <summary>The kinds of nMode that a caller picks: 2 horizontal bars, 3 columns.</summary>
+    Friend Enum eMode
+        Bars = 2
+        Columns = 3
+    End Enum
     Private bLoaded As Boolean
     Friend fRSD As FrmRSDisp
 

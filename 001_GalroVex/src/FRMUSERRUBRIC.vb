@@ -96,7 +96,7 @@ Public Class FrmUserRubric
             Next
         End If
         aSym(nCurSym) = aRub
-        UserRepWriter(nLoadedChapter, aSym)
+        modMain.UserRepWriter(nLoadedChapter, aSym)
         ' bChanged has to be cleared before Me.Close, because the Closing handler calls back into
         ' this method whenever bChanged is set. Left True, closing would ask again and save a
         ' second time.
@@ -1152,7 +1152,7 @@ Public Class FrmUserRubric
             ' two. When none is kept, nCurSym is -1 and the array becomes empty.
             If nj <> nCurSym Then ReDim Preserve aSym(nCurSym)
             If aSym.GetLength(0) > 0 Then
-                UserRepWriter(nLoadedChapter, aSym)
+                modMain.UserRepWriter(nLoadedChapter, aSym)
             Else
                 If File.Exists(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nLoadedChapter.ToString("00000") & ".bin") Then
                     File.Delete(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nLoadedChapter.ToString("00000") & ".bin")

@@ -1,7 +1,6 @@
 Partial Public Class FrmClip
     Inherits Form
     Friend clipindex% 'clipboard index number
-    Dim npCBIndex%
 
     Public Function CopyGraphic(e As System.Windows.Forms.PaintEventArgs, y As Integer, clipindex As Integer, index As Integer) As Boolean
         Dim yincr As Single

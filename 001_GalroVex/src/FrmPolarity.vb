@@ -70,7 +70,7 @@ Public Class FrmPolarity
                         nStyle = FontStyle.Regular
                 End Select
                 tfnt(n) = New Font(fntStd(lno).Name, fntStd(lno).Size, nStyle)
-                tsfnt(n) = New Font(fntStd(lno).Name, fntStd(lno).Size * 0.75, nStyle)
+                tsfnt(n) = New Font(fntStd(lno).Name, CSng(fntStd(lno).Size * 0.75), nStyle)
                 nStyle = FontStyle.Regular
                 ufnt(n) = New Font(fntStd(lno).Name, fntStd(lno).Size, nStyle)
             Next

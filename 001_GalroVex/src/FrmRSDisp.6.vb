@@ -87,14 +87,14 @@ Partial Friend Class FrmRSDisp
 					' x -1 and is 1.1 times the panel width, so it reaches past both edges.
 					If bShowRxCompGridLines = True Then
 						If j > l_aRSSymp.GetUpperBound(0) Then
-							e.Graphics.DrawLine(New Pen(bBr.Color), -1, nLineHt * (j + 0.92 - lCr), PicSymp.Width * 1.1, nLineHt * (j + 0.92 - lCr))
+							e.Graphics.DrawLine(New Pen(bBr.Color), -1, CSng(nLineHt * (j + 0.92 - lCr)), CSng(PicSymp.Width * 1.1), CSng(nLineHt * (j + 0.92 - lCr)))
 						ElseIf aBnRubRSSelect(j) Then ''   Specify what surround rect(block)
 							rf = New RectangleF(-1, nLineHt * (j - 0.05 - lCr), PicSymp.Width * 1.1, nLineHt * 0.8)
 							gbr = New Drawing2D.LinearGradientBrush(rf, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
 							
 							e.Graphics.FillRectangle(gbr, rf)
 						Else
-							e.Graphics.DrawLine(New Pen(bBr.Color), -1, nLineHt * (j + 0.92 - lCr), PicSymp.Width * 1.1, nLineHt * (j + 0.92 - lCr))
+							e.Graphics.DrawLine(New Pen(bBr.Color), -1, CSng(nLineHt * (j + 0.92 - lCr)), CSng(PicSymp.Width * 1.1), CSng(nLineHt * (j + 0.92 - lCr)))
 						End If
 					Else
 						If j > l_aRSSymp.GetUpperBound(0) Then

@@ -344,7 +344,7 @@ Partial Friend Class FrmRSDisp
         If eventSender.Font.Underline Then nStyle = nStyle + FontStyle.Underline
 
         nCol = eventSender.forecolor
-        FontDialogue.Font = New Font(eventSender.Font.Name, eventSender.font.size, nStyle)
+        FontDialogue.Font = New Font(CStr(eventSender.Font.Name), CSng(eventSender.font.size), nStyle)
         FontDialogue.Color = nCol
         FontDialogue.ShowColor = True
         ' Equal minimum and maximum limit the dialog to size 10.

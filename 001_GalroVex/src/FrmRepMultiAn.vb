@@ -638,7 +638,7 @@ Public Class FrmRepMultiAn
         If sender.Font.Italic Then nStyle += FontStyle.Italic 'if saved font setting for italic, then apply italic
         If sender.Font.Underline Then nStyle += FontStyle.Underline 'if saved font setting for underline, then apply underline
 
-        ffD.Font = New Font(sender.Font.Name, sender.font.size, nStyle) 'set the font dialog font (and style) to the saved font settings
+        ffD.Font = New Font(CStr(sender.Font.Name), CSng(sender.font.size), nStyle) 'set the font dialog font (and style) to the saved font settings
         ffD.Color = sender.forecolor 'set the font colour
         ffD.ShowColor = True
         ' The font size is limited to 8–18 points.

@@ -471,6 +471,10 @@ Partial Friend Class FrmRepert
         If bLog Then LogData("Rubrics complete")
         frmSt.Dispose()
     End Sub
+    ''' <summary>The same header drawn onto a page image (DrawRepData with a Graphics).</summary>
+    Private Sub DrawHeader(ByVal g As Graphics, ByVal bShowPage As Boolean, ByVal nScale As Integer)
+        DrawHeader(New System.Drawing.Printing.PrintPageEventArgs(g, Rectangle.Empty, Rectangle.Empty, Nothing))
+    End Sub
 
     ''' <summary>
     ''' Draws the Repert Data Analysis section

@@ -95,7 +95,7 @@ Partial Friend Class FrmRepert
             ' height from wrapping, then a 50 px margin. Example: PicAna.Height 400, block height
             ' 20, i = 10 and fctr2 = 40 give 200 + 26 * 12.8 + 40 + 50 = 622.8, which is converted
             ' to an Integer.
-            oBm = New Bitmap(Me.Width, PicAna.Height / 2 + (szCaraBlock.Height + 6) * (i + 2.8) + fctr2 + 50)
+            oBm = New Bitmap(Me.Width, CInt(PicAna.Height / 2 + (szCaraBlock.Height + 6) * (i + 2.8) + fctr2 + 50))
 
             Dim oGrfxBm As Graphics = Graphics.FromImage(oBm)
 
@@ -235,7 +235,7 @@ Partial Friend Class FrmRepert
                                 ' off the left edge. Example: nRemWid 30, i = 2, scroll 0 and
                                 ' nCenWidth 300 give x = 364.
                                 Dim myRectF As RectangleF = New RectangleF(nRemWid * (i - HScroll2.Value) + 4 + nCenWidth, 0, nRemWid * 0.85, (marg - k))
-                                Dim BackBrush As New System.Drawing.Drawing2D.LinearGradientBrush(myRectF, Me.cForeColorLeft, Me.cForeColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+                                Dim BackBrush As New System.Drawing.Drawing2D.LinearGradientBrush(myRectF, cForeColorLeft, cForeColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
 
                                 oGrfxBm.FillRectangle(BackBrush, myRectF)
 
@@ -255,7 +255,7 @@ Partial Friend Class FrmRepert
                                 myRectF.Y = 0
                                 myRectF.Width = nRemWid * 0.6
                                 myRectF.Height = marg - nRemHt - k
-                                Dim BackBrush As New System.Drawing.Drawing2D.LinearGradientBrush(myRectF, Me.cForeColorLeft, Me.cForeColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+                                Dim BackBrush As New System.Drawing.Drawing2D.LinearGradientBrush(myRectF, cForeColorLeft, cForeColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
 
                                 oGrfxBm.FillRectangle(BackBrush, myRectF)
 
@@ -593,7 +593,7 @@ Partial Friend Class FrmRepert
                                             bBr.Color = fcolor
 
                                             Dim myRectF As RectangleF = New RectangleF(0, nLineHt * (j + 0.05) - k + nCenHt, nCenWidth, nLineHt * 0.85)
-                                            Dim BackBrush As New System.Drawing.Drawing2D.LinearGradientBrush(myRectF, Me.cForeColorLeft, Me.cForeColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
+                                            Dim BackBrush As New System.Drawing.Drawing2D.LinearGradientBrush(myRectF, cForeColorLeft, cForeColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
 
                                             oGrfxBm.FillRectangle(BackBrush, myRectF)
 

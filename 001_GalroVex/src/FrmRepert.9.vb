@@ -308,7 +308,7 @@ Partial Class FrmRepert
             pdfStrFmt.LineAlignment = StringAlignment.Center
             nColIdx = -1
             If bShowRubricGridLines Then
-                e.Graphics.DrawLine(New Pen(Color.Black), -1, (nLineHt * -0.08 - nSumLn + 2), PicData.Width, (nLineHt * -0.08 - nSumLn + 2))
+                e.Graphics.DrawLine(New Pen(Color.Black), -1, CSng(nLineHt * -0.08 - nSumLn + 2), PicData.Width, CSng(nLineHt * -0.08 - nSumLn + 2))
             End If
             fPolHt = fPol.Height
             Dim rlf As New ClsCompare.RLFinder
@@ -454,12 +454,12 @@ Partial Class FrmRepert
                                                     Next
                                                     If bShowRubricGridLines Then
                                                         nExtraPolRem += fPol.Height
-                                                        e.Graphics.DrawLine(New Pen(Color.Black), -1, (nLineHt * (nCount - 0.08) - nSumLn + 3 + nExtraPolRem), PicData.Width, (nLineHt * (nCount - 0.08) - nSumLn + 3 + nExtraPolRem))
+                                                        e.Graphics.DrawLine(New Pen(Color.Black), -1, CSng(nLineHt * (nCount - 0.08) - nSumLn + 3 + nExtraPolRem), PicData.Width, CSng(nLineHt * (nCount - 0.08) - nSumLn + 3 + nExtraPolRem))
                                                     End If
                                                 End With
                                             Else
                                                 If bShowRubricGridLines Then
-                                                    e.Graphics.DrawLine(New Pen(Color.Black), -1, (nLineHt * (nCount - 0.08) - nSumLn + 2 + nExtraPolRem), PicData.Width, (nLineHt * (nCount - 0.08) - nSumLn + 2 + nExtraPolRem))
+                                                    e.Graphics.DrawLine(New Pen(Color.Black), -1, CSng(nLineHt * (nCount - 0.08) - nSumLn + 2 + nExtraPolRem), PicData.Width, CSng(nLineHt * (nCount - 0.08) - nSumLn + 2 + nExtraPolRem))
                                                 End If
                                             End If
                                         Catch ex As Exception

@@ -61,6 +61,7 @@ Partial Friend Class FrmSearch
     Public WithEvents OptAscSize As System.Windows.Forms.RadioButton
     Public WithEvents ChkMessages As System.Windows.Forms.CheckBox
     Public WithEvents FraMMUse As System.Windows.Forms.GroupBox
+    Public WithEvents FraIxmelix As System.Windows.Forms.GroupBox
     Public WithEvents OptMMSelect1 As System.Windows.Forms.RadioButton
     Public WithEvents OptMMSelect0 As System.Windows.Forms.RadioButton
     Public WithEvents ChkMMRemedy As System.Windows.Forms.CheckBox

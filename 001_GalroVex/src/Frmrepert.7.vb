@@ -81,7 +81,7 @@ Partial Friend Class FrmRepert
                     lSt.Clear()
                     If ClipSymp(clipindex, ind).lCrossRef > 0 Then
                         For cnt = ClipData(clipindex, ind).Firstrem To ClipData(clipindex, ind).Lastrem
-                            lSt.Add(ClipRem.Item(cnt))
+                            lSt.Add(ClipRem(cnt))
                         Next
                     End If
                     If Not IsNothing(ClipSymp(clipindex, ind).uRem) Then
@@ -177,7 +177,7 @@ Partial Friend Class FrmRepert
                     If ClipData(clipindex, ind).Weight > 0 Then
                         If ClipSymp(clipindex, ind).lCrossRef > 0 Then
                             For cnt = ClipData(clipindex, ind).Firstrem To ClipData(clipindex, ind).Lastrem
-                                lSt.Add(ClipRem.Item(cnt))
+                                lSt.Add(ClipRem(cnt))
                             Next
                         End If
                         If Not IsNothing(ClipSymp(clipindex, ind).uRem) Then
@@ -274,7 +274,7 @@ Partial Friend Class FrmRepert
                 For ind = 0 To ClipSymp.GetUpperBound(1)
                     If ClipSymp(clipindex, ind).lCrossRef > 0 Then
                         For cnt = ClipData(clipindex, ind).Firstrem To ClipData(clipindex, ind).Lastrem
-                            lSt.Add(ClipRem.Item(cnt))
+                            lSt.Add(ClipRem(cnt))
                         Next
                     End If
                     If Not IsNothing(ClipSymp(clipindex, ind).uRem) Then
@@ -299,7 +299,7 @@ Partial Friend Class FrmRepert
                                     If ClipData(clipindex, k).Elim Then
                                         If ClipSymp(clipindex, k).lCrossRef > 0 Then
                                             For m = ClipData(clipindex, k).Firstrem To ClipData(clipindex, k).Lastrem
-                                                lStMod.Add(ClipRem.Item(m))
+                                                lStMod.Add(ClipRem(m))
                                             Next m
                                         End If
                                         If Not IsNothing(ClipSymp(clipindex, k).uRem) Then

@@ -499,6 +499,7 @@ Module ModLocal
 
     eLastTranslatedString = 233
     NotInLanguageDatabase_str = 234
+    LocGuru_32 = 235
   End Enum
 
   ''' <summary>
@@ -738,6 +739,7 @@ Module ModLocal
       Case ELocGuruStringID.Hardcode187_str : sRet = "but the files are not yet installed"
       Case ELocGuruStringID.Hardcode188_str : sRet = "Rx"
       Case ELocGuruStringID.LocGuru_str : sRet = "No matching remedies"
+      Case ELocGuruStringID.LocGuru_32 : sRet = "and all xrefs"
 
       Case ELocGuruStringID.LongString1_str : sRet = "Values"
       ' The + operators join the literals into a single key. The file must hold the whole joined

@@ -27,6 +27,7 @@ Public Class Toolbar
         ' Constructor for this class. 
         '-------------------------------------------------------------------- 
         Friend Sub New(r As RichTextBoxEx)
+            MyBase.New()
 
             ' Defined instead of designed because this is a customized 
             ' version of the Windows ToolBar control. Set reference to 
@@ -517,6 +518,7 @@ Public Class Toolbar
         ' Constructor for this class. 
         '-------------------------------------------------------------------- 
         Friend Sub New(r As RichTextBoxEx, b As Boolean)
+            MyBase.New()
 
             ' Defined instead of designed because this is a customized 
             ' version of the Windows ToolBar control. Set reference to 
@@ -1093,6 +1095,7 @@ Public Class Toolbar
         ' Constructor for this class. 
         '-------------------------------------------------------------------- 
         Friend Sub New(r As RichTextBoxEx)
+            MyBase.New()
 
             ' Defined instead of designed because this is a customized 
             ' version of the Windows ToolBar control. Set reference to 
@@ -1561,6 +1564,7 @@ Public Class Toolbar
         ' Constructor for this class. 
         '-------------------------------------------------------------------- 
         Friend Sub New(r As RichTextBoxEx)
+            MyBase.New()
 
             ' Defined instead of designed because this is a customized 
             ' version of the Windows ToolBar control. Set reference to 

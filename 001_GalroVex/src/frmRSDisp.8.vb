@@ -22,7 +22,7 @@ Partial Friend Class FrmRSDisp
             nStyle = nStyle + FontStyle.Underline
         End If
 
-        dlgFont.Font = New Font(sender.Font.Name, sender.font.size, nStyle)
+        dlgFont.Font = New Font(CStr(sender.Font.Name), CSng(sender.font.size), nStyle)
         dlgFont.Color = sender.forecolor
         dlgFont.ShowColor = True
         ' Equal minimum and maximum lock the size, so the dialog only changes face, style and

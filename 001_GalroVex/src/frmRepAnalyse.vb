@@ -1610,7 +1610,7 @@ Public Class FrmRepAnalyse
             nStyle += FontStyle.Underline
         End If
 
-        fdRep.Font = New Font(sender.Font.Name, sender.font.size, nStyle)
+        fdRep.Font = New Font(CStr(sender.Font.Name), CSng(sender.font.size), nStyle)
         fdRep.Color = sender.forecolor
         fdRep.ShowColor = True
         fdRep.MinSize = 8

@@ -17,7 +17,7 @@ Partial Friend Class FrmRepert
         If sender.Font.Bold Then modDeclare.nStyle = modDeclare.nStyle + 1
         If sender.Font.Italic Then modDeclare.nStyle = modDeclare.nStyle + FontStyle.Italic
         If sender.Font.Underline Then modDeclare.nStyle = modDeclare.nStyle + FontStyle.Underline
-        fCommDlg.Font = New Font(sender.Font.Name, sender.font.size, modDeclare.nStyle)
+        fCommDlg.Font = New Font(CStr(sender.Font.Name), CSng(sender.font.size), modDeclare.nStyle)
         fCommDlg.Color = sender.forecolor
         fCommDlg.ShowColor = True
         ' Setting MinSize and MaxSize to the current size locks the size, so the dialog can change

@@ -5,8 +5,8 @@ Imports System.IO
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Holds the whole text of one INI file in memory and parses sections on demand. Nothing is ever
-''' written back.
+''' Holds the whole text of one INI file in memory and parses sections on demand. SetIniValue
+''' changes the text in memory; XmlDoc.Save writes it back.
 ''' </summary>
 Public Class IniFileReader
 
@@ -130,6 +130,77 @@ Public Class IniFileReader
         Return New List(Of KeyValuePair(Of String, String))
     End Function
 
+
+    ''' <summary>
+    ''' The names of all sections, in lower case, as the callers compare them.
+    ''' </summary>
+    Public Function AllSections() As List(Of String)
+        Return Regex.Matches(Me.fileLines, "^\s*\[([^\]\r\n]+)\]", RegexOptions.Multiline).Cast(Of Match)().Select(Function(m) m.Groups(1).Value.Trim().ToLower()).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The section's name as the file spells it, found whatever its case; the name given when the
+    ''' file has no such section.
+    ''' </summary>
+    Private Function SectionName(ByVal section As String) As String
+        Dim m As Match = Regex.Match(Me.fileLines, "^\s*\[(" & Regex.Escape(section.Trim()) & ")\]", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+        Return If(m.Success, m.Groups(1).Value, section.Trim())
+    End Function
+
+    ''' <summary>
+    ''' The keys of a section, in lower case; the section is found whatever its case.
+    ''' </summary>
+    Public Function AllKeysInSection(ByVal section As String) As List(Of String)
+        Return GetSection(SectionName(section)).Select(Function(kv) kv.Key.ToLower()).ToList()
+    End Function
+
+    ''' <summary>
+    ''' A key's value, section and key found whatever their case; an empty string when absent.
+    ''' </summary>
+    Public Function GetIniValue(ByVal section As String, ByVal key As String) As String
+        For Each kv In GetSection(SectionName(section))
+            If String.Compare(kv.Key, key, True) = 0 Then Return kv.Value
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' Sets a key's value in the text held in memory, adding the key or the section if needed.
+    ''' XmlDoc.Save writes it to a file.
+    ''' </summary>
+    Public Sub SetIniValue(ByVal section As String, ByVal key As String, ByVal value As String)
+        Dim sName As String = SectionName(section)
+        Dim sec As Match = Regex.Match(Me.fileLines, "^\s*\[" & Regex.Escape(sName) & "\][^\n]*\n?", RegexOptions.Multiline)
+        If Not sec.Success Then
+            Me.fileLines = Me.fileLines.TrimEnd() & Environment.NewLine & "[" & sName & "]" & Environment.NewLine & key & "=" & value & Environment.NewLine
+            Return
+        End If
+        Dim bodyStart As Integer = sec.Index + sec.Length
+        Dim nextSec As Match = Regex.Match(Me.fileLines.Substring(bodyStart), "^\s*\[", RegexOptions.Multiline)
+        Dim bodyLen As Integer = If(nextSec.Success, nextSec.Index, Me.fileLines.Length - bodyStart)
+        Dim body As String = Me.fileLines.Substring(bodyStart, bodyLen)
+        Dim keyLine As New Regex("^[ \t]*" & Regex.Escape(key) & "[ \t]*=[^\r\n]*", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+        If keyLine.IsMatch(body) Then
+            body = keyLine.Replace(body, (key & "=" & value).Replace("$", "$$"), 1)
+        Else
+            body = key & "=" & value & Environment.NewLine & body
+        End If
+        Me.fileLines = Me.fileLines.Substring(0, bodyStart) & body & Me.fileLines.Substring(bodyStart + bodyLen)
+    End Sub
+
+    ''' <summary>
+    ''' The file as an XML document: its INI text is the text of one root element, so a saved
+    ''' document is a file that this reader parses again.
+    ''' </summary>
+    Public ReadOnly Property XmlDoc As Xml.XmlDocument
+        Get
+            Dim doc As New Xml.XmlDocument
+            Dim root As Xml.XmlElement = doc.CreateElement("Cases")
+            root.InnerText = Environment.NewLine & Regex.Replace(Me.fileLines, "<[^>]*>", "").Trim() & Environment.NewLine
+            doc.AppendChild(root)
+            Return doc
+        End Get
+    End Property
 
 #Region "IDisposable Support"
     Private disposedValue As Boolean ' To detect redundant calls

@@ -755,30 +755,6 @@ Module modDeclare
     Friend sMMFilter As String
     Friend sSSRibbonFilter As String
 
-    ''' <summary>
-    ''' The "A" alias selects the ANSI export, so strings pass through the system code page and
-    ''' characters outside it are lost. lpReturnedString must already hold at least nSize
-    ''' characters, for example Space(255) with nSize 255. The return value is the number of
-    ''' characters copied, without the terminating null: for a stored value "abc" it returns 3, and
-    ''' the caller keeps Left(buffer, 3).
-    ''' </summary>
-    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" ( _
-       ByVal lpApplicationName As String, _
-       ByVal lpKeyName As String, _
-       ByVal lpDefault As String, _
-       ByVal lpReturnedString As String, _
-       ByVal nSize As Integer, _
-       ByVal lpFileName As String) As Integer
-
-    ''' <summary>
-    ''' Passing Nothing as lpString deletes the key, and Nothing as lpKeyName deletes the whole
-    ''' section. A return of 0 means the write failed.
-    ''' </summary>
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
-       ByVal lpApplicationName As String, _
-       ByVal lpKeyName As String, _
-       ByVal lpString As String, _
-       ByVal lpFileName As String) As Integer
     Friend booRestart As Boolean
     Friend nDeBugCtr As Integer
     Friend bFull As Boolean

@@ -816,4 +816,19 @@ Partial Module modMain
         End Try
     End Function
 
+    ''' <summary>
+    ''' The author at index in the author list of chapter nChapter (Data\SDAnnnnn), whichever chapter
+    ''' is loaded; -1 when there is none.
+    ''' </summary>
+    Public Function GetAuthor(ByVal index As Integer, ByVal nChapter As Integer, ByVal nRemCode As Integer) As Integer
+        Dim aChapAuth() As Integer = Nothing
+        Try
+            AuthorReader(nChapter, aChapAuth)
+            If index > aChapAuth.GetUpperBound(0) Then Return -1
+            Return aChapAuth(index)
+        Catch ex As Exception
+            Return -1
+        End Try
+    End Function
+
 End Module

@@ -140,7 +140,7 @@ Partial Module modMain
 
     End Function
 
-    Public Function GetBoolValue(ByVal sAppName As String, ByVal sKeyName As String, ByVal sDefault As Boolean) As Boolean
+    Public Function GetBoolValue(ByVal sAppName As String, ByVal sKeyName As String, Optional ByVal sDefault As Boolean = False) As Boolean
         Dim sReturn As Boolean = False
         If File.Exists(sAppPath & "VisionSettings.mdb") Then
             If ReadSettingsFile(sAppName, sKeyName, sReturn, False) Then

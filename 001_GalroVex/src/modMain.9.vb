@@ -309,7 +309,7 @@ Partial Module modMain
         End If
     End Function
 
-    Function GetDefaultLng(ByVal sAppName As String, ByVal sKeyName As String, ByVal nDefault As Integer) As Integer
+    Function GetDefaultLng(ByVal sAppName As String, ByVal sKeyName As String, Optional ByVal nDefault As Integer = 0) As Integer
         Dim iResult As Integer
         Dim nReturn As Integer
         Dim nSize As Integer

@@ -1,0 +1,80 @@
+-- Empty schema of the patient and visit database Cases.mdb, built with: sqlite3 Cases.mdb < Cases.sql
+-- This is the final layout, so the upgrade in AmendDBStructure is skipped (Patient has SSID) and
+-- CheckFieldSize finds [Repertorisation File Name] 255 long. The columns that the upgrade's ALTER
+-- TABLE adds come last, where it would put them. Types are Jet's, as the OleDb stand-in maps
+-- them: LONG -> Int32, DATETIME -> DateTime ('yyyy-MM-dd HH:mm:ss'), CURRENCY -> Decimal,
+-- TEXT(n) -> String (ColumnSize n), LONGTEXT = Memo. Text columns are COLLATE NOCASE as in Jet.
+
+CREATE TABLE [Patient] (
+  [Unique Id] LONG,
+  [First Name] TEXT(50) COLLATE NOCASE,
+  [Last Name] TEXT(50) COLLATE NOCASE,
+  [Other Names] TEXT(50) COLLATE NOCASE,
+  [Address 1] TEXT(255) COLLATE NOCASE,
+  [Address 2] TEXT(255) COLLATE NOCASE,
+  [City] TEXT(50) COLLATE NOCASE,
+  [Zip] TEXT(20) COLLATE NOCASE,
+  [Country] TEXT(50) COLLATE NOCASE,
+  [Sex] TEXT(1) COLLATE NOCASE,
+  [Phone] TEXT(50) COLLATE NOCASE,
+  [Cell/Mobile] TEXT(50) COLLATE NOCASE,
+  [Email] TEXT(255) COLLATE NOCASE,
+  [Notes] LONGTEXT COLLATE NOCASE,
+  [Date of Birth] DATETIME,
+  [Occupation] varchar(50) NULL COLLATE NOCASE,
+  [SSID] varchar(20) NULL COLLATE NOCASE,
+  [Diagnosis1] LONGTEXT COLLATE NOCASE,
+  [Diagnosis2] LONGTEXT COLLATE NOCASE,
+  [Diagnosis3] LONGTEXT COLLATE NOCASE
+);
+
+-- [Time] holds a time on Jet's day zero (1899-12-30 HH:mm:00).
+CREATE TABLE [Consultation] (
+  [Unique Id] LONG,
+  [Date] DATETIME,
+  [Time] DATETIME,
+  [Rx Prescribed] TEXT(255) COLLATE NOCASE,
+  [Potency] TEXT(50) COLLATE NOCASE,
+  [Frequency] TEXT(50) COLLATE NOCASE,
+  [Rx Prescribed 2] TEXT(255) COLLATE NOCASE,
+  [Potency 2] TEXT(50) COLLATE NOCASE,
+  [Frequency 2] TEXT(50) COLLATE NOCASE,
+  [Rx Prescribed 3] TEXT(255) COLLATE NOCASE,
+  [Potency 3] TEXT(50) COLLATE NOCASE,
+  [Frequency 3] TEXT(50) COLLATE NOCASE,
+  [Wellbeing] TEXT(50) COLLATE NOCASE,
+  [Setting] TEXT(50) COLLATE NOCASE,
+  [Other Rx] TEXT(255) COLLATE NOCASE,
+  [Fee] CURRENCY,
+  [Height] TEXT(50) COLLATE NOCASE,
+  [Weight] TEXT(50) COLLATE NOCASE,
+  [Blood Pressure] TEXT(50) COLLATE NOCASE,
+  [Image] TEXT(255) COLLATE NOCASE,
+  [Case Notes] TEXT(255) COLLATE NOCASE,
+  [Repertorisation File Name] varchar(255) NULL COLLATE NOCASE,
+  [Confidence] varchar(20) NULL COLLATE NOCASE,
+  [RepCImage] varchar(255) COLLATE NOCASE,
+  [Hering] LONG
+);
+
+-- Links a consultation to its patient.
+CREATE TABLE [athena active patient] (
+  [patient id] LONG,
+  [consultation id] LONG
+);
+
+-- At most one row: the patient and visit handed from the case manager to the repertory.
+CREATE TABLE [Current Patient] (
+  [Patient Unique ID] LONG,
+  [Visit Unique ID] LONG,
+  [Rep File Name] varchar(255) NULL COLLATE NOCASE
+);
+
+CREATE TABLE [Potency] ([Potency] TEXT(50) COLLATE NOCASE);
+CREATE TABLE [Frequency] ([Frequency] TEXT(50) COLLATE NOCASE);
+CREATE TABLE [Settings] ([Settings] TEXT(50) COLLATE NOCASE);
+CREATE TABLE [Outcomes] ([Outcome] TEXT(50) COLLATE NOCASE);
+CREATE TABLE [Confidence] ([Confidence] varchar(20) NULL COLLATE NOCASE);
+CREATE TABLE [Hering] ([ID] LONG, [Hering] varchar(50) NULL COLLATE NOCASE);
+-- Optional in the program (created on first use); its presence lets the remedy lists use it.
+CREATE TABLE [Remedy] ([Remedy] varchar(20) NULL COLLATE NOCASE);

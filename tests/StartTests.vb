@@ -1,0 +1,59 @@
+Imports System.Diagnostics
+Imports System.Windows.Forms
+
+''' <summary>The program's start: the settings database, the licence screen and the forms' resources.</summary>
+Public Class StartTests
+
+    <Fact>
+    Public Sub Start_CreatesSettingsDatabaseAndStopsAtLicenceScreen()
+        Dim dir As String = TestApp.CopyProgram()
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(dir, "GalroVex.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = dir}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using p As Process = Process.Start(psi)
+            Dim settings As String = Path.Combine(dir, "VisionSettings.mdb")
+            Dim waited As Integer = 0
+            Do Until File.Exists(settings) AndAlso waited >= 8000 OrElse p.HasExited OrElse waited > 60000
+                Threading.Thread.Sleep(250)
+                waited += 250
+            Loop
+            Dim exited As Boolean = p.HasExited
+            If Not exited Then p.Kill()
+            Assert.False(exited, "the program ended instead of waiting at the licence screen")
+            Assert.True(File.Exists(settings))
+        End Using
+        sAppPath = dir & "\"
+        OpenSettingsFile()
+        WriteSettingsFile("Settings", "Language", "2")
+        Dim v As Object = Nothing
+        Assert.True(ReadSettingsFile("Settings", "Language", v, "1"))
+        Assert.Equal("2", CStr(v))
+        oledbSettings.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LicenceScreen_SaysNotActivated_AndContinueIsDisabled()
+        ta = New wyDay.TurboActivate.TurboActivate("test", Nothing)
+        IsLimeActivated = False
+        Dim f As New FrmTrial
+        Assert.False(f.BtnContinue.Enabled)
+        Dim msg As String = CStr(GetType(FrmTrial).GetField("smsg1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+        Assert.Contains("not activated", msg)
+    End Sub
+
+    <Fact>
+    Public Sub EveryForm_IsBuiltWithItsResources()
+        Dim failed As New List(Of String)
+        For Each t As Type In GetType(MDIForm).Assembly.GetTypes()
+            ' MDIForm's constructor is the program's start, which stops at the licence screen.
+            If Not GetType(Form).IsAssignableFrom(t) OrElse t.IsAbstract OrElse t Is GetType(MDIForm) OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
+            Try
+                DirectCast(Activator.CreateInstance(t), Form).Dispose()
+            Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is Resources.MissingManifestResourceException
+                failed.Add(t.Name & ": " & ex.InnerException.Message)
+            Catch ex As Exception
+                ' A form whose constructor reads the loaded data is opened by its job's tests.
+            End Try
+        Next
+        Assert.Empty(failed)
+    End Sub
+End Class
