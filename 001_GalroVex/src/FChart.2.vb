@@ -189,8 +189,8 @@ Partial Public Class FChart
                             sFamilyInfo = "SELECT Remedies.*, Remedies.[Sub-Class 2] As SCN2, Families.[Fami" &
                                 "ly Code] As Fam1, Families.[" + sFamilyText + "] As Family1, Families_1.[Family " &
                                 "Code] As Fam2, Families_1.[" + sFamilyText + "] As Family2, Families_2.[Fa" &
-                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Family" &
-                                "s_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
+                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Famili" &
+                                "es_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
                                 "ly4, Families_4.[Family Code] As Fam5, Families_4.[" + sFamilyText + "] As Fami" &
                                 "ly5, Families_5.[Family Code] As Fam6, Families_5.[" + sFamilyText + "] As Fami" &
                                 "ly6, Classifications.[" + sClassText + "], [Sub Class 1].[" + sSubClass1Name + "], [Sub Class " &
@@ -529,8 +529,8 @@ Partial Public Class FChart
                             sFamilyInfo = "SELECT Remedies.*, Remedies.[Sub-Class 2] As SCN2, Families.[Fami" &
                                 "ly Code] As Fam1, Families.[" + sFamilyText + "] As Family1, Families_1.[Family " &
                                 "Code] As Fam2, Families_1.[" + sFamilyText + "] As Family2, Families_2.[Fa" &
-                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Family" &
-                                "s_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
+                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Famili" &
+                                "es_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
                                 "ly4, Families_4.[Family Code] As Fam5, Families_4.[" + sFamilyText + "] As Fami" &
                                 "ly5, Families_5.[Family Code] As Fam6, Families_5.[" + sFamilyText + "] As Fami" &
                                 "ly6, Classifications.[" + sClassText + "], [Sub Class 1].[" + sSubClass1Name + "], [Sub Class " &
@@ -1332,8 +1332,8 @@ Partial Public Class FChart
                             sFamilyInfo = "SELECT Remedies.*, Remedies.[Sub-Class 2] As SCN2, Families.[Fami" &
                                 "ly Code] As Fam1, Families.[" + sFamilyText + "] As Family1, Families_1.[Family " &
                                 "Code] As Fam2, Families_1.[" + sFamilyText + "] As Family2, Families_2.[Fa" &
-                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Family" &
-                                "s_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
+                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Famili" &
+                                "es_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
                                 "ly4, Families_4.[Family Code] As Fam5, Families_4.[" + sFamilyText + "] As Fami" &
                                 "ly5, Families_5.[Family Code] As Fam6, Families_5.[" + sFamilyText + "] As Fami" &
                                 "ly6, Classifications.[" + sClassText + "], [Sub Class 1].[" + sSubClass1Name + "], [Sub Class " &
@@ -1471,8 +1471,8 @@ Partial Public Class FChart
                             sFamilyInfo = "SELECT Remedies.*, Remedies.[Sub-Class 2] As SCN2, Families.[Fami" &
                                 "ly Code] As Fam1, Families.[" + sFamilyText + "] As Family1, Families_1.[Family " &
                                 "Code] As Fam2, Families_1.[" + sFamilyText + "] As Family2, Families_2.[Fa" &
-                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Family" &
-                                "s_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
+                                "mily Code] As Fam3, Families_2.[" + sFamilyText + "] As Family3, Famili" &
+                                "es_3.[Family Code] As Fam4, Families_3.[" + sFamilyText + "] As Fami" &
                                 "ly4, Families_4.[Family Code] As Fam5, Families_4.[" + sFamilyText + "] As Fami" &
                                 "ly5, Families_5.[Family Code] As Fam6, Families_5.[" + sFamilyText + "] As Fami" &
                                 "ly6, Classifications.[" + sClassText + "], [Sub Class 1].[" + sSubClass1Name + "], [Sub Class " &

@@ -250,6 +250,28 @@ Partial Public Class FChart
         End If
     End Sub
 
+    ''' <summary>The index in aChData of the chart item at the point p of the plot, or -1.</summary>
+    Private Function ChartItemAt(ByVal p As Point) As Integer
+        If Me.Plot1.Model Is Nothing Then Return -1
+        Dim hit As HitTestResult = Me.Plot1.Model.HitTest(New HitTestArguments(New ScreenPoint(p.X, p.Y), 5)).FirstOrDefault()
+        If hit Is Nothing OrElse hit.Index < 0 OrElse hit.Index >= aChData.Count Then Return -1
+        Return CInt(Math.Round(hit.Index))
+    End Function
+
+    ''' <summary>A double click drills down into the item under the pointer.</summary>
+    Private Sub Plot1_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles Plot1.DoubleClick
+        DrillDown(ChartItemAt(Me.plotlocation))
+    End Sub
+
+    Private Sub DrillDownIntoRemediesToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DrillDownIntoRemediesToolStripMenuItem.Click
+        DrillDown(ChartItemAt(CType(ContextMenuStrip1.Tag, Point)))
+    End Sub
+
+    Private Sub ShowInformationToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ShowInformationToolStripMenuItem.Click
+        Dim n As Integer = ChartItemAt(CType(ContextMenuStrip1.Tag, Point))
+        If n > -1 Then ViewDDPlotInfo(aChData(n).SRem)
+    End Sub
+
     Private Sub SaveAsImageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsImageToolStripMenuItem.Click
         SavePNGFile()
     End Sub

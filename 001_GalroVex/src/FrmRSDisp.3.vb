@@ -307,14 +307,14 @@ Partial Friend Class FrmRSDisp
   Sub MnuFChart_Popup(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFChart.Popup
     MnuFChart_Click(eventSender, eventArgs)
   End Sub
-  Sub MnuFChart_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFChart.Click
+  Sub MnuFChart_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFChart.Click, TsbChart.Click
     If bFull Then
       ChartCompareRem()
     Else
       FullRestriction()
     End If
   End Sub
-  Sub MnuFCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFCopyAll.Click
+  Sub MnuFCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFCopyAll.Click, TsbCopy.Click
     DrawToClipboard(True)
   End Sub
   

@@ -211,7 +211,7 @@ Partial Friend Class FrmRSDisp
         If Not IsNothing(fFont) Then fFont.Dispose()
     End Sub
 
-    Public Sub MnuFPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFPrint.Click
+    Public Sub MnuFPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFPrint.Click, TsbPrint.Click
 
         ' After these assignments the print arrays refer to the same arrays as the grid, so
         ' changes made through either are seen by both.
@@ -259,7 +259,7 @@ ErrHandler:
         ' Opening this menu runs the chart action at once.
         MnuFRep_Click(eventSender, eventArgs)
     End Sub
-    Public Sub MnuFRep_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFRep.Click
+    Public Sub MnuFRep_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFRep.Click, TsbRep.Click
         Call GoToRepChart()
     End Sub
     Private Sub GoToRepChart()

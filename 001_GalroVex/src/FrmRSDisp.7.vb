@@ -213,6 +213,12 @@ Partial Friend Class FrmRSDisp
         sender.refresh()
     End Sub
 
+    ''' <summary>Preferences: shows the preferences panel laid out by SettingsClick, or hides it.</summary>
+    Private Sub ToolStripSplitButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripSplitButton1.Click
+        PnlPref.Visible = Not PnlPref.Visible
+        If PnlPref.Visible Then SettingsClick()
+    End Sub
+
     Private Sub SettingsClick()
         Dim ctr As System.Windows.Forms.Button
         ctr = SSFont0

@@ -274,7 +274,7 @@ Partial Friend Class FrmRSDisp
         Next
     End Sub
 
-    Private Sub CmMnuFamily_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmMnuFamily.Click
+    Private Sub CmMnuFamily_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmMnuFamily.Click, TsbFamMembers.Click
         FamilyInfo()
     End Sub
 
@@ -299,7 +299,7 @@ Partial Friend Class FrmRSDisp
         l_frmfamily.Dispose()
     End Sub
 
-    Public Sub CmMnuMatMed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmMnuMatMed.Click
+    Public Sub CmMnuMatMed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmMnuMatMed.Click, TsbMMRx.Click
         MatMedLink()
         WindowState = FormWindowState.Minimized
 
@@ -307,7 +307,7 @@ Partial Friend Class FrmRSDisp
         If IsNothing(MyOwner) = False Then MyOwner.Close()
     End Sub
 
-    Public Sub CmMnuRemedyInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmMnuRemedyInfo.Click
+    Public Sub CmMnuRemedyInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmMnuRemedyInfo.Click, TsbRxInfo.Click
         RemedyInfo()
     End Sub
 
