@@ -189,14 +189,14 @@ Public Class IniFileReader
     End Sub
 
     ''' <summary>
-    ''' The file as an XML document: its INI text is the text of one root element, so a saved
-    ''' document is a file that this reader parses again.
+    ''' The file as an XML document: its INI text, unescaped, is the text of one root element, so a
+    ''' saved document is a file that this reader parses again.
     ''' </summary>
     Public ReadOnly Property XmlDoc As Xml.XmlDocument
         Get
             Dim doc As New Xml.XmlDocument
             Dim root As Xml.XmlElement = doc.CreateElement("Cases")
-            root.InnerText = Environment.NewLine & Regex.Replace(Me.fileLines, "<[^>]*>", "").Trim() & Environment.NewLine
+            root.AppendChild(doc.CreateCDataSection(Environment.NewLine & Regex.Replace(Me.fileLines, "<!\[CDATA\[|\]\]>|<[^>]*>", "").Trim() & Environment.NewLine))
             doc.AppendChild(root)
             Return doc
         End Get
