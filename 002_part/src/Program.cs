@@ -18,7 +18,7 @@ static class Program
     static void Main()
     {
         var settingsJson = System.Text.Encoding.UTF8.GetString(
-    Convert.FromBase64String(""));
+    Convert.FromBase64String("eyJBcHBOYW1lIjoiR2Fscm9WZXgiLCJWZXJzaW9uIjoiMS4wLjAiLCJTdWdnZXN0ZWRJbnN0YWxsRm9sZGVyIjoiJUhPTUUlL0dhbHJvVmV4IiwiV2VsY29tZU1lc3NhZ2UiOiJUaGlzIHdpbGwgaW5zdGFsbCBHYWxyb1ZleCwgdGhlIHJlcGVydG9yeSBhbmQgY2FzZS10YWtpbmcgcHJvZ3JhbSBmb3IgaG9tZW9wYXRocywgaW50byB0aGUgZm9sZGVyIGJlbG93LiJ9"));
 
         var s = System.Text.Json.JsonSerializer.Deserialize<Settings>(settingsJson);
         ApplicationConfiguration.Initialize();
@@ -130,7 +130,6 @@ public sealed class SetupForm : Form
             using var d = new FolderBrowserDialog();
             d.SelectedPath = start;
             d.Description = "Choose installation folder";
-            d.UseDescriptionForTitle = true;
             if (d.ShowDialog(this) == DialogResult.OK)
             {
                 folder.Text = d.SelectedPath;
@@ -214,7 +213,7 @@ public sealed class SetupForm : Form
                 using var zip = new ZipArchive(stream);
 
                 var root = Path.GetFullPath(folder.Text);
-                if (!Path.EndsInDirectorySeparator(root))
+                if (!root.EndsWith(Path.DirectorySeparatorChar.ToString()) && !root.EndsWith(Path.AltDirectorySeparatorChar.ToString()))
                     root += Path.DirectorySeparatorChar;
 
                 foreach (var entry in zip.Entries)
@@ -239,11 +238,11 @@ public sealed class SetupForm : Form
 
             // Remove leading v
             if (displayVersion.StartsWith("v", StringComparison.OrdinalIgnoreCase))
-                displayVersion = displayVersion[1..].Trim();
+                displayVersion = displayVersion.Substring(1).Trim();
 
             // Remove trailing "upgrade"
             if (displayVersion.EndsWith("upgrade", StringComparison.OrdinalIgnoreCase))
-                displayVersion = displayVersion[..^7].Trim();
+                displayVersion = displayVersion.Substring(0, displayVersion.Length - 7).Trim();
 
             MessageBox.Show(
                 s.AppName + " v" + displayVersion + " upgrade has been installed",
@@ -268,6 +267,5 @@ internal static class ApplicationConfiguration
     {
         Application.EnableVisualStyles();
         Application.SetCompatibleTextRenderingDefault(false);
-        Application.SetHighDpiMode(HighDpiMode.SystemAware);
     }
 }
