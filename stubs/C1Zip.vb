@@ -91,7 +91,7 @@ Namespace Global.C1.C1Zip
 
         ''' <summary>Stores a file under its name and the last pathLevels folders above it.</summary>
         Public Sub Add(ByVal fileName As String, ByVal pathLevels As Integer)
-            Dim parts() As String = fileName.Split("\"c, "/"c)
+            Dim parts() As String = fileName.Split({"\"c, "/"c}, StringSplitOptions.RemoveEmptyEntries)
             Dim first As Integer = Math.Max(0, parts.Length - 1 - pathLevels)
             Dim entryName As String = String.Join("/", parts, first, parts.Length - first)
             Using z As ZipArchive = ZipFile.Open(zip.FileName, ZipArchiveMode.Update)

@@ -450,7 +450,7 @@ Friend Class FrmBackup
             Try
                 If sFilelist(iLoop).ToLower.Contains(sAppPath.ToLower) Then
                     ' If the file contains the base of the application path then assume that this file we want to add is somewhere within the applcation structure, so find out just how deep it is
-                    iDepth = sFilelist(iLoop).Substring(sAppPath.Length).Split(IO.Path.DirectorySeparatorChar).GetLength(0) + 1
+                    iDepth = sFilelist(iLoop).Substring(sAppPath.Length).Split({"\"c, "/"c}, StringSplitOptions.RemoveEmptyEntries).GetLength(0) + 1
                 Else
                     ' The file isn't in part of the application folder structure so add it as close to the roots as possible
                     iDepth = sFilelist(iLoop).Split(IO.Path.DirectorySeparatorChar).GetLength(0) - 1
@@ -1440,17 +1440,17 @@ Friend Class FrmBackup
 
             If sto.EndsWith("\") = False Then sto = sto & "\"
 
-            If IO.File.Exists(sfrom & "Cases.mdb") Then
+            If IO.File.Exists(sfrom & "cases.mdb") Then
                 ' The user has selected a database
-                If IO.File.Exists(sto & "Cases.mdb") Then
+                If IO.File.Exists(sto & "cases.mdb") Then
                     ' An existing Cases.mdb at the target is kept, renamed with the day's yyyyMMdd
                     ' stamp. A second move on the same day replaces that day's copy.
                     If IO.File.Exists(sto & "Cases" & Today.ToString("yyyyMMdd") & ".mdb") Then IO.File.Delete(sto & "Cases" & Today.ToString("yyyyMMdd") & ".mdb")
-                    IO.File.Move(sto & "Cases.mdb", sto & "Cases" & Today.ToString("yyyyMMdd") & ".mdb")
+                    IO.File.Move(sto & "cases.mdb", sto & "Cases" & Today.ToString("yyyyMMdd") & ".mdb")
                 End If
 
                 If IO.Directory.Exists(sto) Then
-                    IO.File.Copy(sfrom & "Cases.mdb", sto & "Cases.mdb")
+                    IO.File.Copy(sfrom & "cases.mdb", sto & "cases.mdb")
                 End If
             End If
 

@@ -90,7 +90,7 @@ Partial Public Class FrmCVConsultation
             Track = Track + 1
             ' Val reads only the leading number, so "12.50" gives 12.5, "12abc" gives 12 and text
             ' with no number gives 0.
-            If Len(TxtFeeCharged.Text) > 0 Then SB.Append(", " & Val(TxtFeeCharged.Text) & "")
+            If Len(TxtFeeCharged.Text) > 0 Then SB.Append(", " & Str(Val(TxtFeeCharged.Text)) & "")
             Track = Track + 1
             If Len(TxtImageFileName.Text) > 0 Then SB.Append(", '" & SqlEscape(TxtImageFileName.Text, "'") & "'")
             Track = Track + 1
@@ -193,7 +193,7 @@ Partial Public Class FrmCVConsultation
             Track = Track + 1
             If Len(TxtOtherRx.Text) > 0 Then SB.Append("[other rx]='" & SqlEscape(TxtOtherRx.Text, "'") & "', ")
             Track = Track + 1
-            If Len(TxtFeeCharged.Text) > 0 Then SB.Append("[Fee]=" & Val(TxtFeeCharged.Text) & ", ")
+            If Len(TxtFeeCharged.Text) > 0 Then SB.Append("[Fee]=" & Str(Val(TxtFeeCharged.Text)) & ", ")
             Track = Track + 1
             If Len(TxtImageFileName.Text) > 0 Then SB.Append("[Image]='" & SqlEscape(TxtImageFileName.Text, "'") & "', ")
             Track = Track + 1

@@ -3,7 +3,6 @@ Option Compare Text
 
 Public Class FrmCVPreview
     Inherits System.Windows.Forms.Form
-    Private Declare Function BitBlt Lib "gdi32" (ByVal hDestDC As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hSrcDC As IntPtr, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal dwRop As Integer) As Integer
     Private Const SRCCOPY As Integer = &HCC0020
     Private formImage As System.Drawing.Bitmap
     Friend Fpar As FrmCVConsultation

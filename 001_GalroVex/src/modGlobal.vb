@@ -87,7 +87,7 @@ Module modGlobal
 
         ' Load only if it exists
         If System.IO.Directory.Exists(sDataBaseFolder) Then
-            If System.IO.File.Exists(sDataBaseFolder + "Cases.mdb") Then
+            If System.IO.File.Exists(sDataBaseFolder + "cases.mdb") Then
             Else
                 System.Windows.Forms.MessageBox.Show(ModLocal.GetLocalString("Unable to connect to") + " " + sDataBaseFolder)
                 ' Returning here leaves oleConn unset and the size fields at 0.
