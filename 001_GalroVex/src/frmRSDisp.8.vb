@@ -90,6 +90,18 @@ Partial Friend Class FrmRSDisp
         fntMid.Dispose()
     End Sub
 
+    Private Sub CheckBox2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
+        bShowBkRxComp = CheckBox2.Checked
+        WriteSettingsFile("Settings", "Show book remedy compare chart", bShowBkRxComp.ToString)
+        PicSymp.Refresh()
+    End Sub
+
+    Private Sub CheckBox3_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged
+        bShowChapRxComp = CheckBox3.Checked
+        WriteSettingsFile("Settings", "Show chapter remedy compare chart", bShowChapRxComp.ToString)
+        PicSymp.Refresh()
+    End Sub
+
     Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         bShowRxCompGridLines = CheckBox1.Checked
         PicSymp.Refresh()
