@@ -287,16 +287,25 @@ Friend NotInheritable Class ProgramCopy
         dregion = DateTimeFormatInfo.CurrentInfo
         Directory.CreateDirectory(Path.Combine(dir, "Cases", "Patients"))
         ConnectTo(sDataBaseFolder & "cases.mdb")
+        EmptyTables()
         Return dir
     End Function
 
+    ''' <summary>Empties the tables of the database oleConn is on: the tests fill them themselves.</summary>
+    Shared Sub EmptyTables()
+        For Each r As DataRow In Query("SELECT name FROM sqlite_master WHERE type = 'table'", oleConn).Rows
+            ExecuteNonQuery("DELETE FROM [" & CStr(r(0)) & "]")
+        Next
+    End Sub
+
     ''' <summary>
     ''' Opens the copy's reference database as LoadConfiguration does, with the language columns
-    ''' of English (LoadInternationalStr), after adding the given rows: it ships empty.
+    ''' of English (LoadInternationalStr), holding only the given rows.
     ''' </summary>
     Shared Sub OpenReference(ParamArray rows As String())
         OpenCases()
         ConnectTo(sAppPath & "msmc62.dll")
+        EmptyTables()
         For Each sql As String In rows
             ExecuteNonQuery(sql)
         Next

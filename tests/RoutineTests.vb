@@ -187,9 +187,9 @@ Public Class RoutineTests
 
         Directory.CreateDirectory(Path.Combine(dir, "Index"))
         Directory.CreateDirectory(Path.Combine(dir, "Index32"))
-        WriteIndexWords(Path.Combine(dir, "Index", "Classic1.IX1"), "headache", "(fever", "chill;")
-        WriteIndexWords(Path.Combine(dir, "Index", "Classic2.IX1"), "fever", "thirst")
-        WriteIndexWords(Path.Combine(dir, "Index32", "Mm1.IX1"), "anxiety", "thirst")
+        WriteIndexWords(Path.Combine(dir, "Index", "Classic1.ix1"), "headache", "(fever", "chill;")
+        WriteIndexWords(Path.Combine(dir, "Index", "Classic2.ix1"), "fever", "thirst")
+        WriteIndexWords(Path.Combine(dir, "Index32", "Mm1.ix1"), "anxiety", "thirst")
         aMMIndex.Add("stale")
         LoadMMWords()
         Assert.Equal({"anxiety", "chill", "fever", "headache", "thirst"}, aMMIndex.Cast(Of String)().ToArray())

@@ -1,3 +1,8 @@
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Threading
+Imports System.Windows.Forms
+
 ''' <summary>Lays the built program out in a folder of its own, as an installed copy.</summary>
 Public Module TestApp
     Public ReadOnly BuildDir As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestApp).Assembly.Location), ".."))
@@ -11,5 +16,105 @@ Public Module TestApp
             File.Copy(f, Path.Combine(dir, rel))
         Next
         Return dir
+    End Function
+
+    ''' <summary>
+    ''' Brings the program up behind the licence check on a fresh copy of the built program and its
+    ''' sample data, as MDIForm.New (less the licence check) and MDIForm_Load do: the app path, the
+    ''' language from the region, the settings database (made as MDIForm.New makes it when absent),
+    ''' the colour themes and LoadConfiguration, which shows the main window and makes fDRAVIRIO.
+    ''' The MDIForm is made without running MDIForm.New, whose licence check stops at the licence
+    ''' screen: Form's own constructor and MDIForm's InitializeComponent run on an uninitialised
+    ''' MDIForm. Its autosave timer stays off. A message box shown meanwhile would block: call it
+    ''' inside DialogsDuring.
+    ''' </summary>
+    Public Function LoadProgram() As MDIForm
+        Dim dir As String = CopyProgram()
+        sAppPath = dir & "\"
+        Select Case Globalization.RegionInfo.CurrentRegion.Name
+            Case "AT", "DE", "LI", "LU" : nLangNum = 2
+            Case "IT", "ITA" : nLangNum = 3
+            Case Else : nLangNum = 1
+        End Select
+        Dim settings As String = sAppPath & "VisionSettings.mdb"
+        If Not File.Exists(settings) Then
+            Dim cat As New ADOX.Catalog
+            cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=""" & settings & """;Jet OLEDB:Engine Type=4")
+            ' The program's own OleDb classes (the stand-in's), late bound: System.Data has classes of
+            ' the same names.
+            Dim asm As Assembly = GetType(MDIForm).Assembly
+            Dim cn As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbConnection"), "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=""" & settings & """;")
+            cn.Open()
+            Dim cmd As Object = Activator.CreateInstance(asm.GetType("System.Data.OleDb.OleDbCommand"), "CREATE TABLE [Vision] ([Section Name] varchar(30) NULL, [Key Name] varchar(50) NULL, [Key Value] varchar(255) NULL)", cn)
+            cmd.ExecuteNonQuery()
+            cn.Close()
+        End If
+        OpenSettingsFile()
+
+        Dim mdi As MDIForm = DirectCast(FormatterServices.GetUninitializedObject(GetType(MDIForm)), MDIForm)
+        GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(mdi, Nothing)
+        GetType(MDIForm).GetMethod("InitializeComponent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mdi, Nothing)
+        mdi.TmrSave.Stop()
+        ' The splash screen is one form for the process, shown once by the program; a later load
+        ' in the same test run gets a new one after the last has closed itself.
+        If thr IsNot Nothing AndAlso thr.IsAlive Then thr.Join(60000)
+        fSpl = New frmSplash
+        LoadThemes()
+        LoadConfiguration(mdi)
+        fDRAVIRIO.Refresh()
+        ' The splash screen closes itself when its bar is full.
+        thr.Join(60000)
+        Return mdi
+    End Function
+
+    ''' <summary>
+    ''' Runs work on this thread while a watcher closes every dialog that opens meanwhile (a
+    ''' message box would block the test) and returns what each said: its title and text. The
+    ''' splash screen, which closes itself, is no dialog here.
+    ''' </summary>
+    Public Function DialogsDuring(ByVal work As Action) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim done As Boolean = False
+        Dim watcher As New Thread(
+            Sub()
+                Do Until Volatile.Read(done)
+                    Thread.Sleep(100)
+                    Dim forms As Form()
+                    Try
+                        forms = Application.OpenForms.Cast(Of Form)().ToArray()
+                    Catch
+                        Continue Do
+                    End Try
+                    For Each f As Form In forms
+                        If TypeOf f Is frmSplash OrElse Not f.Modal OrElse Not f.Visible Then Continue For
+                        SyncLock seen
+                            seen.Add(f.Text & ": " & DialogText(f))
+                        End SyncLock
+                        Try
+                            f.BeginInvoke(New MethodInvoker(Sub() f.Close()))
+                        Catch
+                        End Try
+                    Next
+                Loop
+            End Sub) With {.IsBackground = True}
+        watcher.Start()
+        Try
+            work()
+        Finally
+            Volatile.Write(done, True)
+            watcher.Join()
+        End Try
+        Return seen
+    End Function
+
+    ''' <summary>The text a dialog shows: a message box's message, or the text of its labels.</summary>
+    Private Function DialogText(ByVal f As Form) As String
+        For Each fi As FieldInfo In f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If fi.FieldType Is GetType(String) AndAlso fi.Name.ToLower.Contains("text") Then
+                Dim s As String = TryCast(fi.GetValue(f), String)
+                If Not String.IsNullOrEmpty(s) Then Return s
+            End If
+        Next
+        Return String.Join(" ", f.Controls.OfType(Of Label)().Select(Function(l) l.Text))
     End Function
 End Module

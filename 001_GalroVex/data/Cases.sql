@@ -78,3 +78,21 @@ CREATE TABLE [Confidence] ([Confidence] varchar(20) NULL COLLATE NOCASE);
 CREATE TABLE [Hering] ([ID] LONG, [Hering] varchar(50) NULL COLLATE NOCASE);
 -- Optional in the program (created on first use); its presence lets the remedy lists use it.
 CREATE TABLE [Remedy] ([Remedy] varchar(20) NULL COLLATE NOCASE);
+
+-- Sample rows, invented: one patient with two consultations.
+INSERT INTO [Patient] ([Unique Id], [First Name], [Last Name], [Address 1], [City], [Zip], [Country], [Sex], [Phone], [Email], [Notes], [Date of Birth], [Occupation], [SSID], [Diagnosis1]) VALUES
+  (1, 'Anna', 'Testperson', '1 Example Street', 'Sampleton', 'SA1 1AA', 'Exampleland', 'F', '01234 567890', 'anna@example.org', 'Invented patient for the sample data.', '1980-04-12 00:00:00', 'Teacher', 'P-0001', 'Sleeplessness');
+
+INSERT INTO [Consultation] ([Unique Id], [Date], [Time], [Rx Prescribed], [Potency], [Frequency], [Wellbeing], [Setting], [Fee], [Height], [Weight], [Blood Pressure], [Case Notes], [Repertorisation File Name], [Confidence], [Hering]) VALUES
+  (1, '2024-01-15 00:00:00', '1899-12-30 10:30:00', 'Lilium nocturnum', '30C', 'Once', 'Poor', 'Clinic', 60, '168 cm', '61 kg', '120/80', NULL, NULL, 'Moderate', 1),
+  (2, '2024-02-19 00:00:00', '1899-12-30 11:00:00', 'Lilium nocturnum', '200C', 'Once', 'Better', 'Clinic', 45, '168 cm', '60 kg', '118/78', NULL, NULL, 'High', 2);
+
+INSERT INTO [athena active patient] VALUES (1, 1), (1, 2);
+
+INSERT INTO [Potency] VALUES ('6C'), ('30C'), ('200C'), ('1M');
+INSERT INTO [Frequency] VALUES ('Once'), ('Daily'), ('Twice daily'), ('Weekly');
+INSERT INTO [Settings] VALUES ('Clinic'), ('Home visit'), ('Telephone');
+INSERT INTO [Outcomes] VALUES ('Better'), ('Same'), ('Worse'), ('Poor');
+INSERT INTO [Confidence] VALUES ('Low'), ('Moderate'), ('High');
+INSERT INTO [Hering] VALUES (1, 'From above downwards'), (2, 'From within outwards'), (3, 'In reverse order of appearance');
+INSERT INTO [Remedy] VALUES ('Calx-v'), ('Ferr-r'), ('Lil-n'), ('Ros-m'), ('Ros-a'), ('Apis-c'), ('Lac-v'), ('Sep-al');

@@ -10,3 +10,9 @@ CREATE TABLE [Remedies] (
   [1M] YESNO DEFAULT 0,
   [10M] YESNO DEFAULT 0
 );
+
+-- Sample rows, invented.
+INSERT INTO [Remedies] VALUES
+  ('Calx-v', 1, 1, 1, 0, 0, 0),
+  ('Lil-n', 0, 1, 1, 1, 0, 0),
+  ('Apis-c', 1, 0, 1, 0, 1, 0);

@@ -182,3 +182,112 @@ CREATE TABLE [MM Browse] (
   [MM Remedy Name] TEXT(255) COLLATE NOCASE,
   [MM Remedy Abbrev] TEXT(50) COLLATE NOCASE
 );
+
+-- Sample rows, invented for the tests and the jobs (see the README's "Sample data"). Book codes:
+-- repertories 9 and 10 (chapter code = book * 100 + n; files Data\SYMnnnnn.bin and the rest),
+-- My Repertory 0 (chapter 38), materia medica books 51 and 52 and the dictionary 1000 (the program's
+-- code for it), each Books\<MatMedFilePrefix>.txt (text) and .nma (chapter names).
+-- The repertory names are among those the program lists for a full licence (modMain.2.vb).
+INSERT INTO [Books] ([Book Code], [Book Name], [Book Screen Display Order], [Book Type], [RepDongleType], [MatMedFilePrefix], [MMType], [MM Rhodium Library], [Copyable?], [NonContiguous], [Text Amount], [Book Author], [Book Year], [Book Language], [Book Abbreviation], [Book Sort Name]) VALUES
+  (9, 'Combined', 1, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, 'A. Example', 2001, 'English', 'Comb', 'Combined'),
+  (10, 'Practical', 2, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, 'B. Sample', 2005, 'English', 'Pract', 'Practical'),
+  (0, 'My Repertory', 3, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, NULL, NULL, 'English', 'MyRep', 'My Repertory'),
+  (51, 'Sample Materia Medica', 4, 'Materia Medica', 0, 'SMPLMM', 'Classic', 1, 1, 0, 4, 'A. Example', 1999, 'English', 'SMM', 'Sample Materia Medica'),
+  (52, 'Sample Provings', 5, 'Materia Medica', 0, 'SMPLPR', 'Provings', 1, 1, 0, 3, 'C. Writer', 2010, 'English', 'SPr', 'Sample Provings'),
+  (1000, 'Dictionary', 6, 'Dictionary', 0, 'Diction', NULL, 0, 1, 0, 5, 'B. Sample', 2012, 'English', 'Dict', 'Dictionary');
+
+INSERT INTO [Chapters] VALUES
+  (38, 'My Repertory', 'My Repertory', 'My Repertory'),
+  (901, 'Combined', 'Mind', 'Mind'),
+  (902, 'Combined', 'Head', 'Head'),
+  (903, 'Combined', 'Sleep', 'Sleep'),
+  (1001, 'Practical', 'Mind', 'Mind'),
+  (1002, 'Practical', 'Extremities', 'Extremities');
+
+-- Remedy_Number is the remedy code of the rubrics (grade * 10000 + number).
+INSERT INTO [Remedies] VALUES
+  (1, 'Calx-v', 'Calx viridis', 'Green chalk', 1, 1, 0, 0, 1, 0, 0, 1, 1, 5, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL),
+  (2, 'Ferr-r', 'Ferrum roseum', 'Rosy iron ore', 1, 1, 0, 1, 0, 0, 0, 1, 2, 5, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, NULL),
+  (3, 'Lil-n', 'Lilium nocturnum', 'Night lily', 2, 0, 1, 0, 0, 0, 0, 2, 3, 1, NULL, NULL, NULL, NULL, NULL, 2, NULL, NULL, NULL, NULL, 2, 4, 1),
+  (4, 'Ros-m', 'Rosa montana', 'Mountain rose', 2, 1, 1, 0, 0, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 1, 2, 2),
+  (5, 'Ros-a', 'Rosa arvensis', 'Field rose', 2, 0, 0, 0, 1, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 3, NULL, NULL, NULL, NULL, -1, 5, 2),
+  (6, 'Apis-c', 'Apis caerulea', 'Blue bee', 3, 0, 1, 0, 0, 0, 1, 3, 5, 3, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, 3),
+  (7, 'Lac-v', 'Lac vulpinum', 'Fox milk', 3, 0, 0, 1, 0, 1, 0, 4, 6, 4, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 4, NULL),
+  (8, 'Sep-al', 'Sepia alba', 'White cuttlefish ink', 3, 1, 1, 0, 0, 0, 0, 5, 7, 6, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL);
+
+INSERT INTO [Families] VALUES
+  (1, 'Lilies', 'Lilien', 'Gigli'),
+  (2, 'Roses', 'Rosen', 'Rose'),
+  (3, 'Insects', 'Insekten', 'Insetti'),
+  (4, 'Milks', 'Milchmittel', 'Latti'),
+  (5, 'Metals', 'Metalle', 'Metalli'),
+  (6, 'Molluscs', 'Weichtiere', 'Molluschi');
+
+INSERT INTO [FamilyThemes] ([FamilyID], [Family Name], [Sensation], [Theme 1], [Theme 2], [Theme 3], [Family Name German], [Sensation German]) VALUES
+  (1, 'Lilies', 'Restless at night', 'Weeping', 'Order', 'Sleeplessness', 'Lilien', 'Nachts unruhig'),
+  (2, 'Roses', 'Tender and pricked', 'Beauty', 'Thorns', 'Joints', 'Rosen', 'Zart und gestochen'),
+  (3, 'Insects', 'Busy and burning', 'Work', 'Stinging', 'Heat', 'Insekten', 'Geschäftig und brennend');
+
+INSERT INTO [Classifications] VALUES
+  (1, 'Mineral', 'Mineral', 'Minerale'),
+  (2, 'Plant', 'Pflanze', 'Pianta'),
+  (3, 'Animal', 'Tier', 'Animale');
+
+INSERT INTO [Sub Class 1] VALUES
+  (1, 1, 'Metals and earths', 'Metalle und Erden', 'Metalli e terre'),
+  (2, 2, 'Flowering plants', 'Blütenpflanzen', 'Piante da fiore'),
+  (3, 3, 'Arthropods', 'Gliederfüßer', 'Artropodi'),
+  (4, 3, 'Vertebrates', 'Wirbeltiere', 'Vertebrati'),
+  (5, 3, 'Molluscs', 'Weichtiere', 'Molluschi');
+
+INSERT INTO [Sub Class 2] VALUES
+  (1, 1, 'Earths', 'Erden', 'Terre'),
+  (2, 1, 'Iron group', 'Eisengruppe', 'Gruppo del ferro'),
+  (3, 2, 'Monocots', 'Einkeimblättrige', 'Monocotiledoni'),
+  (4, 2, 'Dicots', 'Zweikeimblättrige', 'Dicotiledoni'),
+  (5, 3, 'Insects', 'Insekten', 'Insetti'),
+  (6, 4, 'Mammals', 'Säugetiere', 'Mammiferi'),
+  (7, 5, 'Cephalopods', 'Kopffüßer', 'Cefalopodi');
+
+INSERT INTO [States] VALUES
+  (1, 'Acute', 'Sudden and intense', 'Akut', 'Plötzlich und heftig', 'Acuto', 'Improvviso e intenso'),
+  (2, 'Chronic', 'Slow and lasting', 'Chronisch', 'Langsam und dauernd', 'Cronico', 'Lento e duraturo');
+
+INSERT INTO [Generals] VALUES
+  (1, 'Chilly', 'Fröstelnd', 'Freddoloso'),
+  (2, 'Warm-blooded', 'Warmblütig', 'Caloroso'),
+  (3, 'Thirsty', 'Durstig', 'Assetato');
+
+INSERT INTO [Miasm Types] VALUES
+  (1, 'Psora', 'Psora', 'Psora'),
+  (2, 'Sycosis', 'Sykose', 'Sicosi'),
+  (3, 'Syphilis', 'Syphilis', 'Sifilide'),
+  (4, 'Tubercular', 'Tuberkulinie', 'Tubercolinismo'),
+  (5, 'Cancer', 'Karzinogen', 'Cancerinismo'),
+  (6, 'Ringworm', 'Ringelflechte', 'Tigna');
+
+INSERT INTO [Period] VALUES
+  (1, 5, 'Row 4: the iron series', 'Task and performance', 'Reihe 4: die Eisenserie', 'Aufgabe und Leistung', 'Riga 4: la serie del ferro', 'Compito e prestazione'),
+  (2, 5, 'Row 2: the carbon series', 'Existence and identity', 'Reihe 2: die Kohlenstoffserie', 'Existenz und Identität', 'Riga 2: la serie del carbonio', 'Esistenza e identità');
+
+INSERT INTO [Sizes] VALUES
+  (1, 'Frequent', 'Häufig', 'Frequente'),
+  (2, 'Infrequent', 'Selten', 'Raro'),
+  (3, 'Polychrest', 'Polychrest', 'Policresto'),
+  (4, 'Small', 'Klein', 'Piccolo'),
+  (5, 'Tiny', 'Winzig', 'Minuscolo');
+
+INSERT INTO [Authors & Books] VALUES
+  (1, 'A. Example'),
+  (2, 'B. Sample'),
+  (3, 'C. Writer');
+
+-- [MM Book] is the book's MatMedFilePrefix; [MM Remedy Name] is the chapter title in its .nma file.
+INSERT INTO [MM Browse] VALUES
+  ('SMPLMM', 'Calx viridis', 'Calx-v'),
+  ('SMPLMM', 'Ferrum roseum', 'Ferr-r'),
+  ('SMPLMM', 'Lilium nocturnum', 'Lil-n'),
+  ('SMPLMM', 'Sepia alba', 'Sep-al'),
+  ('SMPLPR', 'Rosa montana', 'Ros-m'),
+  ('SMPLPR', 'Apis caerulea', 'Apis-c'),
+  ('SMPLPR', 'Lac vulpinum', 'Lac-v');

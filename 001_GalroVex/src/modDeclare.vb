@@ -492,10 +492,6 @@ Module modDeclare
     Public Function SearchIndex(ByVal path As String, ByVal searchstring As String, ByVal bSameSect As Boolean, ByVal bSamePara As Boolean, ByVal bSameSent As Boolean, ByVal nWordDist As Integer) As Integer
     End Function
 
-    <DllImport("IndexSearch.dll", EntryPoint:="SetIndexFilePath", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function SetIndexFilePath(ByVal path As String) As Integer
-    End Function
-
     <DllImport("IndexSearch.dll", EntryPoint:="SearchIndexRemoveDuplicates", CallingConvention:=CallingConvention.Cdecl)>
     Public Function SearchIndexRemoveDuplicates(ByVal path As String, ByVal searchstring As String, ByVal bSameSect As Boolean, ByVal bSamePara As Boolean, ByVal bSameSent As Boolean, ByVal nWordDist As Integer) As Integer
     End Function
@@ -508,43 +504,12 @@ Module modDeclare
     Public Function SearchIndexMem(ByVal searchstring As String, ByVal bSameSect As Boolean, ByVal bSamePara As Boolean, ByVal bSameSent As Boolean, ByVal nWordDist As Integer) As Integer
     End Function
 
-    <DllImport("IndexSearch.dll", EntryPoint:="SearchIndexRemoveDuplicatesMem", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function SearchIndexRemoveDuplicatesMem(ByVal searchstring As String, ByVal bSameSect As Boolean, ByVal bSamePara As Boolean, ByVal bSameSent As Boolean, ByVal nWordDist As Integer) As Integer
-    End Function
-
-    ''' <summary>
-    ''' The ByRef integers are passed as pointers, and the native call writes its values into them.
-    ''' </summary>
-    <DllImport("IndexSearch.dll", EntryPoint:="GetNextSearchResult", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function GetNextSearchResult(ByRef book As Integer, ByRef chap As Integer, ByRef sect As Integer, ByRef para As Integer, ByRef sent As Integer, ByRef word As Integer) As Boolean
-    End Function
-
-    <DllImport("IndexSearch.dll", EntryPoint:="FreeSearchResult", CallingConvention:=CallingConvention.Cdecl)>
-    Public Sub FreeSearchResult()
-    End Sub
-
-    <DllImport("IndexSearch.dll", EntryPoint:="AddIndex", CallingConvention:=CallingConvention.Cdecl)>
-    Public Sub AddIndex(ByVal spath As String, ByVal sprefix As String)
-    End Sub
-
-    <DllImport("IndexSearch.dll", EntryPoint:="SetActiveIndex", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function SetActiveIndex(ByVal sprefix As String) As Boolean
-    End Function
-
-    <DllImport("IndexSearch.dll", EntryPoint:="ContainsIndex", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function ContainsIndex(ByVal sprefix As String) As Boolean
-    End Function
-
     <DllImport("IndexSearch.dll", EntryPoint:="GetIndexFiles", CallingConvention:=CallingConvention.Cdecl)>
     Public Function GetIndexFiles(ByVal sSearchstring As String) As Integer
     End Function
 
     <DllImport("IndexSearch.dll", EntryPoint:="SetCurrentIndexFile", CallingConvention:=CallingConvention.Cdecl)>
     Public Function SetCurrentIndexFile(ByVal nIndex As Integer) As Boolean
-    End Function
-
-    <DllImport("BookDecrypt.dll", EntryPoint:="Decrypt", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function Decrypt(ByVal sSource As String, ByVal sDest As String, ByVal nChap As Integer, ByVal nSect As Integer, ByVal nPara As Integer) As Boolean
     End Function
 
     <DllImport("BookDecrypt.dll", EntryPoint:="DecryptMulti", CallingConvention:=CallingConvention.Cdecl)>
@@ -555,60 +520,12 @@ Module modDeclare
     Public Function GetLastErrorCode() As Integer
     End Function
 
-    <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthGetNextSearchResult", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthGetNextSearchResult(ByRef nbook As Integer, ByRef nchap As Integer, ByRef nline As Integer) As Boolean
-    End Function
-
-    <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthSetIndexFilePath", CallingConvention:=CallingConvention.Cdecl)>
-    Public Sub AthSetIndexFilePath(ByVal spath As String)
-    End Sub
-
-    <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthFreeSearchResult", CallingConvention:=CallingConvention.Cdecl)>
-    Public Sub AthFreeSearchResult()
-    End Sub
-
     <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthGetLastSearchError", CallingConvention:=CallingConvention.Cdecl)>
     Public Function AthGetLastSearchError() As Integer
     End Function
 
-    <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthSearchIndex2", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthSearchIndex2(ByVal searchstring As String, ByVal bSameLine As Boolean) As Integer
-    End Function
-
-    <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthGetIndexFiles", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthGetIndexFiles(ByVal searchstring As String) As Integer
-    End Function
-
-    <DllImport("IndexSearch2DLL.dll", EntryPoint:="AthSetCurrentIndexFile", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthSetCurrentIndexFile(ByVal nNum As Integer) As Boolean
-    End Function
-
-    <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthGetNextSearchResult32", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthGetNextSearchResult32(ByRef nbook As Integer, ByRef nchap As Integer, ByRef nline As Integer) As Boolean
-    End Function
-
-    <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthSetIndexFilePath32", CallingConvention:=CallingConvention.Cdecl)>
-    Public Sub AthSetIndexFilePath32(ByVal spath As String)
-    End Sub
-
-    <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthFreeSearchResult32", CallingConvention:=CallingConvention.Cdecl)>
-    Public Sub AthFreeSearchResult32()
-    End Sub
-
     <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthGetLastSearchError32", CallingConvention:=CallingConvention.Cdecl)>
     Public Function AthGetLastSearchError32() As Integer
-    End Function
-
-    <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthSearchIndex32", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthSearchIndex32(ByVal searchstring As String, ByVal bSameLine As Boolean) As Integer
-    End Function
-
-    <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthGetIndexFiles32", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthGetIndexFiles32(ByVal searchstring As String) As Integer
-    End Function
-
-    <DllImport("IndexSearch32DLL.dll", EntryPoint:="AthSetCurrentIndexFile32", CallingConvention:=CallingConvention.Cdecl)>
-    Public Function AthSetCurrentIndexFile32(ByVal nNum As Integer) As Boolean
     End Function
 
     ''' <summary>

@@ -355,7 +355,7 @@ Partial Module modMain
                 gsMMType.Add("PROVREPE")
             End If
 
-            Dim SymIndices() As String = Directory.GetFiles(sAppPath & "\Index\", "*.IX1")
+            Dim SymIndices() As String = Directory.GetFiles(sAppPath & "\Index\", "*.ix1")
             'Start up the splash screen while rest of program loads
             thr = New Thread(AddressOf StartSplash)
             thr.Start(SymIndices.GetUpperBound(0))

@@ -492,7 +492,7 @@ Partial Module modMain
         Dim aNewInd As ArrayList
 
         'Get the index files
-        aFiles = Directory.GetFiles(sAppPath & "\Index\", "*.IX1")
+        aFiles = Directory.GetFiles(sAppPath & "\Index\", "*.ix1")
 
         Try
             ' With no files in Index, Index32 is not read either.
@@ -561,7 +561,7 @@ Partial Module modMain
             Next
 
             'Get the Index32 MM index files
-            aFiles = Directory.GetFiles(sAppPath & "\Index32\", "*.IX1")
+            aFiles = Directory.GetFiles(sAppPath & "\Index32\", "*.ix1")
 
             ' Same rules for Index32, and its first file again only sorts the index.
             For cnt = 0 To aFiles.GetUpperBound(0)

@@ -275,7 +275,7 @@ Partial Module modMain
         aMMIndex.Clear()
         For Each sDir As String In {"Index\", "Index32\"}
             If Directory.Exists(sAppPath & sDir) Then
-                Dim aFiles() As String = Directory.GetFiles(sAppPath & sDir, "*.IX1")
+                Dim aFiles() As String = Directory.GetFiles(sAppPath & sDir, "*.ix1")
                 If aFiles.Length > 0 Then ReadMMWordFile(aFiles(0), aMMIndex)
             End If
         Next
