@@ -41,19 +41,32 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub EveryForm_IsBuiltWithItsResources()
+    Public Sub EveryForm_OpensWithItsResources()
+        Dim mdi As MDIForm = Nothing
+        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
         Dim failed As New List(Of String)
-        For Each t As Type In GetType(MDIForm).Assembly.GetTypes()
-            ' MDIForm's constructor is the program's start, which stops at the licence screen.
-            If Not GetType(Form).IsAssignableFrom(t) OrElse t.IsAbstract OrElse t Is GetType(MDIForm) OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
-            Try
-                DirectCast(Activator.CreateInstance(t), Form).Dispose()
-            Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is Resources.MissingManifestResourceException
-                failed.Add(t.Name & ": " & ex.InnerException.Message)
-            Catch ex As Exception
-                ' A form whose constructor reads the loaded data is opened by its job's tests.
-            End Try
-        Next
+        Try
+            For Each t As Type In GetType(MDIForm).Assembly.GetTypes()
+                ' MDIForm's constructor is the program's start, which stops at the licence screen.
+                If Not GetType(Form).IsAssignableFrom(t) OrElse t.IsAbstract OrElse t Is GetType(MDIForm) OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
+                TestApp.DialogsDuring(
+                    Sub()
+                        Try
+                            Using f As Form = DirectCast(Activator.CreateInstance(t), Form)
+                                f.Show()
+                                Application.DoEvents()
+                                f.Close()
+                            End Using
+                        Catch ex As Exception When TypeOf If(ex.InnerException, ex) Is Resources.MissingManifestResourceException
+                            failed.Add(t.Name & ": " & If(ex.InnerException, ex).Message)
+                        Catch ex As Exception
+                            ' A form that needs more than the loaded program is opened by its job's tests.
+                        End Try
+                    End Sub)
+            Next
+        Finally
+            mdi.Dispose()
+        End Try
         Assert.Empty(failed)
     End Sub
 End Class
