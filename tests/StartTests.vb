@@ -47,8 +47,9 @@ Public Class StartTests
         Dim failed As New List(Of String)
         Try
             For Each t As Type In GetType(MDIForm).Assembly.GetTypes()
-                ' MDIForm's constructor is the program's start, which stops at the licence screen.
-                If Not GetType(Form).IsAssignableFrom(t) OrElse t.IsAbstract OrElse t Is GetType(MDIForm) OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
+                ' MDIForm's constructor is the program's start, which stops at the licence screen;
+                ' closing the licence screen ends the program.
+                If Not GetType(Form).IsAssignableFrom(t) OrElse t.IsAbstract OrElse t Is GetType(MDIForm) OrElse t Is GetType(FrmTrial) OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
                 TestApp.DialogsDuring(
                     Sub()
                         Try
