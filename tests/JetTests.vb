@@ -382,8 +382,9 @@ End Class
 ''' <summary>
 ''' Answers the modal dialogs the program opens while a test drives it, from a timer that ticks
 ''' inside their message loops: a message box is recorded and answered with its Answer button
-''' ("OK" when it has none), a file dialog gets FilePath and its Save or Open button, and any other
-''' modal form is recorded and closed, so a test fails instead of hanging.
+''' ("OK" when it has none), a file dialog gets FilePath and its Save or Open button, a form that
+''' FormAnswer takes is filled and answered by it, and any other modal form is recorded and closed,
+''' so a test fails instead of hanging.
 ''' </summary>
 Friend NotInheritable Class DialogAnswers
     Implements IDisposable
@@ -392,6 +393,8 @@ Friend NotInheritable Class DialogAnswers
     Friend ReadOnly Messages As New List(Of String)
     Friend Property Answer As String = "OK"
     Friend Property FilePath As String
+    ''' <summary>Fills and answers a modal form of the program (True when it took the form).</summary>
+    Friend Property FormAnswer As Func(Of Form, Boolean)
 
     Friend Sub New()
         Tmr.Start()
@@ -412,6 +415,7 @@ Friend NotInheritable Class DialogAnswers
                     name.Text = FilePath
                     buttons.First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
                 Case Else
+                    If FormAnswer IsNot Nothing AndAlso FormAnswer(f) Then Continue For
                     Messages.Add("unexpected window " & f.GetType().Name & ": " & f.Text)
                     f.Close()
             End Select

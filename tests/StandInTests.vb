@@ -25,8 +25,10 @@ Public Class StandInTests
             Dim visit As Integer = ProgramCopy.AddVisit(patient, #1/5/2021#, "Sulph.", notes:="First visit")
             StandInTests.NewSettingsDatabase()
             WriteSettingsFile("Chart", "Back colour", "255:1:2:3")
-            ' What the restore reloads afterwards: the main window and the encodings of the files.
+            ' What the restore reloads afterwards: the main window and the encodings of the files;
+            ' a progress window of an earlier test's program is gone with it.
             fDRAVIRIO = New FrmDRAVIRIOMain
+            fPr = Nothing
             fEnc = System.Text.Encoding.GetEncoding(1252)
             fEncA = fEnc
             fEncU = System.Text.Encoding.Unicode

@@ -284,7 +284,7 @@ Public Class FrmAuthorSearch
                 iChapt = CInt(DirectCast(aSymp(i), Symptom).lOrdRef \ 1000000)
                 Dim sRemedies As New StringBuilder
                 If ChapIndex <> iChapt Then
-                    If System.IO.File.Exists(sAppPath & "Data\SDL" & Format(iChapt, "00000") & ".bin") Or System.IO.File.Exists(sAppPath & "Data\SDL" & Format(iChapt, "00000") & ".bnu") Then RemReader(iChapt, aRemedies, True, True)
+                    If System.IO.File.Exists(sAppPath & "Data\SDL" & Format(iChapt, "00000") & ".bin") Or System.IO.File.Exists(sAppPath & "Data\SDL" & Format(iChapt, "00000") & ".bnu") Then RemReader(iChapt, aRemedies, True, False)
                     ChapIndex = iChapt
                 End If
 

@@ -31,6 +31,7 @@ Partial Class FrmDRAVIRIOMain
     Friend WithEvents MnuSearchTop As MenuItem
     Friend WithEvents MnuSearch As MenuItem
     Friend WithEvents MnuQSearch As MenuItem
+    Friend WithEvents MnuCopySearch As MenuItem
     Friend WithEvents MnuFind As MenuItem
     Friend WithEvents MnuStrSrch As MenuItem
     Friend WithEvents MnuBCFind As MenuItem
@@ -144,6 +145,7 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuSearchTop = New MenuItem()
         Me.MnuSearch = New MenuItem()
         Me.MnuQSearch = New MenuItem()
+        Me.MnuCopySearch = New MenuItem()
         Me.MnuFind = New MenuItem()
         Me.MnuStrSrch = New MenuItem()
         Me.MnuBCFind = New MenuItem()
@@ -263,11 +265,12 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuUndo.Enabled = False
         Me.MnuRBBack.Text = "&Back to"
         Me.MnuSearchTop.Text = "&Search"
-        Me.MnuSearchTop.MenuItems.AddRange(New MenuItem() {Me.MnuSearch, Me.MnuQSearch, Me.MnuFind, Me.MnuStrSrch, Me.MnuBCFind, New MenuItem("-"), Me.MnuRemSrch, Me.MnuAuthorSearch, Me.MnuMMBooks})
+        Me.MnuSearchTop.MenuItems.AddRange(New MenuItem() {Me.MnuSearch, Me.MnuQSearch, Me.MnuCopySearch, Me.MnuFind, Me.MnuStrSrch, Me.MnuBCFind, New MenuItem("-"), Me.MnuRemSrch, Me.MnuAuthorSearch, Me.MnuMMBooks})
         Me.MnuSearch.Text = "&Search..."
         Me.MnuSearch.Shortcut = Shortcut.F3
         Me.MnuQSearch.Text = "&Quick search..."
         Me.MnuQSearch.Shortcut = Shortcut.CtrlQ
+        Me.MnuCopySearch.Text = "&Combine the search results into a clipboard..."
         Me.MnuFind.Text = "&Find in page..."
         Me.MnuFind.Shortcut = Shortcut.CtrlF
         Me.MnuStrSrch.Text = "S&tructured find..."

@@ -160,7 +160,7 @@ Public Class FrmDRAVIRIOMain
                 Case 4
                     If TreeView4.GetNodeCount(False) = 0 Then LoadBooks(4, False)
                 Case 5
-                    TvwMMSearch.Visible = (srchIndex = 2)
+                    TvwMMSearch.Visible = (srchIndex = 2 OrElse srchIndex = 4)
                     TreeView5.Visible = Not TvwMMSearch.Visible
                     If srchIndex = 1 Then SetScroll(SrchSymp)
                 Case 6
@@ -1150,7 +1150,8 @@ Public Class FrmDRAVIRIOMain
 
     ''' <summary>
     ''' A node of the search results: a chapter shows its rubrics (RefillSrchSympArray, unless the
-    ''' search already filled SrchSymp for it), a remedy its keynotes.
+    ''' search already filled SrchSymp for it), a book or "All" those of the book or of all books
+    ''' (RefillSrchSympArrayBk), a remedy its keynotes.
     ''' </summary>
     Friend Sub Treeview5_ItemClick(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeView5.AfterSelect
         If nodeloading OrElse e Is Nothing OrElse e.Node Is Nothing Then Exit Sub
@@ -1158,9 +1159,18 @@ Public Class FrmDRAVIRIOMain
             ShowRemedy(e.Node)
         ElseIf TypeOf e.Node.Tag Is RepData Then
             Dim ch As Integer = CType(e.Node.Tag, RepData).ChapterCode
+            ' The theme and connection searches keep their rubrics in SrchSympStore.
+            Dim bStore As Boolean = fSrch IsNot Nothing AndAlso (fSrch.OptThemes.Checked OrElse fSrch.OptConnections.Checked)
             If ch > -1 Then
-                Dim bHave As Boolean = Not IsNothing(SrchSymp) AndAlso SrchSymp.Length > 0 AndAlso SrchSymp(0).lOrdRef \ 1000000 = ch
-                If Not bHave Then RefillSrchSympArray(ch)
+                Dim bHave As Boolean = Not IsNothing(SrchSymp) AndAlso SrchSymp.Length > 0 AndAlso SrchSymp.All(Function(x) x.lOrdRef \ 1000000 = ch)
+                If Not bHave Then
+                    If bStore Then RefillSrchSympArray(ch, SrchSympStore) Else RefillSrchSympArray(ch)
+                End If
+            ElseIf bStore Then
+                RefillSrchSympArrayBk(CType(e.Node.Tag, RepData).Bookcode, SrchSympStore)
+            Else
+                ' A book, or "All" (book -1): the rubrics found in it.
+                RefillSrchSympArrayBk(CType(e.Node.Tag, RepData).Bookcode)
             End If
             SetScroll(SrchSymp)
             VScrollBar1.Value = 0
@@ -1700,6 +1710,15 @@ Public Class FrmDRAVIRIOMain
                                          GoToRubric(f.sSympReturn)
                                      End Sub
         ShowNew(f)
+    End Sub
+
+    ''' <summary>
+    ''' The rubric searched again in this chapter, this book or all books (FrmCboRubric) and its
+    ''' remedies combined into a clipboard: of the repertory or materia medica search results.
+    ''' </summary>
+    Private Sub MnuCopySearch_Click(sender As Object, e As EventArgs) Handles MnuCopySearch.Click
+        If srchIndex = 1 Then CopySearchRep(0, True)
+        If srchIndex = 2 Then CopySearchMM(0)
     End Sub
 
     ''' <summary>Shows a rubric in its chapter: selects the chapter and scrolls to the rubric.</summary>

@@ -220,6 +220,7 @@ Public Class FrmQSearch
                                     End If
                                 Next
                                 a += 1
+                                If a >= aAthIndex.Count Then Exit Do
                                 If CStr(aAthIndex(a)).Length >= nCount Then
                                     sTrim = CStr(aAthIndex(a)).Substring(0, nCount)
                                 Else

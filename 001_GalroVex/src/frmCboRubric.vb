@@ -23,6 +23,7 @@ Partial Friend Class FrmCboRubric
 	
 	Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCancel.Click
 		strRubric = ""
+		DialogResult = DialogResult.Cancel
 		Me.Hide()
 	End Sub
 	
@@ -41,6 +42,8 @@ Partial Friend Class FrmCboRubric
 		
 		SaveSettings()
 		
+		' Ends ShowDialog as Windows does: under Mono a dialog that only hides leaves the other windows disabled.
+		DialogResult = DialogResult.OK
 		Me.Hide()
 	End Sub
 	

@@ -308,6 +308,7 @@ Partial Module modSearch
                                         End If
                                     Next
                                     nIgnore += 1
+                                    If nIgnore >= aAthIndex.Count Then Exit Do
                                     If CStr(aAthIndex(nIgnore)).Length < ns Then ss = CStr(aAthIndex(nIgnore)) Else ss = CStr(aAthIndex(nIgnore)).Substring(0, ns)
                                     ss = ss.Replace("ä", "a").Replace("ö", "o").Replace("ü", "u")
                                 Loop

@@ -233,7 +233,7 @@ Partial Module modSearch
                             fPr.Refresh()
                         End If
                     Next
-                    fPr.Hide()
+                    If Not IsNothing(fPr) Then fPr.Hide()
                     ' With nGrade 0 every gathered remedy is reset to grade 1 (OldGrade), so 30123
                     ' becomes 10123; entries marked -1 are left as they are.
                     If nGrade = 0 Then

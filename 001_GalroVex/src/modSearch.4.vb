@@ -160,7 +160,7 @@ Partial Module modSearch
                         Dim bview3 As DataView = New DataView(Bookau)
                         bview3.Sort = "Book Code"
 
-                        fPr.ProgressBar1.Maximum = 100
+                        If nPbar Then fPr.ProgressBar1.Maximum = 100
 
                         ' Example: 250 lookup entries give ndiv = 3, so the progress bar advances
                         ' on every third entry.
@@ -256,7 +256,7 @@ Partial Module modSearch
                         Dim bview3 As DataView = New DataView(Bookau)
                         bview3.Sort = "Book Code"
 
-                        fPr.ProgressBar1.Maximum = 100
+                        If nPbar Then fPr.ProgressBar1.Maximum = 100
 
                         ndiv = srchLookup.Count \ 100 + 1
                         If ndiv < 1 Then

@@ -74,7 +74,7 @@ Partial Module modSearch
 				For iNode = 0 To .Nodes.Item(i).GetNodeCount(False) - 1
 					If Not (CType(.Nodes.Item(i).Nodes.Item(iNode).Tag, RepData).ChapterCode = -1) Then
 						CCod = CType(.Nodes.Item(i).Nodes.Item(iNode).Tag, RepData).ChapterCode
-						If (System.IO.File.Exists(sAppPath & "\Data\con" & VB.Format(CCod, "00000") & ".bin")) Or (System.IO.File.Exists(sAppPath & "\Data\con" & VB.Format(CCod, "00000") & ".wcx")) Then
+						If (System.IO.File.Exists(sAppPath & "\Data\CON" & VB.Format(CCod, "00000") & ".bin")) Or (System.IO.File.Exists(sAppPath & "\Data\CON" & VB.Format(CCod, "00000") & ".wcx")) Then
 							StreamReadConnections(CCod)
 							For l = 0 To acConnections.GetUpperBound(0)
 								isRubHit = False

@@ -22,11 +22,21 @@ Module SampleData
         New String() {"", "Observations", "Patients who are worse from cold damp air often need a mineral remedy."},
         New String() {"Clinic", "Ideas", "Compare the rose remedies when knee pain is worse from walking."}}
 
+    ''' <summary>The rubric themes of Themes.dat; a rubric's theme slots hold their places, 0 none.</summary>
+    Private ReadOnly themes As String() = {"", "Anticipation", "Control", "Sensitivity"}
+
+    ''' <summary>My Connections: chapter, rubric (from 0) and the connection words given to it.</summary>
+    Private ReadOnly connections As String()() = {
+        New String() {"901", "1", "followed by"},
+        New String() {"901", "8", "alternating with", "accompanied by"},
+        New String() {"903", "0", "accompanied by"}}
+
     Private Class Rubric
         Public Chapter As Integer
         Public Index As Integer
         Public Text As String
         Public Remedies As New List(Of Integer()) ' number, grade, author
+        Public Themes As New List(Of Integer)
         Public XRefs As New List(Of Rubric)
     End Class
 
@@ -81,6 +91,13 @@ Module SampleData
 
         WriteNotes()
 
+        ' the themes of the rubrics: 40-character records, their number their place (0 is none)
+        Using w As New BinaryWriter(File.Create(Path.Combine(app, "Themes.dat")), cp1252)
+            For Each s As String In themes
+                w.Write(s.PadRight(40, ChrW(0)).ToCharArray())
+            Next
+        End Using
+        WriteConnections(chapters)
         ' connection words: 40-character records; noise words: length-prefixed strings
         Using w As New BinaryWriter(File.Create(Path.Combine(app, "Connections.dat")), cp1252)
             For Each s As String In {"accompanied by", "alternating with", "followed by"}
@@ -108,10 +125,32 @@ Module SampleData
         asm.GetType("GalroVex.modDeclare").GetField(name, BF).SetValue(Nothing, value)
     End Sub
 
-    ''' <summary>Calls a routine of the program's modMain.</summary>
+    ''' <summary>Calls a routine of the program's modMain (or modSearch).</summary>
     Private Sub Run(ByVal name As String, ParamArray args() As Object)
-        Dim m As MethodInfo = asm.GetType("GalroVex.modMain").GetMethods(BF).First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
+        Dim m As MethodInfo = {"GalroVex.modMain", "GalroVex.modSearch"}.SelectMany(Function(t) asm.GetType(t).GetMethods(BF)).First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
         m.Invoke(Nothing, args)
+    End Sub
+
+    ''' <summary>
+    ''' My Connections: Data\CONnnnnn.bin of each chapter, written by the program's
+    ''' StreamWriteConnections from acConnections (rubric number, its text, eleven connection words).
+    ''' </summary>
+    Private Sub WriteConnections(ByVal chapters As SortedDictionary(Of Integer, List(Of Rubric)))
+        Dim t As Type = asm.GetType("GalroVex.modDeclare+Connection")
+        For Each g In connections.GroupBy(Function(c) CInt(c(0)))
+            Dim arr As Array = Array.CreateInstance(t, g.Count())
+            Dim i As Integer = 0
+            For Each c As String() In g
+                Dim words(10) As String
+                For k As Integer = 0 To 10
+                    words(k) = If(k + 2 < c.Length, c(k + 2), "")
+                Next
+                arr.SetValue(NewRecord("Connection", New Dictionary(Of String, Object) From {{"nIndex", CInt(c(1))}, {"strRubric", chapters(g.Key)(CInt(c(1))).Text}, {"sConnection", words}}), i)
+                i += 1
+            Next
+            SetGlobal("acConnections", arr)
+            Run("StreamWriteConnections", CShort(g.Key))
+        Next
     End Sub
 
     ''' <summary>
@@ -163,6 +202,7 @@ Module SampleData
                     Dim x() As String = sRem.Trim.Split(" "c)
                     r.Remedies.Add({remedies(x(0)), CInt(x(1)), CInt(x(2))})
                 Next
+                If parts.Length > 2 AndAlso parts(2).StartsWith("themes ") Then r.Themes.AddRange(parts(2).Split(" "c).Skip(1).Select(Function(t) CInt(t)))
                 current.Add(r)
             End If
         Next
@@ -183,8 +223,10 @@ Module SampleData
         Dim symptoms As Array = Array.CreateInstance(asm.GetType("GalroVex.modDeclare+Symptom"), rubrics.Count)
         Dim nOffset As Integer = If(bV2, 20, 0)
         For Each r As Rubric In rubrics
+            Dim themes(10) As Integer
+            r.Themes.CopyTo(themes)
             Dim fields As New Dictionary(Of String, Object) From {
-                {"lOrdRef", CLng(nChapter) * 1000000 + r.Index}, {"strRubric", r.Text}, {"iNumRem", nOffset}, {"lCrossRef", r.Remedies.Count}}
+                {"lOrdRef", CLng(nChapter) * 1000000 + r.Index}, {"strRubric", r.Text}, {"iNumRem", nOffset}, {"lCrossRef", r.Remedies.Count}, {"lthemes", themes}}
             symTemps.Add(NewRecord("SymTemp", fields))
             symptoms.SetValue(NewRecord("Symptom", fields), r.Index)
             For Each rm As Integer() In r.Remedies
