@@ -383,14 +383,16 @@ End Class
 ''' Answers the modal dialogs the program opens while a test drives it, from a timer that ticks
 ''' inside their message loops: a message box is recorded and answered with its Answer button
 ''' ("OK" when it has none), a file dialog gets FilePath and its Save or Open button, a form that
-''' FormAnswer takes is filled and answered by it, and any other modal form is recorded and closed,
-''' so a test fails instead of hanging.
+''' FormAnswer takes is filled and answered by it, another modal form is recorded, answered in the
+''' same way as a message box and closed if it stays open, and one without either button is
+''' recorded and closed, so a test fails instead of hanging. The dialog on top is answered first.
 ''' </summary>
 Friend NotInheritable Class DialogAnswers
     Implements IDisposable
 
     Private WithEvents Tmr As New Timer With {.Interval = 100}
     Friend ReadOnly Messages As New List(Of String)
+    Private ReadOnly Clicked As New HashSet(Of Form)
     Friend Property Answer As String = "OK"
     Friend Property FilePath As String
     ''' <summary>Fills and answers a modal form of the program (True when it took the form).</summary>
@@ -401,25 +403,34 @@ Friend NotInheritable Class DialogAnswers
     End Sub
 
     Private Sub Tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tmr.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not f.Modal OrElse Not f.Visible Then Continue For
-            Dim buttons As List(Of Button) = Controls(f).OfType(Of Button)().ToList()
-            Select Case f.GetType().Name
-                Case "MessageBoxForm"
-                    Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                    Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
-                    Dim b As Button = If(buttons.FirstOrDefault(Function(x) x.Text = Answer), buttons.FirstOrDefault(Function(x) x.Text = "OK"))
-                    If b IsNot Nothing Then b.PerformClick() Else f.Close()
-                Case "DialogForm"
-                    Dim name As ComboBox = Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                    name.Text = FilePath
-                    buttons.First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-                Case Else
-                    If FormAnswer IsNot Nothing AndAlso FormAnswer(f) Then Continue For
+        ' The dialog on top: one opened by another's answer is answered first.
+        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)
+        If f Is Nothing Then Exit Sub
+        Dim buttons As List(Of Button) = Controls(f).OfType(Of Button)().ToList()
+        Dim b As Button = If(buttons.FirstOrDefault(Function(x) x.Text = Answer AndAlso x.Visible), buttons.FirstOrDefault(Function(x) x.Text = "OK" AndAlso x.Visible))
+        Select Case f.GetType().Name
+            Case "MessageBoxForm"
+                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
+                If b IsNot Nothing Then b.PerformClick() Else f.Close()
+            Case "DialogForm"
+                Dim name As ComboBox = Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                name.Text = FilePath
+                buttons.First(Function(x) x.Text = "Save" OrElse x.Text = "Open").PerformClick()
+            Case Else
+                If FormAnswer IsNot Nothing AndAlso FormAnswer(f) Then Exit Sub
+                If b Is Nothing Then
                     Messages.Add("unexpected window " & f.GetType().Name & ": " & f.Text)
                     f.Close()
-            End Select
-        Next
+                ElseIf Clicked.Add(f) Then
+                    ' Clicked after this tick, as the click may open a dialog of its own; a dialog
+                    ' still open after its answer is closed.
+                    Messages.Add(f.GetType().Name & ": " & b.Text)
+                    f.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
+                Else
+                    f.Close()
+                End If
+        End Select
     End Sub
 
     Private Shared Function Controls(ByVal c As Control) As IEnumerable(Of Control)

@@ -18,18 +18,26 @@ Public Module TestApp
         Return dir
     End Function
 
+    <Runtime.InteropServices.DllImport("__Internal")>
+    Private Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv As String()) As Integer
+    End Function
+
     ''' <summary>
     ''' Brings the program up behind the licence check on a fresh copy of the built program and its
-    ''' sample data, as MDIForm.New (less the licence check) and MDIForm_Load do: the app path, the
-    ''' language from the region, the settings database (made as MDIForm.New makes it when absent),
-    ''' the colour themes and LoadConfiguration, which shows the main window and makes fDRAVIRIO.
-    ''' The MDIForm is made without running MDIForm.New, whose licence check stops at the licence
-    ''' screen: Form's own constructor and MDIForm's InitializeComponent run on an uninitialised
-    ''' MDIForm. Its autosave timer stays off. A message box shown meanwhile would block: call it
-    ''' inside DialogsDuring.
+    ''' sample data, as MDIForm.New (less the licence check) and MDIForm_Load do: the start path, the
+    ''' app path, the language from the region, the settings database (made as MDIForm.New makes it
+    ''' when absent), the colour themes and LoadConfiguration, which shows the main window and makes
+    ''' fDRAVIRIO. The MDIForm is made without running MDIForm.New, whose licence check stops at the
+    ''' licence screen: Form's own constructor and MDIForm's InitializeComponent run on an
+    ''' uninitialised MDIForm. Its autosave timer stays off. A message box shown meanwhile would
+    ''' block: call it inside DialogsDuring. Given the folder of a copy already used, it starts the
+    ''' program there again.
     ''' </summary>
-    Public Function LoadProgram() As MDIForm
-        Dim dir As String = CopyProgram()
+    Public Function LoadProgram(Optional ByVal dir As String = Nothing) As MDIForm
+        If dir Is Nothing Then dir = CopyProgram()
+        ' The program finds its folder through its start path (Application.StartupPath), the first
+        ' of Mono's command-line arguments: the copy's program, as if it had been started there.
+        mono_runtime_set_main_args(1, {Path.Combine(dir, "GalroVex.exe")})
         sAppPath = dir & "\"
         Select Case Globalization.RegionInfo.CurrentRegion.Name
             Case "AT", "DE", "LI", "LU" : nLangNum = 2

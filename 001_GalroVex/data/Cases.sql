@@ -79,15 +79,17 @@ CREATE TABLE [Hering] ([ID] LONG, [Hering] varchar(50) NULL COLLATE NOCASE);
 -- Optional in the program (created on first use); its presence lets the remedy lists use it.
 CREATE TABLE [Remedy] ([Remedy] varchar(20) NULL COLLATE NOCASE);
 
--- Sample rows, invented: one patient with two consultations.
+-- Sample rows, invented: two patients, the first with two consultations, the second with one.
 INSERT INTO [Patient] ([Unique Id], [First Name], [Last Name], [Address 1], [City], [Zip], [Country], [Sex], [Phone], [Email], [Notes], [Date of Birth], [Occupation], [SSID], [Diagnosis1]) VALUES
-  (1, 'Anna', 'Testperson', '1 Example Street', 'Sampleton', 'SA1 1AA', 'Exampleland', 'F', '01234 567890', 'anna@example.org', 'Invented patient for the sample data.', '1980-04-12 00:00:00', 'Teacher', 'P-0001', 'Sleeplessness');
+  (1, 'Anna', 'Testperson', '1 Example Street', 'Sampleton', 'SA1 1AA', 'Exampleland', 'F', '01234 567890', 'anna@example.org', 'Invented patient for the sample data.', '1980-04-12 00:00:00', 'Teacher', 'P-0001', 'Sleeplessness'),
+  (2, 'Carl', 'Muster', '2 Sample Road', 'Sampleton', 'SA1 2BB', 'Exampleland', 'M', '01234 567891', NULL, 'Second invented patient.', '1975-09-30 00:00:00', 'Gardener', 'P-0002', 'Headache');
 
 INSERT INTO [Consultation] ([Unique Id], [Date], [Time], [Rx Prescribed], [Potency], [Frequency], [Wellbeing], [Setting], [Fee], [Height], [Weight], [Blood Pressure], [Case Notes], [Repertorisation File Name], [Confidence], [Hering]) VALUES
-  (1, '2024-01-15 00:00:00', '1899-12-30 10:30:00', 'Lilium nocturnum', '30C', 'Once', 'Poor', 'Clinic', 60, '168 cm', '61 kg', '120/80', NULL, NULL, 'Moderate', 1),
-  (2, '2024-02-19 00:00:00', '1899-12-30 11:00:00', 'Lilium nocturnum', '200C', 'Once', 'Better', 'Clinic', 45, '168 cm', '60 kg', '118/78', NULL, NULL, 'High', 2);
+  (1, '2024-01-15 00:00:00', '1899-12-30 10:30:00', 'Lil-n', '30C', 'Once', 'Poor', 'Clinic', 60, '168 cm', '61 kg', '120/80', NULL, NULL, 'Moderate', 1),
+  (2, '2024-02-19 00:00:00', '1899-12-30 11:00:00', 'Lil-n', '200C', 'Once', 'Better', 'Clinic', 45, '168 cm', '60 kg', '118/78', NULL, NULL, 'High', 2),
+  (3, '2024-03-04 00:00:00', '1899-12-30 09:15:00', 'Ros-m', '30C', 'Daily', 'Same', 'Telephone', 30, '180 cm', '82 kg', '130/85', NULL, NULL, 'Low', 3);
 
-INSERT INTO [athena active patient] VALUES (1, 1), (1, 2);
+INSERT INTO [athena active patient] VALUES (1, 1), (1, 2), (2, 3);
 
 INSERT INTO [Potency] VALUES ('6C'), ('30C'), ('200C'), ('1M');
 INSERT INTO [Frequency] VALUES ('Once'), ('Daily'), ('Twice daily'), ('Weekly');

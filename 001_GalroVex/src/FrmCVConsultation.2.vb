@@ -254,7 +254,7 @@ LocalError:
 
             'Display the Repertorisation Chart
             Try
-                Me.Hide()
+                Me.Close()
                 Dim c As String = CurrRep
 
                 fDRAVIRIO.Setparams(c)

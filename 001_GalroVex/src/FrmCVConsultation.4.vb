@@ -508,9 +508,9 @@ err_GetFirstandLastRecord:
             End If
         End If
 
-        ' Closing is always cancelled and the form is only hidden, so this instance and its field
-        ' values stay alive for reuse.
-        e.Cancel = True ' cancel the closing event
+        ' Closing is cancelled and the form only hidden, so this instance and its field values stay
+        ' alive for reuse; a dialog closes (see FrmPatient_Closing), its values kept all the same.
+        e.Cancel = Not Modal ' cancel the closing event
         Me.Hide()
     End Sub
 #End Region

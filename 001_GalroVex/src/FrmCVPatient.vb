@@ -8,7 +8,7 @@ Public Class FrmCVPatient
     Public IsAdded As Boolean
     Public NewPatientID As Short
     Private Sub BtnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BtnCancel.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub BtnOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BtnOK.Click
@@ -166,7 +166,7 @@ Public Class FrmCVPatient
         NewPatientID = CInt(TxtID.Text)
         IsAdded = True
 
-        Me.Hide()
+        Me.Close()
         Exit Sub
 L0:
         MsgBox(Err.Number & " " & Err.Description & " (in OK function)", , Err.Source)
@@ -207,6 +207,8 @@ L0:
     End Sub
 
     Private Sub FrmPatient_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
+        ' A dialog closes (only a closed one enables again, on Mono, the forms its ShowDialog disabled).
+        If Modal Then Return
         e.Cancel = True
         Me.Hide()
     End Sub

@@ -150,7 +150,8 @@ Partial Public Class FrmClip
     End Sub
 
     Private Sub TsbImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TsbImport.Click
-        ImportMacRepCase(CType(Clipboard.GetDataObject().GetData(DataFormats.StringFormat), String))
+        ' An empty clipboard has no data object on Mono.
+        ImportMacRepCase(CType(Clipboard.GetDataObject()?.GetData(DataFormats.StringFormat), String))
         ' Marks the clipboards as changed after the import.
         bChangedClipboards = True
         Me.Refresh()

@@ -35,6 +35,7 @@ Partial Class FrmDRAVIRIOMain
     Friend WithEvents MnuFind As MenuItem
     Friend WithEvents MnuStrSrch As MenuItem
     Friend WithEvents MnuBCFind As MenuItem
+    Friend WithEvents MnuBkFind As MenuItem
     Friend WithEvents MnuRemSrch As MenuItem
     Friend WithEvents MnuAuthorSearch As MenuItem
     Friend WithEvents MnuMMBooks As MenuItem
@@ -149,6 +150,7 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuFind = New MenuItem()
         Me.MnuStrSrch = New MenuItem()
         Me.MnuBCFind = New MenuItem()
+        Me.MnuBkFind = New MenuItem()
         Me.MnuRemSrch = New MenuItem()
         Me.MnuAuthorSearch = New MenuItem()
         Me.MnuMMBooks = New MenuItem()
@@ -265,7 +267,7 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuUndo.Enabled = False
         Me.MnuRBBack.Text = "&Back to"
         Me.MnuSearchTop.Text = "&Search"
-        Me.MnuSearchTop.MenuItems.AddRange(New MenuItem() {Me.MnuSearch, Me.MnuQSearch, Me.MnuCopySearch, Me.MnuFind, Me.MnuStrSrch, Me.MnuBCFind, New MenuItem("-"), Me.MnuRemSrch, Me.MnuAuthorSearch, Me.MnuMMBooks})
+        Me.MnuSearchTop.MenuItems.AddRange(New MenuItem() {Me.MnuSearch, Me.MnuQSearch, Me.MnuCopySearch, Me.MnuFind, Me.MnuStrSrch, Me.MnuBCFind, Me.MnuBkFind, New MenuItem("-"), Me.MnuRemSrch, Me.MnuAuthorSearch, Me.MnuMMBooks})
         Me.MnuSearch.Text = "&Search..."
         Me.MnuSearch.Shortcut = Shortcut.F3
         Me.MnuQSearch.Text = "&Quick search..."
@@ -274,7 +276,8 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuFind.Text = "&Find in page..."
         Me.MnuFind.Shortcut = Shortcut.CtrlF
         Me.MnuStrSrch.Text = "S&tructured find..."
-        Me.MnuBCFind.Text = "&Book or chapter..."
+        Me.MnuBCFind.Text = "Go to &chapter..."
+        Me.MnuBkFind.Text = "Go to &book..."
         Me.MnuRemSrch.Text = "&Remedy search and compare..."
         Me.MnuAuthorSearch.Text = "&Author search..."
         Me.MnuMMBooks.Text = "&Materia medica books..."

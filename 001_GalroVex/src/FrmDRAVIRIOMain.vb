@@ -31,7 +31,7 @@ Public Class FrmDRAVIRIOMain
     Friend Const BookTextExtension As String = ".txt"
     Private Const MaxClipboards As Integer = 10
 
-    Private tbNotes As Toolbar.GeneralToolBar
+    Private tbNotes, tbBook As Toolbar.GeneralToolBar
     Private tbKey, tbRel As Toolbar.RemediesToolBar
     Private zmKey, zmRel As Toolbar.ZoomToolBar
     Private nCurrentClip As Integer
@@ -58,8 +58,10 @@ Public Class FrmDRAVIRIOMain
         ' The pane toolbars and zoom bars of Toolbar.vb, on the text panes they serve.
         mmScroll = New Toolbar.ZoomToolBar(Me, RtbMM1, 0)
         tbNotes = New Toolbar.GeneralToolBar(RtbMM1, True)
+        tbBook = New Toolbar.GeneralToolBar(RtbMM1, False) With {.Visible = False}
         PnlMM.Controls.Add(mmScroll)
         PnlMM.Controls.Add(tbNotes)
+        PnlMM.Controls.Add(tbBook)
         zmKey = New Toolbar.ZoomToolBar(Me, RTBRx1, 1)
         zmRel = New Toolbar.ZoomToolBar(Me, RTBRx2, 2)
         tbKey = New Toolbar.RemediesToolBar(RTBRx1) With {.nFileSource = 1}
@@ -325,10 +327,12 @@ Public Class FrmDRAVIRIOMain
             SRepLabel.Text = GetLocalString("No repertory is available")
             Exit Sub
         End If
-        ' The last position the user had, else the first chapter of the first book.
+        ' The last position the user had (its chapter and first rubric), else the first chapter of
+        ' the first book.
         If Not String.IsNullOrEmpty(sRememberRep) Then
             Try
                 ReloadLastPosition(Me)
+                If Not booCompressRubric AndAlso VscrValue(1).ScrollPosn <= VScrollBar1.Maximum Then VScrollBar1.Value = VscrValue(1).ScrollPosn
             Catch
             End Try
         End If
@@ -1100,7 +1104,9 @@ Public Class FrmDRAVIRIOMain
                 RtbMM1.ReadOnly = True
                 If d.ChapterNumber > 0 Then LoadMMChapter(d, RtbMM1, d.Book & ": " & e.Node.Text) Else RtbMM1.Clear()
         End Select
-        tbNotes.Enabled = (d.Bookcode < 0)
+        ' A note is edited with the My Notes bar, a book's text read with the general one.
+        tbNotes.Visible = (d.Bookcode < 0)
+        tbBook.Visible = Not tbNotes.Visible
     End Sub
 
     Private Sub TreeView4_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TreeView4.AfterSelect
@@ -1748,9 +1754,34 @@ Public Class FrmDRAVIRIOMain
         ShowScreen(fStrSrch)
     End Sub
 
-    Private Sub MnuBCFind_Click(sender As Object, e As EventArgs) Handles MnuBCFind.Click
+    ''' <summary>
+    ''' Go to a chapter of the current book (LstFind, its view as the user keeps it) or to a book
+    ''' (LstFindBk, with Select and Cancel): FrmBCFind shows the list it is given.
+    ''' </summary>
+    Private Sub MnuBCFind_Click(sender As Object, e As EventArgs) Handles MnuBCFind.Click, MnuBkFind.Click
         If nTabCtlIndex <> 1 Then BuildDisplay(1)
-        ShowNew(New FrmBCFind With {.bChapter = True})
+        If TreeView1.GetNodeCount(False) = 0 Then Exit Sub
+        Dim f As New FrmBCFind With {.bChapter = (sender Is MnuBCFind)}
+        Dim nd As TreeNode = If(TreeView1.SelectedNode, TreeView1.Nodes(0))
+        If nd.Parent IsNot Nothing Then nd = nd.Parent
+        If f.bChapter Then
+            f.LstFindBk.Visible = False
+            f.TabControl1.Visible = True
+            f.ChkListViewImage.Visible = True
+            For Each c As TreeNode In nd.Nodes
+                f.LstFind.Items.Add(c.Text).Tag = c.Tag
+            Next
+        Else
+            f.LstFind.Visible = False
+            f.Button1.Visible = True
+            f.Button2.Visible = True
+            f.LstFindBk.Columns.Add(GetLocalString("Book"), 300)
+            For Each b As TreeNode In TreeView1.Nodes
+                f.LstFindBk.Items.Add(b.Text)
+            Next
+        End If
+        ShowNew(f)
+        If f.bChapter AndAlso bListViewImage AndAlso Not f.IsDisposed Then f.TabControl1.SelectedIndex = nListviewState
     End Sub
 
     Private Sub MnuRemSrch_Click(sender As Object, e As EventArgs) Handles MnuRemSrch.Click, TsbRemSrch.Click

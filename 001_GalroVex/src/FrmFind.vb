@@ -144,7 +144,7 @@ Friend Class FrmFind
 		End If
 		
 		If nTabCtlIndex = 1 Then 
-			If Not FindString(strSearchstring, 0, iFind) Then
+			If Not FindString(strSearchstring, -1, iFind) Then
 				MsgBox(LocGetStr(ELocGuruStringID.Hardcode102_str), MsgBoxStyle.OkOnly)
 			End If
 		ElseIf nTabCtlIndex = 2 Then 

@@ -13,10 +13,10 @@ Partial Public Class FrmMMFind
 	''' </summary>
 	Private ListMarker As Integer = -1
 	Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCancel.Click
-		' The form is hidden, not closed, so lstLocations and ListMarker are kept for the next
-		' time it is shown.
+		' Closed, not only hidden: Mono enables the windows that ShowDialog disabled again only
+		' when the dialog closes.
 		ClearHighlights()
-		Me.Hide()
+		Me.Close()
 
 
 	End Sub

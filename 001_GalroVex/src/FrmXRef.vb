@@ -1,7 +1,7 @@
 Imports VB = Microsoft.VisualBasic
 
 ''' <summary>
-''' Modal pick list. Callers read nSelected, bSubstitute and bCombined after the form hides itself.
+''' Modal pick list. Callers read nSelected, bSubstitute and bCombined after the form closes itself.
 ''' </summary>
 Friend Class FrmXRef
 
@@ -21,7 +21,7 @@ Friend Class FrmXRef
         nSelected = -1
         bSubstitute = False
         bCombined = True
-        Me.Hide()
+        Me.Close()
 
     End Sub
 
@@ -39,7 +39,7 @@ Friend Class FrmXRef
         Else
             bSubstitute = False
         End If
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub FrmXRef_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
@@ -256,7 +256,7 @@ Friend Class FrmXRef
                 ' and 3 (quotient).
                 CopySingleReptoClipboard(GetRepertory(asList(nSelected).lOrdref Mod 1000000 + 1, CInt(asList(nSelected).lOrdref \ 1000000), True), 0)
                 nSelected = -1
-                Me.Hide()
+                Me.Close()
             End If
         End If
 

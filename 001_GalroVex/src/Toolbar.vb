@@ -867,8 +867,10 @@ Public Class Toolbar
             Else
                 f.rtb = fDRAVIRIO.RtbMM2
             End If
-            ' The dialog is modal, so the toolbar waits until it closes.
+            ' The dialog is modal, so the toolbar waits until it closes. Disposed then: under Mono a
+            ' message box it owned would fail in the finalizer.
             f.ShowDialog()
+            f.Dispose()
 
 
         End Sub

@@ -98,7 +98,7 @@ Module modGlobal
             Return
         End If
         'select the database
-        ConnectTo(sDataBaseFolder + "Cases.mdb")
+        ConnectTo(sDataBaseFolder + "cases.mdb")
         ' Each of these steps opens the connection if needed and closes it before the next one
         ' runs.
         Amenddatabase(oleConn)

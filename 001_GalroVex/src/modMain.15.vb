@@ -446,8 +446,8 @@ Partial Module modMain
             If InStr(.Text, ".cdt", CompareMethod.Text) = Len(.Text) - 3 Then .Text = .Text.Substring(0, Len(.Text) - 4)
             For a = 0 To sOpenFileList.Count - 1
                 ' A file already in the list, compared case-insensitively, leaves both the list
-                ' and the menu unchanged.
-                If (StrComp((SaveDir & sOpenFileList(a)), SaveFileName, CompareMethod.Text) = 0) Then
+                ' and the menu unchanged. SaveDir ends in "\", a chosen name may have "/" (Linux).
+                If (StrComp((SaveDir & sOpenFileList(a)).Replace("/", "\"), SaveFileName.Replace("/", "\"), CompareMethod.Text) = 0) Then
                     Exit Sub
                 End If
             Next a

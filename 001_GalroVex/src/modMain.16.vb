@@ -94,14 +94,15 @@ Partial Module modMain
             ' only moves past it.
             iSymps = br.ReadInt32
 
-            ' Only the length of the header picks the layout. 18 characters covers the "DRAVIRIO CASE
-            ' FILE V4x" family, which is then split by exact text. 17 and 14 are shorter headers.
+            ' Only the length of the header picks the layout. 22 characters covers the "DRAVIRIO CASE
+            ' FILE V4x" family, which is then split by exact text. 21 and 18 are shorter headers (the
+            ' "17- and 14-character layouts" below, counted with a four-letter name before DRAVIRIO).
             ' Any other length is read as the headerless layout. Example: "DRAVIRIO CASE FILE V44" is
-            ' 4 + 1 + 4 + 1 + 4 + 1 + 3 = 18 characters. A new header with an existing length
+            ' 8 + 1 + 4 + 1 + 4 + 1 + 3 = 22 characters. A new header with an existing length
             ' lands in that length's branch.
             Select Case sVersion.Length
 
-                Case 18
+                Case 22
 
                     iCases = CountInStream(br, br.ReadInt32)
                     iSymps = CountInStream(br, br.ReadInt32)
@@ -1106,7 +1107,7 @@ Finished1:
                         Next nIndex1
                     End If
 
-                Case 17
+                Case 21
 
                     iCases = CountInStream(br, br.ReadInt32)
                     iSymps = CountInStream(br, br.ReadInt32)
@@ -1326,7 +1327,7 @@ Finished111:
                         Next nIndex2
                     Next nIndex1
 
-                Case 14
+                Case 18
 
                     iCases = CountInStream(br, br.ReadInt32)
                     iSymps = CountInStream(br, br.ReadInt32)
