@@ -174,6 +174,10 @@ Public Class CaseJobTests
             TwoRubrics()
             fDRAVIRIO.Save_Click(fDRAVIRIO, EventArgs.Empty)
             Assert.True(File.Exists(sCase.Replace("\", "/")))
+            ' Back to the case manager: the visit keeps its case file.
+            fDRAVIRIO.TsbMM.PerformClick()
+            Assert.Equal(sCase, Row("SELECT * FROM Consultation WHERE [Unique Id]=3;")("Repertorisation File Name"))
+            Assert.Contains("2024", CStr(Assert.Single(fDRAVIRIO.LstVisits.Items.Cast(Of Object)())))
         End Using
     End Sub
 

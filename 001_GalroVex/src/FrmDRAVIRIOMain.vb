@@ -1414,9 +1414,12 @@ Public Class FrmDRAVIRIOMain
         Dim p() As String = CStr(PnlVisits.Tag).Split("|"c)
         Try
             Using conn As New OleDbConnection("Data Source=""" & sDataBaseFolder & "cases.mdb"";Provider=""Microsoft.Jet.OLEDB.4.0"";")
-                Dim dv As DataView = FillDataView("SELECT * FROM Consultation WHERE [Patient Unique ID]=" & CInt(Val(p(0))) & ";", conn)
-                For i As Integer = 0 To dv.Count - 1
-                    LstVisits.Items.Add(NulltoBlank(dv(i)("Date")) & " " & NulltoBlank(dv(i)("Time")))
+                Dim cmd As New OleDbCommand("SELECT Consultation.* FROM Consultation INNER JOIN [athena active patient] ON Consultation.[Unique Id]=[athena active patient].[consultation id] WHERE [athena active patient].[patient id]=? ORDER BY [Date], [Time];", conn)
+                cmd.Parameters.AddWithValue("?", CInt(Val(p(0))))
+                Dim dt As New DataTable
+                Call New OleDbDataAdapter(cmd).Fill(dt)
+                For Each r As DataRow In dt.Rows
+                    LstVisits.Items.Add(NulltoBlank(r("Date")) & " " & NulltoBlank(r("Time")))
                 Next
             End Using
         Catch ex As Exception
@@ -1690,6 +1693,11 @@ Public Class FrmDRAVIRIOMain
 
     ''' <summary>The case manager (patients and visits), fCase.</summary>
     Friend Sub TsbMM_click(ByVal sender As Object, ByVal e As EventArgs) Handles TsbMM.Click, MnuCaseManager.Click
+        ' Back from repertorising a visit: the case manager shows itself again and keeps the case.
+        If fCase.bShowingRepChart Then
+            fCase.bShowingRepChart = False
+            fCase.ReActivate(Nothing)
+        End If
         ShowScreen(fCase)
     End Sub
 
