@@ -382,10 +382,11 @@ End Class
 ''' <summary>
 ''' Answers the modal dialogs the program opens while a test drives it, from a timer that ticks
 ''' inside their message loops: a message box is recorded and answered with its Answer button
-''' ("OK" when it has none), a file dialog gets FilePath and its Save or Open button, a form that
-''' FormAnswer takes is filled and answered by it, another modal form is recorded, answered in the
-''' same way as a message box and closed if it stays open, and one without either button is
-''' recorded and closed, so a test fails instead of hanging. The dialog on top is answered first.
+''' ("OK" when it has none), a file dialog gets FilePath and its Save or Open button (a font or
+''' colour dialog is recorded and closed), a form that FormAnswer takes is filled and answered by
+''' it, another modal form is recorded, answered in the same way as a message box and closed if it
+''' stays open, and one without either button is recorded and closed, so a test fails instead of
+''' hanging. The dialog on top is answered first.
 ''' </summary>
 Friend NotInheritable Class DialogAnswers
     Implements IDisposable
@@ -414,7 +415,13 @@ Friend NotInheritable Class DialogAnswers
                 Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                 If b IsNot Nothing Then b.PerformClick() Else f.Close()
             Case "DialogForm"
-                Dim name As ComboBox = Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                Dim name As ComboBox = Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                If name Is Nothing Then
+                    ' A font or colour dialog (no file name): recorded by its title and closed.
+                    Messages.Add(f.Text)
+                    f.Close()
+                    Exit Sub
+                End If
                 name.Text = FilePath
                 buttons.First(Function(x) x.Text = "Save" OrElse x.Text = "Open").PerformClick()
             Case Else

@@ -20,6 +20,7 @@ Public Class StandInTests
     Public Sub Backup_WrittenByFrmBackup_IsAZipThatItRestores()
         Using answers As New DialogAnswers
             ProgramCopy.OpenReference()
+            fPr = Nothing ' as in a session that has shown no progress yet
             Dim dir As String = sAppPath.TrimEnd("\"c)
             Dim patient As Integer = ProgramCopy.AddPatient("Smith")
             Dim visit As Integer = ProgramCopy.AddVisit(patient, #1/5/2021#, "Sulph.", notes:="First visit")

@@ -206,14 +206,14 @@ INSERT INTO [Chapters] VALUES
 
 -- Remedy_Number is the remedy code of the rubrics (grade * 10000 + number).
 INSERT INTO [Remedies] VALUES
-  (1, 'Calx-v', 'Calx viridis', 'Green chalk', 1, 1, 0, 0, 1, 0, 0, 1, 1, 5, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL),
-  (2, 'Ferr-r', 'Ferrum roseum', 'Rosy iron ore', 1, 1, 0, 1, 0, 0, 0, 1, 2, 5, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, NULL),
-  (3, 'Lil-n', 'Lilium nocturnum', 'Night lily', 2, 0, 1, 0, 0, 0, 0, 2, 3, 1, NULL, NULL, NULL, NULL, NULL, 2, NULL, NULL, NULL, NULL, 2, 4, 1),
-  (4, 'Ros-m', 'Rosa montana', 'Mountain rose', 2, 1, 1, 0, 0, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 1, 2, 2),
-  (5, 'Ros-a', 'Rosa arvensis', 'Field rose', 2, 0, 0, 0, 1, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 3, NULL, NULL, NULL, NULL, -1, 5, 2),
-  (6, 'Apis-c', 'Apis caerulea', 'Blue bee', 3, 0, 1, 0, 0, 0, 1, 3, 5, 3, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, 3),
-  (7, 'Lac-v', 'Lac vulpinum', 'Fox milk', 3, 0, 0, 1, 0, 1, 0, 4, 6, 4, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 4, NULL),
-  (8, 'Sep-al', 'Sepia alba', 'White cuttlefish ink', 3, 1, 1, 0, 0, 0, 0, 5, 7, 6, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL);
+  (1, 'Calx-v', 'Calx viridis', 'Green chalk', 2, 1, 0, 0, 1, 0, 0, 1, 1, 5, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL),
+  (2, 'Ferr-r', 'Ferrum roseum', 'Rosy iron ore', 2, 1, 0, 1, 0, 0, 0, 1, 2, 5, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, NULL),
+  (3, 'Lil-n', 'Lilium nocturnum', 'Night lily', 3, 0, 1, 0, 0, 0, 0, 2, 3, 1, NULL, NULL, NULL, NULL, NULL, 2, NULL, NULL, NULL, NULL, 2, 4, 1),
+  (4, 'Ros-m', 'Rosa montana', 'Mountain rose', 3, 1, 1, 0, 0, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 1, 2, 2),
+  (5, 'Ros-a', 'Rosa arvensis', 'Field rose', 3, 0, 0, 0, 1, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 3, NULL, NULL, NULL, NULL, -1, 5, 2),
+  (6, 'Apis-c', 'Apis caerulea', 'Blue bee', 4, 0, 1, 0, 0, 0, 1, 3, 5, 3, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, 3),
+  (7, 'Lac-v', 'Lac vulpinum', 'Fox milk', 4, 0, 0, 1, 0, 1, 0, 4, 6, 4, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 4, NULL),
+  (8, 'Sep-al', 'Sepia alba', 'White cuttlefish ink', 4, 1, 1, 0, 0, 0, 0, 5, 7, 6, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL);
 
 INSERT INTO [Families] VALUES
   (1, 'Lilies', 'Lilien', 'Gigli'),
@@ -228,21 +228,26 @@ INSERT INTO [FamilyThemes] ([FamilyID], [Family Name], [Sensation], [Theme 1], [
   (2, 'Roses', 'Tender and pricked', 'Beauty', 'Thorns', 'Joints', 'Rosen', 'Zart und gestochen'),
   (3, 'Insects', 'Busy and burning', 'Work', 'Stinging', 'Heat', 'Insekten', 'Geschäftig und brennend');
 
+-- The kingdoms' codes are the program's (FrmKFilter, the charts' colours): 2 Minerals, 3 Plants,
+-- 4 Animals, 5 Other Energies. The minerals' sub classes are the periodic table's series (Sub Class 1)
+-- and stages (Sub Class 2), as FrmPT's filter names them.
 INSERT INTO [Classifications] VALUES
-  (1, 'Mineral', 'Mineral', 'Minerale'),
-  (2, 'Plant', 'Pflanze', 'Pianta'),
-  (3, 'Animal', 'Tier', 'Animale');
+  (2, 'Mineral', 'Mineral', 'Minerale'),
+  (3, 'Plant', 'Pflanze', 'Pianta'),
+  (4, 'Animal', 'Tier', 'Animale'),
+  (5, 'Other Energies', 'Andere Energien', 'Altre energie');
 
 INSERT INTO [Sub Class 1] VALUES
-  (1, 1, 'Metals and earths', 'Metalle und Erden', 'Metalli e terre'),
-  (2, 2, 'Flowering plants', 'Blütenpflanzen', 'Piante da fiore'),
-  (3, 3, 'Arthropods', 'Gliederfüßer', 'Artropodi'),
-  (4, 3, 'Vertebrates', 'Wirbeltiere', 'Vertebrati'),
-  (5, 3, 'Molluscs', 'Weichtiere', 'Molluschi');
+  (1, 2, 'Iron series', 'Eisenserie', 'Serie del ferro'),
+  (2, 3, 'Flowering plants', 'Blütenpflanzen', 'Piante da fiore'),
+  (3, 4, 'Arthropods', 'Gliederfüßer', 'Artropodi'),
+  (4, 4, 'Vertebrates', 'Wirbeltiere', 'Vertebrati'),
+  (5, 4, 'Molluscs', 'Weichtiere', 'Molluschi'),
+  (6, 5, 'Imponderables', 'Imponderabilien', 'Imponderabili');
 
 INSERT INTO [Sub Class 2] VALUES
-  (1, 1, 'Earths', 'Erden', 'Terre'),
-  (2, 1, 'Iron group', 'Eisengruppe', 'Gruppo del ferro'),
+  (1, 1, 'Stage 2', 'Stufe 2', 'Stadio 2'),
+  (2, 1, 'Stage 8', 'Stufe 8', 'Stadio 8'),
   (3, 2, 'Monocots', 'Einkeimblättrige', 'Monocotiledoni'),
   (4, 2, 'Dicots', 'Zweikeimblättrige', 'Dicotiledoni'),
   (5, 3, 'Insects', 'Insekten', 'Insetti'),
@@ -266,9 +271,11 @@ INSERT INTO [Miasm Types] VALUES
   (5, 'Cancer', 'Karzinogen', 'Cancerinismo'),
   (6, 'Ringworm', 'Ringelflechte', 'Tigna');
 
+-- [Period Code] is the element's atomic number (FrmPT.ElementPosn); the description is
+-- "stage: series", the names of its Sub Class 2 and Sub Class 1.
 INSERT INTO [Period] VALUES
-  (1, 5, 'Row 4: the iron series', 'Task and performance', 'Reihe 4: die Eisenserie', 'Aufgabe und Leistung', 'Riga 4: la serie del ferro', 'Compito e prestazione'),
-  (2, 5, 'Row 2: the carbon series', 'Existence and identity', 'Reihe 2: die Kohlenstoffserie', 'Existenz und Identität', 'Riga 2: la serie del carbonio', 'Esistenza e identità');
+  (20, NULL, 'Stage 2: Iron series', 'Holding one''s place', 'Stufe 2: Eisenserie', 'Den Platz halten', 'Stadio 2: Serie del ferro', 'Tenere il posto'),
+  (26, 5, 'Stage 8: Iron series', 'Task and performance', 'Stufe 8: Eisenserie', 'Aufgabe und Leistung', 'Stadio 8: Serie del ferro', 'Compito e prestazione');
 
 INSERT INTO [Sizes] VALUES
   (1, 'Frequent', 'Häufig', 'Frequente'),

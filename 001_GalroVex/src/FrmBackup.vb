@@ -177,7 +177,7 @@ Friend Class FrmBackup
 
         If ChkKeynote.CheckState = CheckState.Checked Then
             ' Keynotes
-            sFiles = IO.Directory.GetFiles(sAppPath & "My Keynotes\", "*.user.key*")
+            sFiles = IO.Directory.GetFiles(sAppPath & "My KeyNotes\", "*.user.key*")
             iTotalFiles = iTotalFiles + sFiles.GetLength(0)
         End If
 
@@ -189,7 +189,7 @@ Friend Class FrmBackup
 
         If ChkRepertory.CheckState = CheckState.Checked Then
             ' My Repertory
-            sFiles = IO.Directory.GetFiles(sAppPath & "Data\", "s??00038.bin")
+            sFiles = IO.Directory.GetFiles(sAppPath & "Data\", "S??00038.bin")
             iTotalFiles = iTotalFiles + sFiles.GetLength(0)
         End If
 
@@ -327,7 +327,7 @@ Friend Class FrmBackup
 
         If ChkKeynote.CheckState = CheckState.Checked Then
             ' Keynotes
-            sFiles = IO.Directory.GetFiles(sAppPath & "My Keynotes\", "*.user.key*")
+            sFiles = IO.Directory.GetFiles(sAppPath & "My KeyNotes\", "*.user.key*")
             AddFiles(C1Zip, sFiles)
         End If
 
@@ -339,7 +339,7 @@ Friend Class FrmBackup
 
         If ChkRepertory.CheckState = CheckState.Checked Then
             ' My Repertory
-            sFiles = IO.Directory.GetFiles(sAppPath & "Data\", "s??00038.bin")
+            sFiles = IO.Directory.GetFiles(sAppPath & "Data\", "S??00038.bin")
             AddFiles(C1Zip, sFiles)
         End If
 
@@ -835,7 +835,7 @@ Friend Class FrmBackup
                     ' Keynotes
                     If bSucc = False Then
                         bSucc = ChkRKeynotes.CheckState = CheckState.Checked And InStr(1, sFile, ".user." & sKeyExt, CompareMethod.Text) > 0
-                        sSourceDirName = sAppPath & "My Keynotes\"
+                        sSourceDirName = sAppPath & "My KeyNotes\"
                     End If
 
                     ' Relationships
@@ -1079,8 +1079,8 @@ Friend Class FrmBackup
             ' reloaded only if it is the one on screen.
             If bTAFileImport Then
                 ' Delete the bin files and re-sort from WCX
-                IO.File.Delete(sAppPath & "Data\sym00038.bin")
-                IO.File.Delete(sAppPath & "Data\sdl00038.bin")
+                IO.File.Delete(sAppPath & "Data\SYM00038.bin")
+                IO.File.Delete(sAppPath & "Data\SDL00038.bin")
 
                 UpgradeWCX(38)
 

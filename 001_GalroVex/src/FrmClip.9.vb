@@ -317,7 +317,8 @@ Partial Public Class FrmClip
                 ' the rich text, so fonts and colours are kept.
                 If r.TextLength > 0 Then
                     r.BackColor = Color.White
-                    r.SelectAll()
+                    ' Mono's SelectAll selects nothing when the text ends in a line break.
+                    r.Select(0, r.TextLength)
                     r.Copy()
                 End If
 

@@ -1888,8 +1888,9 @@ Public Class FrmDRAVIRIOMain
         ShowDialogScreen(New FrmRegister)
     End Sub
 
+    ''' <summary>The update window for the running version (no newer version is known here).</summary>
     Private Sub MnuUpdate_Click(sender As Object, e As EventArgs) Handles MnuUpdate.Click
-        ShowDialogScreen(New frmDRAVIRIOUpdate)
+        ShowDialogScreen(New frmDRAVIRIOUpdate With {.bUpdate = False, .nVerInfo = If(sDravirioVersion, "").Split("."c)})
     End Sub
 
 #End Region

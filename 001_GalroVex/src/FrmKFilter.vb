@@ -26,9 +26,9 @@ Public Class FrmKFilter
         ' Treeview3 and Treeview4 in that order.
         MyView.RowFilter = "[Class Ref]=2"
 
-        ' FromFile throws if the picture is missing, which ends Load before the remaining trees
-        ' are filled.
-        Me.Button1.Image = System.Drawing.Bitmap.FromFile(sAppPath & "Kingdoms\" & "Minerals.jpg")
+        ' OpenRead throws if the picture is missing, which ends Load before the remaining trees
+        ' are filled. (Read through a stream: Mono's Bitmap.FromFile takes no "\" in a path.)
+        Me.Button1.Image = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(sAppPath & "Kingdoms\" & "Minerals.jpg"))
         With TreeView1
             For icount = 0 To MyView.Count - 1
                 With .Nodes.Add(MyView(icount).Item(1))
@@ -43,7 +43,7 @@ Public Class FrmKFilter
 
         MyView.RowFilter = "[Class Ref]=3"
 
-        Me.Button2.Image = System.Drawing.Bitmap.FromFile(sAppPath & "Kingdoms\" & "Plants.jpg")
+        Me.Button2.Image = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(sAppPath & "Kingdoms\" & "Plants.jpg"))
 
         With Me.Treeview2
             For icount = 0 To MyView.Count - 1
@@ -57,7 +57,7 @@ Public Class FrmKFilter
 
         MyView.RowFilter = "[Class Ref]=4"
 
-        Me.Button3.Image = System.Drawing.Bitmap.FromFile(sAppPath & "Kingdoms\" & "Animals.jpg")
+        Me.Button3.Image = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(sAppPath & "Kingdoms\" & "Animals.jpg"))
         With Treeview3
             For icount = 0 To MyView.Count - 1
                 With .Nodes.Add(MyView(icount).Item(1))
@@ -70,7 +70,7 @@ Public Class FrmKFilter
         End With
 
         MyView.RowFilter = "[Class Ref]=5"
-        Me.Button4.Image = System.Drawing.Bitmap.FromFile(sAppPath & "Kingdoms\" & "Other.jpg")
+        Me.Button4.Image = System.Drawing.Bitmap.FromStream(IO.File.OpenRead(sAppPath & "Kingdoms\" & "Other.jpg"))
         With Treeview4
             For icount = 0 To MyView.Count - 1
                 With .Nodes.Add(MyView(icount).Item(1))

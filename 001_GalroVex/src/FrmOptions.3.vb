@@ -385,7 +385,7 @@ Partial Friend Class FrmOptions
 
         FrmL.ShowDialog(Me)    ' DO NOT change this to .show as language must be set before forms are loaded
         Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
-        lpFileName = sAppPath & "DRAVIRIO.ini"
+        lpFileName = sAppPath & "DRAVIRIO.INI"
         ' The language is read back from DRAVIRIO.ini after the modal dialog has closed. A value below
         ' 1 is clamped to 1.
         If nLangNum = GetDefaultLng("Settings", "Language", 1) Then

@@ -49,7 +49,7 @@ Partial Friend Class FrmOptions
             ReDim aSSFont(0), aSSCol(0), aSSBck(0), aSSWiz(0)
             For Each c In FraSample1.Controls
                 c.Text = GetLocalString(c.Text)
-                If c.Name.IndexOf("ssFont") > -1 Then
+                If c.Name.IndexOf("SsFont") > -1 Then
                     i = i + 1
                     ReDim Preserve aSSFont(i)
                     aSSFont(i) = c
@@ -64,12 +64,12 @@ Partial Friend Class FrmOptions
                     ' The "ssCol", "ssBCK" and "ssWiz" prefixes are five characters, hence
                     ' Substring(5).
                     aSSCol(j).Tag = c.Name.Substring(5)
-                ElseIf c.Name.IndexOf("ssBCK") > -1 Then
+                ElseIf c.Name.IndexOf("SsBCK") > -1 Then
                     k = k + 1
                     ReDim Preserve aSSBck(k)
                     aSSBck(k) = c
                     aSSBck(k).Tag = c.Name.Substring(5)
-                ElseIf c.Name.IndexOf("ssWiz") > -1 Then
+                ElseIf c.Name.IndexOf("SsWiz") > -1 Then
                     h = h + 1
                     ReDim Preserve aSSWiz(h)
                     aSSWiz(h) = c

@@ -368,11 +368,11 @@ Partial Friend Class FrmOptions
         Dim j As Short
         lpFileName = sAppPath & "DRAVIRIO.INI"
 
-        ' Keys "Author 1" to "Author OldList+1" are blanked first, so a shorter new list leaves no
-        ' stale trailing entries. For example, with OldList = 5 and 3 items, keys 1 to 6 are
-        ' cleared and then 1 to 3 are rewritten.
+        ' Keys "1" to "OldList+1" of the Author section (read by FillListBox and LoadAuthEx) are
+        ' blanked first, so a shorter new list leaves no stale trailing entries. For example, with
+        ' OldList = 5 and 3 items, keys 1 to 6 are cleared and then 1 to 3 are rewritten.
         For j = 0 To OldList
-            Call WriteSettingsFile("Settings", "Author " & j + 1, "")
+            Call WriteSettingsFile("Author", CStr(j + 1), "")
         Next
 
         'write out new list 2
@@ -380,7 +380,7 @@ Partial Friend Class FrmOptions
             For j = 0 To List2.Items.Count - 1
                 ' Each value is written as number, tab, name. This is the same layout that
                 ' FillListBox splits on vbTab.
-                Call WriteSettingsFile("Settings", "Author " & j + 1, List2.Items(j).Text & vbTab & List2.Items(j).SubItems(1).Text)
+                Call WriteSettingsFile("Author", CStr(j + 1), List2.Items(j).Text & vbTab & List2.Items(j).SubItems(1).Text)
             Next
         End If
 

@@ -14,7 +14,7 @@ Partial Friend Class FrmOptions
         ' only for this read and is then restored for later reads and writes.
         lpFileName = sAppPath & "DRAVIRIODefault.ini"
         strTmp = GetStringValue("Display", "Default Colours", strColors)
-        lpFileName = sAppPath & "DRAVIRIO.ini"
+        lpFileName = sAppPath & "DRAVIRIO.INI"
 
         left = strTmp.Split(";"c)
         Try

@@ -173,6 +173,63 @@ Friend Class FrmPT
     End Sub
 	
     ''' <summary>
+    ''' A click picks the filter as Paint draws it: an element (X row, Y column) with its Period
+    ''' description ("stage : series") and family; above or below the elements, a column (X = -1,
+    ''' Y the column) named by the part before the colon of its elements' descriptions; beside them,
+    ''' a row (Y = -1, X the row) named by the part after the colon. A click on nothing, or on
+    ''' something without a description, keeps the selection.
+    ''' </summary>
+    Private Sub PicPT_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicPT.MouseDown
+        Dim i, j, ndx As Integer
+        For i = 0 To Rows.Count - 1
+            For j = 0 To Cols.Count - 1
+                If IsIn(Element(i, j).r, e.X, e.Y) Then
+                    ndx = dv.Find(Element(i, j).nNum)
+                    If ndx < 0 OrElse IsDBNull(dv(ndx)(sPeriodDesc)) Then Exit Sub
+                    asPer(clipindex) = New PerData(CStr(dv(ndx)(sPeriodDesc)), i, j, If(IsDBNull(dv(ndx)("Family Code")), -1, CInt(dv(ndx)("Family Code"))))
+                    Me.PicPT.Refresh()
+                    Exit Sub
+                End If
+            Next j
+        Next i
+        Dim nRow As Integer = Rows.FindIndex(Function(r) e.Y > r.Width AndAlso e.Y < r.Width + r.Height)
+        Dim nCol As Integer = Cols.FindIndex(Function(c) e.X > c.Width AndAlso e.X < c.Width + c.Height)
+        If nRow = -1 Xor nCol = -1 Then
+            ' The band's name: the same part of the first description along it.
+            For i = 0 To Rows.Count - 1
+                For j = 0 To Cols.Count - 1
+                    If (i = nRow Or j = nCol) AndAlso Element(i, j).nNum > 0 Then
+                        ndx = dv.Find(Element(i, j).nNum)
+                        If ndx > -1 AndAlso InStr(dv(ndx)(sPeriodDesc).ToString, ":") > 0 Then
+                            Dim s() As String = dv(ndx)(sPeriodDesc).ToString.Split(":"c)
+                            asPer(clipindex) = New PerData(If(nRow = -1, s(0), s(1)).Trim, nRow, nCol, -1)
+                            Me.PicPT.Refresh()
+                            Exit Sub
+                        End If
+                    End If
+                Next j
+            Next i
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Outlines the element under the pointer (row, col); off the elements row and col are -1.
+    ''' </summary>
+    Private Sub PicPT_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicPT.MouseMove
+        Dim r As Short = -1, c As Short = -1
+        For i As Short = 0 To CShort(Rows.Count - 1)
+            For j As Short = 0 To CShort(Cols.Count - 1)
+                If IsIn(Element(i, j).r, e.X, e.Y) Then r = i : c = j
+            Next j
+        Next i
+        If r <> row OrElse c <> col Then
+            row = r
+            col = c
+            Me.PicPT.Invalidate()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Strict comparisons exclude points on the edge, so the zero-size rectangles of empty slots
     ''' never contain a point.
     ''' </summary>

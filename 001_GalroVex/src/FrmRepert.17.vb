@@ -880,7 +880,10 @@ Partial Friend Class FrmRepert
 
                 myGrssPic.SetBounds(0, 0, oBm.Width, ht1)
                 myGrssPic.Image = oBm
-                myGrssPic.Image.Save(sAppPath & "BMP.bmp")
+                ' Through a stream, whose path MONO_IOMAP maps as it maps File.Exists's below.
+                Using fs As FileStream = File.Create(sAppPath & "BMP.bmp")
+                    myGrssPic.Image.Save(fs, ImageFormat.Bmp)
+                End Using
 
                 ' Opening the file uses its associated program. When none exists, the
                 ' Win32Exception handler below shows where the file was saved.

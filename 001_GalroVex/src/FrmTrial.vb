@@ -229,7 +229,7 @@ Public Class FrmTrial
 
             ' A VB = comparison with Nothing is also True for an empty string, so an empty path
             ' falls back to DRAVIRIO.ini as well.
-            If lpFileName = Nothing Then lpFileName = sAppPath & "DRAVIRIO.ini"
+            If lpFileName = Nothing Then lpFileName = sAppPath & "DRAVIRIO.INI"
             ' Each footer text comes from the Settings section, with the default used when the key
             ' is missing.
             Label3.Text = GetStringValue("Settings", "Link2", "")

@@ -7,7 +7,7 @@ Module ModKFRFilter
     Public Sub AddtoFilter(ByVal lv As ListView)
         For Each j As ListViewItem In lv.Items
             If j.Checked Then
-                sKFRFilter = sKFRFilter & "Sub Class 2:SC2Key" & j.SubItems(1).ToString & ":" & j.Text & ","
+                sKFRFilter = sKFRFilter & "Sub Class 2:SC2Key" & j.SubItems(2).Text & ":" & j.Text & ","
             End If
         Next
     End Sub

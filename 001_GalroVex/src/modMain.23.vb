@@ -106,7 +106,7 @@ Partial Module modMain
         sNotesLink = GetStringValue("Link Settings", "NotesLink", "", sAppPath & "DRAVIRIOWeb.ini")
         If bLog Then LogData("Step 2e")
 
-        lpFileName = (sAppPath & "DRAVIRIO.ini")
+        lpFileName = (sAppPath & "DRAVIRIO.INI")
 
         result = New IsGenuineResult
         Try
