@@ -381,12 +381,12 @@ End Class
 
 ''' <summary>
 ''' Answers the modal dialogs the program opens while a test drives it, from a timer that ticks
-''' inside their message loops: a message box is recorded and answered with its Answer button
-''' ("OK" when it has none), a file dialog gets FilePath and its Save or Open button (a font or
-''' colour dialog is recorded and closed), a form that FormAnswer takes is filled and answered by
-''' it, another modal form is recorded, answered in the same way as a message box and closed if it
-''' stays open, and one without either button is recorded and closed, so a test fails instead of
-''' hanging. The dialog on top is answered first.
+''' inside their message loops: a message box is recorded and answered with its Answer button (or
+''' the one Replies gives for its text; "OK" when it has none), a file dialog gets FilePath and its
+''' Save or Open button (a font or colour dialog is recorded and closed), a form that FormAnswer
+''' takes is filled and answered by it, another modal form is recorded, answered in the same way
+''' as a message box and closed if it stays open, and one without either button is recorded and
+''' closed, so a test fails instead of hanging. The dialog on top is answered first.
 ''' </summary>
 Friend NotInheritable Class DialogAnswers
     Implements IDisposable
@@ -395,6 +395,8 @@ Friend NotInheritable Class DialogAnswers
     Friend ReadOnly Messages As New List(Of String)
     Private ReadOnly Clicked As New HashSet(Of Form)
     Friend Property Answer As String = "OK"
+    ''' <summary>Other answers to the message boxes whose text starts so.</summary>
+    Friend ReadOnly Replies As New Dictionary(Of String, String)
     Friend Property FilePath As String
     ''' <summary>Fills and answers a modal form of the program (True when it took the form).</summary>
     Friend Property FormAnswer As Func(Of Form, Boolean)
@@ -412,7 +414,11 @@ Friend NotInheritable Class DialogAnswers
         Select Case f.GetType().Name
             Case "MessageBoxForm"
                 Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                Messages.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
+                Dim sMessage As String = If(text Is Nothing, f.Text, CStr(text.GetValue(f)))
+                Messages.Add(sMessage)
+                For Each kv As KeyValuePair(Of String, String) In Replies
+                    If sMessage.StartsWith(kv.Key) Then b = If(buttons.FirstOrDefault(Function(x) x.Text = kv.Value AndAlso x.Visible), b)
+                Next
                 If b IsNot Nothing Then b.PerformClick() Else f.Close()
             Case "DialogForm"
                 Dim name As ComboBox = Controls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)

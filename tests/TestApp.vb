@@ -76,6 +76,37 @@ Public Module TestApp
     End Function
 
     ''' <summary>
+    ''' Ends the program from the main window's File, Exit, as the user does, and starts it again on
+    ''' the same folder: MDIForm_Closing asks (answer it with DialogAnswers), the windows close and
+    ''' MDIForm_Closed saves the user's lists and settings. Those two handlers are joined here, as
+    ''' MDIForm.New (which LoadProgram skips) joins them.
+    ''' </summary>
+    Public Function RestartProgram(ByVal mdi As MDIForm) As MDIForm
+        Dim dir As String = sAppPath.TrimEnd("\"c)
+        For Each sEvent As String In {"Closing", "Closed"}
+            Dim ev As EventInfo = GetType(Form).GetEvent(sEvent)
+            ev.AddEventHandler(mdi, [Delegate].CreateDelegate(ev.EventHandlerType, mdi, "MDIForm_" & sEvent))
+        Next
+        fDRAVIRIO.MnuExit.PerformClick()
+        ' MDIForm_Closed ends with Application.Exit, which ends the message loops of the process.
+        ' Here the process goes on and the next modal loops would end at once (leaving the windows
+        ' they disabled so): empty dialogs take those ends, until one runs.
+        Dim bRan As Boolean = False
+        For i As Integer = 1 To 10
+            Using f As New Form With {.ShowInTaskbar = False}
+                AddHandler f.Shown, Sub() f.BeginInvoke(New MethodInvoker(
+                                        Sub()
+                                            bRan = True
+                                            If Not f.IsDisposed Then f.Close()
+                                        End Sub))
+                f.ShowDialog()
+            End Using
+            If bRan Then Exit For
+        Next
+        Return LoadProgram(dir)
+    End Function
+
+    ''' <summary>
     ''' Runs work on this thread while a watcher closes every dialog that opens meanwhile (a
     ''' message box would block the test) and returns what each said: its title and text. The
     ''' splash screen, which closes itself, is no dialog here.

@@ -96,7 +96,7 @@ Public Class FrmUserRubric
             Next
         End If
         aSym(nCurSym) = aRub
-        modMain.UserRepWriter(nLoadedChapter, aSym)
+        modUser.UserRepWriter(nLoadedChapter, aSym)
         ' bChanged has to be cleared before Me.Close, because the Closing handler calls back into
         ' this method whenever bChanged is set. Left True, closing would ask again and save a
         ' second time.
@@ -107,7 +107,7 @@ Public Class FrmUserRubric
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         bAccept = False
         bChanged = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub FrmUserRubric_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -123,6 +123,8 @@ Public Class FrmUserRubric
         End If
         ' The close is always cancelled and the form only hidden, so this instance and its fields,
         ' such as bAccept, survive after the user leaves the dialog.
+        ' A dialog closes (only a closed one enables again, on Mono, the forms its ShowDialog disabled).
+        If Modal Then Return
         e.Cancel = True
         Me.Hide()
     End Sub
@@ -1152,7 +1154,7 @@ Public Class FrmUserRubric
             ' two. When none is kept, nCurSym is -1 and the array becomes empty.
             If nj <> nCurSym Then ReDim Preserve aSym(nCurSym)
             If aSym.GetLength(0) > 0 Then
-                modMain.UserRepWriter(nLoadedChapter, aSym)
+                modUser.UserRepWriter(nLoadedChapter, aSym)
             Else
                 If File.Exists(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nLoadedChapter.ToString("00000") & ".bin") Then
                     File.Delete(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nLoadedChapter.ToString("00000") & ".bin")
@@ -1162,7 +1164,7 @@ Public Class FrmUserRubric
             ' The chapter is reloaded so the main view drops the deleted rubric.
             fDRAVIRIO.LoadData(nLoadedChapter)
             bChanged = False
-            Me.Hide()
+            Me.Close()
         End If
     End Sub
 
@@ -1175,8 +1177,8 @@ Public Class FrmUserRubric
             Dim nChapter As Integer
             ' Same chapter rule as on load: lOrdRef \ 1000000.
             nChapter = CInt(aRub.lOrdRef \ 1000000)
-            If File.Exists(sAppPath & "User\USERSYM" & Format(nChapter, "00000") & ".bin") Then
-                File.Delete(sAppPath & "User\USERSYM" & Format(nChapter, "00000") & ".bin")
+            If File.Exists(sAppPath & "User\UserSym" & Format(nChapter, "00000") & ".bin") Then
+                File.Delete(sAppPath & "User\UserSym" & Format(nChapter, "00000") & ".bin")
             End If
             If File.Exists(sAppPath & "User\USERSDL" & Format(nChapter, "00000") & ".bin") Then
                 File.Delete(sAppPath & "User\USERSDL" & Format(nChapter, "00000") & ".bin")
@@ -1228,7 +1230,7 @@ Public Class FrmUserRubric
             LoadXRef(nChapter \ 100, tXRefData)
         End If
         bChanged = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint

@@ -47,6 +47,7 @@ Partial Class FrmDRAVIRIOMain
     Friend WithEvents MnuUserRubric As MenuItem
     Friend WithEvents MnuMyRep As MenuItem
     Friend WithEvents MnuConnections As MenuItem
+    Friend WithEvents MnuRubricNotes As MenuItem
     Friend WithEvents MnuInsight As MenuItem
     Friend WithEvents MnuPolarity As MenuItem
     Friend WithEvents MnuKFilter As MenuItem
@@ -162,6 +163,7 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuUserRubric = New MenuItem()
         Me.MnuMyRep = New MenuItem()
         Me.MnuConnections = New MenuItem()
+        Me.MnuRubricNotes = New MenuItem()
         Me.MnuInsight = New MenuItem()
         Me.MnuPolarity = New MenuItem()
         Me.MnuKFilter = New MenuItem()
@@ -287,10 +289,11 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuRepertorise.Text = "&Repertorise"
         Me.MnuMultiAn.Text = "&Multi-clipboard analysis"
         Me.MnuTools.Text = "&Tools"
-        Me.MnuTools.MenuItems.AddRange(New MenuItem() {Me.MnuUserRubric, Me.MnuMyRep, Me.MnuConnections, New MenuItem("-"), Me.MnuInsight, Me.MnuPolarity, Me.MnuKFilter, Me.MnuMultiMedia})
+        Me.MnuTools.MenuItems.AddRange(New MenuItem() {Me.MnuUserRubric, Me.MnuMyRep, Me.MnuConnections, Me.MnuRubricNotes, New MenuItem("-"), Me.MnuInsight, Me.MnuPolarity, Me.MnuKFilter, Me.MnuMultiMedia})
         Me.MnuUserRubric.Text = "&Edit rubrics (Rep Changes)..."
         Me.MnuMyRep.Text = "&My Repertory..."
         Me.MnuConnections.Text = "My &Connections..."
+        Me.MnuRubricNotes.Text = "Rubric &notes..."
         Me.MnuInsight.Text = "&Insights..."
         Me.MnuPolarity.Text = "&Polarity..."
         Me.MnuKFilter.Text = "&Kingdom filter..."

@@ -532,10 +532,11 @@ Public Class FrmDRAVIRIOMain
     End Sub
 
     ''' <summary>
-    ''' Reads chapter nChapter into LoadRecSymptom (RepReader, RationaliseRubricNodes), its remedies
-    ''' into recRemedy (RemReader), its authors into aAuth (AuthorReader) and the book's
-    ''' cross-references into tXRefData (LoadXRef), then filters it into recSymptom. A chapter whose
-    ''' files are missing loads as one empty rubric, as RepReader gives an empty file; no file is made.
+    ''' Reads chapter nChapter into LoadRecSymptom (RepReader, with the user's changes that
+    ''' UserRepReader reads, RationaliseRubricNodes), its remedies into recRemedy (RemReader), its
+    ''' authors into aAuth (AuthorReader) and the book's cross-references into tXRefData (LoadXRef),
+    ''' then filters it into recSymptom. A chapter whose files are missing loads as one empty rubric,
+    ''' as RepReader gives an empty file; no file is made.
     ''' </summary>
     Friend Sub LoadData(ByVal nChapter As Integer)
         Dim sBase As String = sAppPath & "Data\"
@@ -543,6 +544,22 @@ Public Class FrmDRAVIRIOMain
         nLoadedChapter = nChapter
         If FileExists(sBase & "SYM" & sCh) Then
             RepReader(nChapter, LoadRecSymptom, True)
+            ' The user's changes (FrmUserRubric, User\UserSym): an edited rubric stands in place of
+            ' the book's, an added one after it, as the remedy search merges them.
+            Dim lUser As New List(Of Symptom)
+            UserRepReader(nChapter, lUser)
+            If lUser.Count > 0 Then
+                Dim l As New List(Of Symptom)(LoadRecSymptom)
+                For Each u As Symptom In lUser
+                    Dim k As Integer = l.FindIndex(Function(x) x.lOrdRef = u.lOrdRef)
+                    If k < 0 Then Continue For
+                    If u.lOrdRefAdd > 0 Then k += 1 : l.Insert(k, u) Else l(k) = u
+                    Dim s As Symptom = l(k)
+                    BreakSymptom(s.strRubric, s.sNode, If(k > 0, l(k - 1).sNode, Nothing), k, nChapter)
+                    l(k) = s
+                Next
+                LoadRecSymptom = l.ToArray()
+            End If
             RationaliseRubricNodes(nChapter, LoadRecSymptom)
         Else
             ReDim LoadRecSymptom(0)
@@ -615,12 +632,12 @@ Public Class FrmDRAVIRIOMain
         Return "#" & n
     End Function
 
-    ''' <summary>The remedies of a rubric: its own list, the loaded chapter's (recRemedy) or GetRemedies.</summary>
+    ''' <summary>The remedies of a rubric: the user's (uRem), and the loaded chapter's (recRemedy) or GetRemedies.</summary>
     Private Function RubricRemedies(ByVal s As Symptom) As List(Of Drug)
         Dim l As New List(Of Drug)
-        If s.uRem IsNot Nothing AndAlso s.uRem.Count > 0 Then
-            l.AddRange(s.uRem)
-        ElseIf s.lCrossRef > 0 Then
+        ' The user's remedies (uRem) come with the book's, as the clipboards show them.
+        If s.uRem IsNot Nothing Then l.AddRange(s.uRem)
+        If s.lCrossRef > 0 Then
             Dim ch As Integer = CInt(s.lOrdRef \ 1000000)
             If ch = nLoadedChapter AndAlso recRemedy IsNot Nothing Then
                 For j As Integer = 0 To s.lCrossRef - 1
@@ -1817,7 +1834,10 @@ Public Class FrmDRAVIRIOMain
     Private Sub MnuUserRubric_Click(sender As Object, e As EventArgs) Handles MnuUserRubric.Click
         Dim i As Integer = SelectedRubricIndex()
         Dim f As New FrmUserRubric With {.nRubNum = i, .nInsert = Math.Max(0, i), .bAdd = (i < 0)}
+        If i >= 0 Then f.TextBox1.Text = recSymptom(i).strRubric
         ShowDialogScreen(f)
+        ' The chapter again, with the user's changes (LoadData), where the pane stands.
+        If f.bAccept Then LoadData(nLoadedChapter) : PicDisplay.Invalidate()
     End Sub
 
     Private Sub MnuMyRep_Click(sender As Object, e As EventArgs) Handles MnuMyRep.Click
@@ -1831,8 +1851,18 @@ Public Class FrmDRAVIRIOMain
         If nLoadedChapter = 38 Then LoadDisplay(38)
     End Sub
 
+    ''' <summary>The connection words, and those of the marked rubric of the loaded chapter.</summary>
     Private Sub MnuConnections_Click(sender As Object, e As EventArgs) Handles MnuConnections.Click
-        ShowDialogScreen(New FrmConnections)
+        Dim i As Integer = SelectedRubricIndex()
+        ShowDialogScreen(New FrmConnections With {.nConnChapter = nLoadedChapter, .nIndex = i, .sRubric = If(i >= 0, recSymptom(i).strRubric, "")})
+    End Sub
+
+    ''' <summary>The notes of the marked rubric (fAEDNotes), from its chapter's notes (LoadRepNotes).</summary>
+    Private Sub MnuRubricNotes_Click(sender As Object, e As EventArgs) Handles MnuRubricNotes.Click
+        Dim i As Integer = SelectedRubricIndex()
+        If i < 0 Then Exit Sub
+        LoadRepNotes(CInt(recSymptom(i).lOrdRef \ 1000000))
+        ShowDialogScreen(New fAEDNotes With {.lSymp = recSymptom(i)})
     End Sub
 
     Private Sub MnuInsight_Click(sender As Object, e As EventArgs) Handles MnuInsight.Click
@@ -1857,8 +1887,18 @@ Public Class FrmDRAVIRIOMain
         ShowDialogScreen(New FrmKFilter)
     End Sub
 
+    ''' <summary>
+    ''' The user's media of the remedy chosen in the remedy view; the file that its Delete marks
+    ''' (bDeleteImage, sDeleteImagePath) is deleted once the window has closed.
+    ''' </summary>
     Private Sub MnuMultiMedia_Click(sender As Object, e As EventArgs) Handles MnuMultiMedia.Click
-        ShowNew(New FrmMultiMedia)
+        Dim nd As TreeNode = TreeView3.SelectedNode
+        Dim f As New FrmMultiMedia With {.nIndex = If(nd IsNot Nothing AndAlso TypeOf nd.Tag Is RemData, CType(nd.Tag, RemData).RxNo, -1)}
+        AddHandler f.FormClosed, Sub()
+                                     If bDeleteImage AndAlso File.Exists(sDeleteImagePath) Then File.Delete(sDeleteImagePath)
+                                     bDeleteImage = False
+                                 End Sub
+        ShowNew(f)
     End Sub
 
     Private Sub MnuOptions_Click(sender As Object, e As EventArgs) Handles MnuOptions.Click

@@ -12,14 +12,14 @@ Public Class FrmMultiMedia
             For i = 0 To ListView1.SelectedItems.Count - 1
                 ' Declining moves on to the next selected item. The first confirmed item is the
                 ' only one handed to the main form for deletion before the window closes.
-                If MsgBox(GetLocalString("Delete") & " " & sAppPath & "media\" & ListView1.SelectedItems(i).Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                If MsgBox(GetLocalString("Delete") & " " & sAppPath & "Media\" & ListView1.SelectedItems(i).Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     Dim sFileName As String = ListView1.SelectedItems(i).Text
                     ListView1.Items.Clear()
                     fDRAVIRIO.PicImage.Image = Nothing
                     fDRAVIRIO.PicImage.Visible = False
                     fDRAVIRIO.PicImage.Refresh()
                     fDRAVIRIO.bDeleteImage = True
-                    fDRAVIRIO.sDeleteImagePath = sAppPath & "media\" & sFileName
+                    fDRAVIRIO.sDeleteImagePath = sAppPath & "Media\" & sFileName
                     fDRAVIRIO.Refresh()
                     Me.Close()
                     Exit Sub
@@ -49,7 +49,7 @@ Public Class FrmMultiMedia
 
         If Me.nIndex < 0 Then Exit Sub
         ' The record index is padded to seven digits, so 42 gives "s0000042.user*.*".
-        arrFiles = System.IO.Directory.GetFiles(sAppPath & "media\", "s" & Format(Me.nIndex, "0000000") & ".user*.*")
+        arrFiles = System.IO.Directory.GetFiles(sAppPath & "Media\", "s" & Format(Me.nIndex, "0000000") & ".user*.*")
 
         Dim imgList As New ImageList()
         imgList.ImageSize = New System.Drawing.Size(64, 64)
@@ -66,15 +66,16 @@ Public Class FrmMultiMedia
                     Try
                         ' File.Copy without overwrite throws if the target exists, so a copy left
                         ' from an earlier load is removed first.
-                        If System.IO.File.Exists(sAppPath & "media\" & "bmps" & i.ToString & ".tmp") Then System.IO.File.Delete(sAppPath & "media\" & "bmps" & i.ToString & ".tmp")
-                        System.IO.File.Copy(arrFiles(i), sAppPath & "media\" & "bmps" & i.ToString & ".tmp")
+                        If System.IO.File.Exists(sAppPath & "Media\" & "bmps" & i.ToString & ".tmp") Then System.IO.File.Delete(sAppPath & "Media\" & "bmps" & i.ToString & ".tmp")
+                        System.IO.File.Copy(arrFiles(i), sAppPath & "Media\" & "bmps" & i.ToString & ".tmp")
 
                     Catch ex As Exception
                     End Try
                     ' Image.FromFile keeps its source file locked while the image lives, so
                     ' thumbnails load from a temporary copy and the listed file stays free to
                     ' delete.
-                    imgList.Images.Add(Image.FromFile(sAppPath & "media\" & "bmps" & i.ToString & ".tmp"))
+                    ' The path in the system's own form: MONO_IOMAP doesn't map Image.FromFile's.
+                    imgList.Images.Add(Image.FromFile((sAppPath & "Media\" & "bmps" & i.ToString & ".tmp").Replace("\"c, System.IO.Path.DirectorySeparatorChar)))
                     nInd = imgList.Images.Count - 1
                 End If
             Else
@@ -86,17 +87,17 @@ Public Class FrmMultiMedia
         Next
 
         ' The "bmpp" names differ from the "bmps" ones because both loops restart i at 0.
-        arrFiles = System.IO.Directory.GetFiles(sAppPath & "media\", "p" & Format(Me.nIndex, "0000000") & ".user*.*")
+        arrFiles = System.IO.Directory.GetFiles(sAppPath & "Media\", "p" & Format(Me.nIndex, "0000000") & ".user*.*")
         For i = 0 To arrFiles.GetUpperBound(0)
             If System.IO.File.Exists(arrFiles(i)) Then
                 Try
-                    If System.IO.File.Exists(sAppPath & "media\" & "bmpp" & i.ToString & ".tmp") Then System.IO.File.Delete(sAppPath & "media\" & "bmpp" & i.ToString & ".tmp")
-                    System.IO.File.Copy(arrFiles(i), sAppPath & "media\" & "bmpp" & i.ToString & ".tmp")
+                    If System.IO.File.Exists(sAppPath & "Media\" & "bmpp" & i.ToString & ".tmp") Then System.IO.File.Delete(sAppPath & "Media\" & "bmpp" & i.ToString & ".tmp")
+                    System.IO.File.Copy(arrFiles(i), sAppPath & "Media\" & "bmpp" & i.ToString & ".tmp")
 
                 Catch ex As Exception
 
                 End Try
-                imgList.Images.Add(Image.FromFile(sAppPath & "media\" & "bmpp" & i.ToString & ".tmp"))
+                imgList.Images.Add(Image.FromFile((sAppPath & "Media\" & "bmpp" & i.ToString & ".tmp").Replace("\"c, System.IO.Path.DirectorySeparatorChar)))
                 nInd = imgList.Images.Count - 1
             Else
                 nInd = -1

@@ -789,7 +789,7 @@ Friend Class FrmRemSrch
                         ' User rubrics for a chapter come from USER\UserSym plus the five-digit
                         ' code plus ".bin". They are merged into RSSymptom before the chapter is
                         ' analysed.
-                        If System.IO.File.Exists(sAppPath & "USER" & System.IO.Path.DirectorySeparatorChar & "UserSym" & nChap.ToString("00000") & ".bin") Then
+                        If System.IO.File.Exists(sAppPath & "User" & System.IO.Path.DirectorySeparatorChar & "UserSym" & nChap.ToString("00000") & ".bin") Then
                             Dim userCollection As List(Of Symptom) = New List(Of Symptom)() : UserRepReader(nChap, userCollection)
                             If userCollection.Count > 0 Then
                                 Dim One As List(Of Symptom) = New List(Of Symptom)()

@@ -457,7 +457,7 @@ Partial Friend Class FrmRepert
 		sSound = ""
 		MediaFileExists(sPicPath, sMovie, sPicture, sSound)
         If sPicture.Length > 0 Or sSound.Length > 0 Or sMovie.Length > 0 Then
-            im.Text = SrchSymp(picrowindex).strRubric
+            im.Text = ClipSymp(clipindex, picrowindex).strRubric
             im.ShowDialog()
             im.Close()
         End If

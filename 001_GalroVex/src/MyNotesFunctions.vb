@@ -130,6 +130,9 @@ Public Class MyNotesFunctions
                         MessageBox.Show(GetLocalString("Unable to import file") + vbCrLf + .FileName)
                     End Try
                 End Try
+                ' Windows' rich text box counts a loaded text as changed, so Save keeps the import;
+                ' Mono's doesn't.
+                rtb.Modified = True
                 rtb.Select(0, 0)
                 rtb.ScrollToCaret()
                 Cursor.Current = Cursors.Default

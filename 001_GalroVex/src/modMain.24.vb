@@ -27,7 +27,7 @@ Partial Module modMain
             Next
         Next
         Dim p1 = New Process
-        p1.StartInfo.Arguments = "addpath -p " & Chr(34) & sAppPath & "My Notes" & Chr(34) & " -i MyIndex -o " & Chr(34) & sAppPath & "Index" & Chr(34) & " -a " & Chr(34) & sAppPath & "Index\MyIndex.txt"
+        p1.StartInfo.Arguments = "addpath -p " & Chr(34) & sAppPath & "My Notes" & Chr(34) & " -i MyIndex -o " & Chr(34) & sAppPath & "Index" & Chr(34) & " -a " & Chr(34) & sAppPath & "Index\MyIndex.txt" & Chr(34)
         p1.StartInfo.FileName = sAppPath & "BookParserLocal.exe"
         p1.Start()
         ' Indexing must finish before the index is loaded and before the copied files it reads are

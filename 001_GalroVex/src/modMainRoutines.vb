@@ -124,7 +124,9 @@ Partial Module modMain
     Private Function FindMediaFile(ByVal sBase As String, ByVal asExt() As String) As String
         For Each sUser As String In {".user", ""}
             For Each sExt As String In asExt
-                If File.Exists(sBase & sUser & sExt) Then Return sBase & sUser & sExt
+                ' In the system's own form: FrmImage opens it with Image.FromFile, which Mono's
+                ' MONO_IOMAP doesn't map.
+                If File.Exists(sBase & sUser & sExt) Then Return (sBase & sUser & sExt).Replace("\"c, Path.DirectorySeparatorChar)
             Next
         Next
         Return ""

@@ -787,8 +787,8 @@ Partial Module modSearch
 
             Dim allfiles() As String
             Dim up As Integer
-            If IO.Directory.Exists(sAppPath & "USER" & IO.Path.DirectorySeparatorChar) Then
-                allfiles = IO.Directory.GetFiles(sAppPath & "USER" & IO.Path.DirectorySeparatorChar, "UserSym*.bin")
+            If IO.Directory.Exists(sAppPath & "User" & IO.Path.DirectorySeparatorChar) Then
+                allfiles = IO.Directory.GetFiles(sAppPath & "User" & IO.Path.DirectorySeparatorChar, "UserSym*.bin")
                 up = 0
                 Dim snew As New List(Of Symptom)
                 Dim snewctr As Integer = sSearch.Split(CType(vbCr, Char))(0).Split(CType(" ", Char)).GetLength(0)
@@ -799,7 +799,7 @@ Partial Module modSearch
                         ' and the name is rebuilt with "00000" and checked. UserSym12.bin yields
                         ' "12.bi", which fails to convert and is skipped by the empty Catch.
                         up = Convert.ToInt32(s1.Substring(s1.IndexOf("UserSym", StringComparison.CurrentCulture) + 7, 5))
-                        If IO.File.Exists(sAppPath & "USER" & IO.Path.DirectorySeparatorChar & "UserSym" & up.ToString("00000") & ".bin") Then
+                        If IO.File.Exists(sAppPath & "User" & IO.Path.DirectorySeparatorChar & "UserSym" & up.ToString("00000") & ".bin") Then
                             snew = New List(Of Symptom)
                             UserRepReader(up, snew)
                             For Each snu As Symptom In snew

@@ -293,13 +293,13 @@ Module modUser
     Friend Sub UserRepReader(nChCode As Integer, ByRef LoadSymptom As List(Of Symptom))
         Dim i, iPtr As Integer
         Dim strTxt As String
-        If Not IO.File.Exists(sAppPath & "USER" & Path.DirectorySeparatorChar & "UserSym" & nChCode.ToString("00000") & ".bin") Then Exit Sub
+        If Not IO.File.Exists(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nChCode.ToString("00000") & ".bin") Then Exit Sub
         ' An old UserSDL file means this chapter still has the Windows layout. It must be migrated
         ' before UserSym is opened below, because the migration rewrites UserSym.
-        If IO.File.Exists(sAppPath & "USER" & Path.DirectorySeparatorChar & "UserSDL" & nChCode.ToString("00000") & ".bin") Then
+        If IO.File.Exists(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSDL" & nChCode.ToString("00000") & ".bin") Then
             LoadWindowsUserFiles(nChCode)
         End If 'temporary messy fix 10/2/2022
-        Dim fs As New FileStream(sAppPath & "USER" & Path.DirectorySeparatorChar & "UserSym" & nChCode.ToString("00000") & ".bin", FileMode.OpenOrCreate) '10/2/2022
+        Dim fs As New FileStream(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nChCode.ToString("00000") & ".bin", FileMode.OpenOrCreate) '10/2/2022
         Dim br As New BinaryReader(fs, fEncU)
         Dim si As Symptom
         i = 0 : strTxt = Nothing : iPtr = 0
@@ -340,7 +340,7 @@ Module modUser
 
     Public Sub LoadWindowsUserFiles(nChCode As Integer) 'updated windows version now obsolete
         Dim usyms As New List(Of Symptom)
-        Dim fs As New FileStream(sAppPath & "USER" & Path.DirectorySeparatorChar & "UserSym" & nChCode.ToString("00000") & ".bin", FileMode.OpenOrCreate) '10/2/2022
+        Dim fs As New FileStream(sAppPath & "User" & Path.DirectorySeparatorChar & "UserSym" & nChCode.ToString("00000") & ".bin", FileMode.OpenOrCreate) '10/2/2022
         Dim br As New BinaryReader(fs, fEncU)
 
         Dim i As Integer = 0

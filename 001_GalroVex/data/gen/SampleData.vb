@@ -117,6 +117,16 @@ Module SampleData
             End Using
             bmp.Save(Path.Combine(app, "Media", "p0000003.png"), Drawing.Imaging.ImageFormat.Png)
         End Using
+        ' the media of the rubric Mind, Anxiety (r + its number, 901000000): a picture, a sound and
+        ' a caption; and the user's own sound and picture for remedy 4 (Rosa montana). The sounds
+        ' are an empty MP3 tag: the player plays nothing here.
+        Dim png() As Byte = File.ReadAllBytes(Path.Combine(app, "Media", "p0000003.png"))
+        Dim mp3() As Byte = {&H49, &H44, &H33, 3, 0, 0, 0, 0, 0, 0}
+        File.WriteAllBytes(Path.Combine(app, "Media", "r901000000.png"), png)
+        File.WriteAllBytes(Path.Combine(app, "Media", "r901000000.mp3"), mp3)
+        File.WriteAllText(Path.Combine(app, "Media", "r901000000.txt"), "Anxiety: a rubric picture with its sound." & vbCrLf, cp1252)
+        File.WriteAllBytes(Path.Combine(app, "Media", "s0000004.user.mp3"), mp3)
+        File.WriteAllBytes(Path.Combine(app, "Media", "p0000004.user.png"), png)
         Console.WriteLine("Sample data written to " & app)
         Return 0
     End Function
