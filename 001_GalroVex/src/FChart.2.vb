@@ -97,7 +97,7 @@ Partial Public Class FChart
                             Exit For
                         End If
                     Next
-                    If nChartRubricStart = -1 Then nChartRubricStart = tmpasSort.GetUpperBound(0)
+                    If nChartRubricStart = -1 Then nChartRubricStart = tmpasSort.GetUpperBound(1)
                 End If
                 ' Each level groups by one field, so strFld and strSearch hold one element each.
                 ' Every loop over them runs once.

@@ -45,7 +45,7 @@ Partial Public Class FChart
                 sOrderBy = "[" & sSubClass2Name & "]"
             Case 3 'oil
                 sSQL = "SELECT [" & sClassText & "], Abbreviation FROM Remedies INNER JOIN Classifications ON Remedies.Classification = Classifications.[Class Code]"
-                sOrderBy = "[" & sClassText & "]"
+                sOrderBy = "Abbreviation"
             Case 4 'repertory
                 sSQL = "SELECT [" & sClassText & "] FROM Classifications"
                 sOrderBy = "[" & sClassText & "]"
@@ -145,7 +145,7 @@ Partial Public Class FChart
                 sOrderBy = "[" & sSubClass2Name & "]"
             Case 3 'oil
                 sSQL = "SELECT [" & sClassText & "], Abbreviation FROM Remedies INNER JOIN Classifications ON Remedies.Classification = Classifications.[Class Code]"
-                sOrderBy = "[" & sClassText & "]"
+                sOrderBy = "Abbreviation"
             Case 4 'repertory
                 sSQL = "SELECT [" & sClassText & "] FROM Classifications"
                 sOrderBy = "[" & sClassText & "]"
@@ -254,8 +254,11 @@ Partial Public Class FChart
     Private Function ChartItemAt(ByVal p As Point) As Integer
         If Me.Plot1.Model Is Nothing Then Return -1
         Dim hit As HitTestResult = Me.Plot1.Model.HitTest(New HitTestArguments(New ScreenPoint(p.X, p.Y), 5)).FirstOrDefault()
-        If hit Is Nothing OrElse hit.Index < 0 OrElse hit.Index >= aChData.Count Then Return -1
-        Return CInt(Math.Round(hit.Index))
+        If hit Is Nothing Then Return -1
+        ' A bubble chart has a series of one point per item: the point's X is the item's place.
+        Dim n As Double = If(TypeOf hit.Element Is ScatterSeries, CType(hit.Element, ScatterSeries).Points(CInt(hit.Index)).X, hit.Index)
+        If n < 0 OrElse n >= aChData.Count Then Return -1
+        Return CInt(Math.Round(n))
     End Function
 
     ''' <summary>A double click drills down into the item under the pointer.</summary>

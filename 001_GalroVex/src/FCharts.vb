@@ -59,7 +59,7 @@ Partial Public Class FChart
             End If
 
             ' Closed removes the form from cChartForm by this key.
-            ccIndex = $"Chart {cChartForm.Count + 1}"
+            ccIndex = $"Chart {Guid.NewGuid()}"
             cChartForm.Add(Me, ccIndex)
 
             ' This must come after the spinner is set up, because the model reads its value and
@@ -372,7 +372,7 @@ Partial Public Class FChart
                 sField = $"[{sSubClass2Name}]"
             Case 3
                 sTableSQL = $"SELECT [{sClassText}], Abbreviation FROM Remedies INNER JOIN Classifications ON Remedies.Classification = Classifications.[Class Code]"
-                sField = $"[{sClassText}]"
+                sField = "Abbreviation"
             Case 4
                 sTableSQL = $"SELECT [{sClassText}] FROM Classifications" ' for the filter
                 sField = $"[{sClassText}]" ' Data field

@@ -677,6 +677,9 @@ Public Class FrmDRAVIRIOMain
         fonts(4) = New Font(fRem, FontStyle.Bold Or FontStyle.Underline)
         fonts(5) = New Font(fRem, FontStyle.Italic Or FontStyle.Underline)
         Dim h As Single = Math.Max(fRub.GetHeight(g), fRem.GetHeight(g))
+        ' A line of the pane (lines are h + 3 apart): UCRemedy sizes its first row and its list of
+        ' related remedies by it.
+        nTxtHt = h + 3
         ' Typographic measures (trailing spaces counted), so the remedies sit where they are measured.
         Dim sf As StringFormat = CType(StringFormat.GenericTypographic.Clone(), StringFormat)
         sf.FormatFlags = sf.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces
@@ -1259,16 +1262,23 @@ Public Class FrmDRAVIRIOMain
 
     ''' <summary>
     ''' Finds sText in the materia medica (SearchMM), in the books of the remedies sRem when given,
-    ''' and shows the results on the search tab. True when something was found.
+    ''' and shows the results on the search tab. FrmMMBooks, shown at nLeft, nTop, first takes the
+    ''' words to search for and the kinds of book (sMMFilter). True when something was found.
     ''' </summary>
     Friend Function MMRepRemedySearch(ByVal sText As String, ByVal sRem() As String, ByVal nLeft As Integer, ByVal nTop As Integer) As Boolean
         Dim bHit As Boolean = False
         If String.IsNullOrEmpty(sText) Then Return False
+        Dim sWords As String
+        Using f As New FrmMMBooks With {.sSearch = sText, .sAbb = If(sRem Is Nothing, "", String.Join(", ", sRem)), .StartPosition = FormStartPosition.Manual, .Location = New Point(nLeft, nTop)}
+            f.ShowDialog()
+            If f.bMMCancel OrElse f.fullsSearch Is Nothing Then Return False
+            sWords = f.fullsSearch
+        End Using
         Dim nKeep As Integer = srchIndex
         srchIndex = 2
         Try
             Cursor.Current = Cursors.WaitCursor
-            SearchMM(sText, bHit, False, False, sRem IsNot Nothing, sRem, 0, 0, 0, False, "", True)
+            SearchMM(sWords, bHit, False, False, sRem IsNot Nothing, sRem, -1, 0, 0, True, sMMFilter, False)
         Catch ex As Exception
             bHit = False
         Finally
@@ -1277,6 +1287,8 @@ Public Class FrmDRAVIRIOMain
         If bHit Then
             nTabCtlIndex = 5
             BuildDisplay(5)
+            ' The first book opens once its tree is shown: a hidden tree raises no AfterSelect.
+            LoadFirstNodeTvwMM()
             SRepLabel.Text = sText
         Else
             srchIndex = nKeep

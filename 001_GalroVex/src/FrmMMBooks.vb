@@ -222,11 +222,14 @@ Friend Class FrmMMBooks
 
                 ' The form is hidden, not closed, so the caller can still read sSearch, sMMFilter
                 ' and bMMCancel. The synonym setting is written only when the form is closed.
+                ' Ends ShowDialog as Windows does: under Mono a dialog that only hides leaves the other windows disabled.
+                DialogResult = DialogResult.OK
                 Me.Hide()
 
             Case 1
                 sMMFilter = ""
                 bMMCancel = True
+                DialogResult = DialogResult.Cancel
                 Me.Hide()
 
         End Select

@@ -317,6 +317,11 @@ Partial Friend Class FrmRSDisp
   Sub MnuFCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFCopyAll.Click, TsbCopy.Click
     DrawToClipboard(True)
   End Sub
+
+  ''' <summary>The toolbar in the theme's gradient, as in FrmRepert.</summary>
+  Private Sub ToolBar1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ToolBar1.Paint
+    ColourBackground(sender, e)
+  End Sub
   
 #End Region
 

@@ -562,6 +562,13 @@ err_1:
 	End Sub
 
 	''' <summary>
+	''' The width the user gives the rubric pane is kept for the next window (FrmRSDisp_Load reads it).
+	''' </summary>
+	Private Sub Splitter1_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles Splitter1.SplitterMoved
+		WriteSettingsFile("Settings", "RSDisplay Pane Width", Panel1.Width.ToString)
+	End Sub
+
+	''' <summary>
 	''' Matching heights while the splitter is still being dragged keeps both panels in step during
 	''' the drag, not only when it ends.
 	''' </summary>

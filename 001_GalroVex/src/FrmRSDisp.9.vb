@@ -593,6 +593,41 @@ Partial Friend Class FrmRSDisp
     Private Sub PicRemPopup_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicRemPopup.Leave
         sender.visible = False
     End Sub
+
+    ''' <summary>
+    ''' The pop-up's title bar: the rubric of a remedy pop-up, or "Translation", in the pop-up's font
+    ''' (the panes dispose of the shared fFont after they paint).
+    ''' </summary>
+    Private Sub PnlRPUTitle_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles PnlRPUTitle.Paint
+        SetColorFont(19, False, False, False)
+        Dim rH As New RectangleF(0, 0, sender.Width - 2, sender.Height - 2)
+        e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 2), New Rectangle(0, 0, sender.Width - 2, sender.Height - 2))
+        If nPopupValue = 1 Then
+            e.Graphics.DrawString(CStr(PicRemPopup.Tag).Split("|")(0), fFont, bBr, rH)
+        ElseIf nPopupValue = -1 Then
+            e.Graphics.DrawString(GetLocalString("Translation"), New Font(fFont.Name, fFont.Size, FontStyle.Bold), bBr, rH)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The pointer has rested on rubric nMseOver (PicSymp_MouseMove): its English text, from the
+    ''' chapter's sye file, pops up under the pointer, when there is one.
+    ''' </summary>
+    Private Sub TmrPopup_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles TmrPopup.Tick
+        TmrPopup.Stop()
+        VscRemPopup.Value = 0
+        If nPopupValue <> -1 OrElse nMseOver < 0 OrElse nMseOver > l_aRSSymp.GetUpperBound(0) Then Exit Sub
+        Dim s As Symptom = l_aRSSymp(nMseOver)
+        sEnglish = GetEnglish(CInt(s.lOrdRef Mod 1000000), CInt(s.lOrdRef \ 1000000), True)
+        PicRemPopup.Tag = s.strRubric & "|" & sEnglish
+        SetColorFont(19, False, False, False)
+        PnlRPUTitle.Height = fFont.Height + 2
+        ' The pop-up is 100 high (scaled by nDPIy), its bottom kept on the pane.
+        Dim popTop As Single = If(mseY + 100 * nDPIy > PicSymp.Height, PicSymp.Height - 100 * nDPIy, mseY)
+        PicRemPopup.BringToFront()
+        PicRemPopup.SetBounds(0, CInt(popTop), PicSymp.Width, CInt(100 * nDPIy))
+        PicRemPopup.Visible = (sEnglish.Length > 0)
+    End Sub
 #End Region
 
     Private Sub TsbRxInst_Click(sender As Object, e As EventArgs) Handles TsbRxInst.Click

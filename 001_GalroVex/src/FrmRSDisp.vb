@@ -115,7 +115,8 @@ Partial Friend Class FrmRSDisp
 
     Dim dllll As Integer = 10
     Dim dx As Single = 160
-    Dim nRemWid As Integer
+    ''' <summary>The width of a remedy column (FrmFamily scrolls to a remedy with it).</summary>
+    Friend nRemWid As Integer
     Dim nPopupValue As Integer
     Dim nRemSel As Integer
     Dim nMseOver As Integer

@@ -506,4 +506,12 @@ Partial Friend Class FrmRSDisp
         PicSymp.AllowDrop = False
         fDRAVIRIO.PicDisplay.AllowDrop = False
     End Sub
+    ''' <summary>
+    ''' Moving over the other panes cancels the pop-up that PicSymp_MouseMove set going for a rubric
+    ''' and hides one that is shown, as in FrmRepert.
+    ''' </summary>
+    Private Sub PicAna_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicAna.MouseMove, PicData.MouseMove, PicRem.MouseMove
+        TmrPopup.Stop()
+        PicRemPopup.Visible = False
+    End Sub
 End Class

@@ -287,7 +287,7 @@ Friend Class FrmFamily
 
 		If bRSDisp Then
 			' Number of whole remedy columns that fit in the data area, e.g. 600 \ 40 = 15.
-			nRCnt = CType(fPrevRepert, FrmRSDisp).PicData.Width \ nRemWid
+			nRCnt = CType(fPrevRepert, FrmRSDisp).PicData.Width \ CType(fPrevRepert, FrmRSDisp).nRemWid
 			bscroll1 = CType(fPrevRepert, FrmRSDisp).HScrollBar2
 		Else
 			nRCnt = CType(fPrevRepert, FrmRepert).PicData.Width \ nRemWid
