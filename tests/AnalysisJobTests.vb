@@ -13,7 +13,7 @@ Public Class AnalysisJobTests
 
     Private Shared Sub Program()
         If mdi IsNot Nothing AndAlso Not mdi.IsDisposed AndAlso fDRAVIRIO IsNot Nothing AndAlso fDRAVIRIO.MdiParent Is mdi Then Exit Sub
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Application.DoEvents()
     End Sub
 
@@ -111,8 +111,8 @@ Public Class AnalysisJobTests
         Assert.Equal("Anxiety 1", Rubrics(1))
         ' Uncombining a rubric that was never combined is refused; combining two of them with the
         ' remedies they share makes one rubric in their place, which uncombines again.
-        Dim said As List(Of String) = TestApp.DialogsDuring(Sub() fc.MnuUncombine.PerformClick())
-        Assert.Equal({"GalroVex: This is not a combined rubric"}, said)
+        Dim said As List(Of String) = DialogAnswers.During(Sub() fc.MnuUncombine.PerformClick())
+        Assert.Equal({"This is not a combined rubric"}, said)
         ClickRubric(fc, 1)
         Dim answers As New DialogAnswers With {.FormAnswer = Function(f)
                                                               Dim d As FrmCboRubric = CType(f, FrmCboRubric)
@@ -383,20 +383,26 @@ Public Class AnalysisJobTests
             recSymptom(i).bHighlight = False
             Dim fp As FrmPolarity = Application.OpenForms.OfType(Of FrmPolarity)().Last()
             Assert.Equal(s, fp.Symp.strRubric)
-            ' Each remedy drawn in the colour of its grade (Apis-c grade 3, Calx-v grade 3).
+            ' Each remedy drawn in the colour of its grade (Apis-c grade 3, Calx-v grade 3). The text is
+            ' anti-aliased (libgdiplus ignores the rendering hint): a pixel of it is the grade's colour
+            ' laid over the white background, at least half covered.
             Using bm As New Drawing.Bitmap(fp.Panel3.Width, fp.Panel3.Height)
                 Using g As Drawing.Graphics = Drawing.Graphics.FromImage(bm)
                     g.Clear(Drawing.Color.White)
                     fp.Drawremedies(fp.Panel3, New PaintEventArgs(g, fp.Panel3.ClientRectangle), 0, 0, 0, 0, 0)
                 End Using
-                Dim colours As New HashSet(Of Integer)
-                For x As Integer = 0 To bm.Width - 1 Step 2
-                    For y As Integer = 0 To Math.Min(bm.Height, 30) - 1
-                        colours.Add(bm.GetPixel(x, y).ToArgb())
+                Dim colours As New HashSet(Of Drawing.Color)
+                For x As Integer = 0 To bm.Width - 1
+                    For y As Integer = 0 To bm.Height - 1
+                        colours.Add(bm.GetPixel(x, y))
                     Next
                 Next
+                Dim over = Function(p As Drawing.Color, c As Drawing.Color) As Boolean
+                               Dim a As Double = (765 - (CInt(p.R) + p.G + p.B)) / Math.Max(1, 765 - (CInt(c.R) + c.G + c.B))
+                               Return a >= 0.5 AndAlso {p.R - (255 - a * (255 - c.R)), p.G - (255 - a * (255 - c.G)), p.B - (255 - a * (255 - c.B))}.All(Function(d) Math.Abs(d) <= 12)
+                           End Function
                 For Each g As Integer In SampleGrades(901, s).Values.Distinct()
-                    Assert.Contains(fntCol(g - 1).ToArgb(), colours)
+                    Assert.True(colours.Any(Function(p) over(p, fntCol(g - 1))), s & ": no remedy in the colour of grade " & g)
                 Next
             End Using
             fp.Button1.PerformClick()

@@ -11,7 +11,7 @@ Public Class CaseJobTests
     ''' <summary>The program behind the licence, started afresh: its case manager (fCase) is new too.</summary>
     Private Shared Function Program() As MDIForm
         Dim mdi As MDIForm = Nothing
-        Dim seen As List(Of String) = TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        Dim seen As List(Of String) = DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Assert.Empty(seen)
         ' The case and the case manager of this start alone (a start in the same process keeps the
         ' globals of the last).

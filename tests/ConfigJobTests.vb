@@ -14,7 +14,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub Options_ChangedOnEveryTab_AreReadBackAfterARestart()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Dim dir As String = sAppPath.TrimEnd("\"c)
         Using answers As New DialogAnswers With {.Answer = "Yes"}
             answers.FormAnswer = InScreen(Of FrmOptions)(
@@ -71,7 +71,7 @@ Public Class ConfigJobTests
         End Using
         mdi.Dispose()
 
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram(dir))
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram(dir))
         Try
             Assert.Equal(1, nLangNum)
             Assert.False(bShowGrades)
@@ -96,7 +96,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub AppearanceAndTheme_AreReadBackAfterARestart()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Dim dir As String = sAppPath.TrimEnd("\"c)
         Using answers As New DialogAnswers
             answers.FormAnswer = InScreen(Of FrmAppearance)(
@@ -122,7 +122,7 @@ Public Class ConfigJobTests
         End Using
         mdi.Dispose()
 
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram(dir))
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram(dir))
         Try
             Assert.Equal(New SizeF(60, 30), szCaraBlock)
             Assert.Equal(1, nCaraBlock)
@@ -140,7 +140,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub KingdomFilter_OfTickedSubClassesAndGroups_IsTheFilter()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Try
             sKFRFilter = ""
             Using answers As New DialogAnswers
@@ -182,7 +182,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub PeriodicTable_ClickPicksTheFilter_MoveOutlinesTheElement()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Try
             Dim p As New FrmPT With {.clipindex = 2}
             p.Show()
@@ -208,7 +208,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub Backup_OfTheUsersFiles_IsRestored()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         fPr = Nothing ' as in a session that has shown no progress yet
         Dim dir As String = sAppPath.TrimEnd("\"c)
         Try
@@ -264,7 +264,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub LicenceScreens_AreRefusedByTheLicenceServer()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Try
             ta = New wyDay.TurboActivate.TurboActivate("YOUR-TURBOACTIVATE-GUID", Nothing)
             IsLimeActivated = False
@@ -298,7 +298,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub RegistrationReminder_NowFailsWithoutAPage_LaterPutsItOff()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Try
             Dim v As Object = Nothing
             Using answers As New DialogAnswers
@@ -323,7 +323,7 @@ Public Class ConfigJobTests
     <Fact>
     Public Sub UpdateWebPageAndHelp_FailOrAnswerWithoutAServer()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Try
             Assert.False(File.Exists(sAppPath & "VisionUpdater.exe"))
             Dim u As New frmDRAVIRIOUpdate With {.bUpdate = False}

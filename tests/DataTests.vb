@@ -7,7 +7,7 @@ Public Class DataTests
     ''' <summary>Brings the program up and fails on any message it shows meanwhile.</summary>
     Private Shared Function Load() As MDIForm
         Dim mdi As MDIForm = Nothing
-        Dim shown As List(Of String) = TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        Dim shown As List(Of String) = DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Assert.Empty(shown)
         Return mdi
     End Function
@@ -53,7 +53,7 @@ Public Class DataTests
         Try
             fSrch = New FrmSearch
             Dim hit As Boolean
-            Dim shown As List(Of String) = TestApp.DialogsDuring(Sub() SearchRep("pain", hit))
+            Dim shown As List(Of String) = DialogAnswers.During(Sub() SearchRep("pain", hit))
             Assert.Empty(shown)
             Assert.True(hit)
             ' Head (902) in the base index of Combined, Extremities (1002) in the second index set.
@@ -70,7 +70,7 @@ Public Class DataTests
             fSrch = New FrmSearch
             Dim sSearch As String = "fear"
             Dim hit As Boolean
-            Dim shown As List(Of String) = TestApp.DialogsDuring(Sub() SearchMM(sSearch, hit, False, False, False, Nothing, 0S, 0, 0, True, "", False))
+            Dim shown As List(Of String) = DialogAnswers.During(Sub() SearchMM(sSearch, hit, False, False, False, Nothing, 0S, 0, 0, True, "", False))
             Assert.Empty(shown)
             Assert.True(hit)
             ' Calx viridis and Lilium nocturnum in the materia medica, Apis and Lac in the provings.

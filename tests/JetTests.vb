@@ -405,6 +405,14 @@ Friend NotInheritable Class DialogAnswers
         Tmr.Start()
     End Sub
 
+    ''' <summary>Runs work while the dialogs that open meanwhile are answered; returns what they said.</summary>
+    Friend Shared Function During(ByVal work As Action) As List(Of String)
+        Using answers As New DialogAnswers
+            work()
+            Return answers.Messages
+        End Using
+    End Function
+
     Private Sub Tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tmr.Tick
         ' The dialog on top: one opened by another's answer is answered first.
         Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal AndAlso x.Visible)

@@ -16,7 +16,7 @@ Public Class MainWindowTests
 
     Private Shared Sub Program()
         If mdi IsNot Nothing AndAlso Not mdi.IsDisposed AndAlso fDRAVIRIO IsNot Nothing AndAlso fDRAVIRIO.MdiParent Is mdi Then Exit Sub
-        startDialogs.AddRange(TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram()))
+        startDialogs.AddRange(DialogAnswers.During(Sub() mdi = TestApp.LoadProgram()))
         Application.DoEvents()
         sFirstTree = String.Join(";", fDRAVIRIO.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(b) b.Text & ":" & String.Join(",", b.Nodes.Cast(Of TreeNode).Select(Function(c) c.Text))))
         nFirstChapter = nLoadedChapter

@@ -12,7 +12,7 @@ Public Class RemedyJobTests
 
     Private Shared Sub Program()
         If mdi IsNot Nothing AndAlso Not mdi.IsDisposed AndAlso fDRAVIRIO IsNot Nothing AndAlso fDRAVIRIO.MdiParent Is mdi Then Exit Sub
-        Assert.Empty(TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram()))
+        Assert.Empty(DialogAnswers.During(Sub() mdi = TestApp.LoadProgram()))
         Application.DoEvents()
     End Sub
 

@@ -43,14 +43,14 @@ Public Class StartTests
     <Fact>
     Public Sub EveryForm_OpensWithItsResources()
         Dim mdi As MDIForm = Nothing
-        TestApp.DialogsDuring(Sub() mdi = TestApp.LoadProgram())
+        DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Dim failed As New List(Of String)
         Try
             For Each t As Type In GetType(MDIForm).Assembly.GetTypes()
                 ' MDIForm's constructor is the program's start, which stops at the licence screen;
                 ' closing the licence screen ends the program.
                 If Not GetType(Form).IsAssignableFrom(t) OrElse t.IsAbstract OrElse t Is GetType(MDIForm) OrElse t Is GetType(FrmTrial) OrElse t.GetConstructor(Type.EmptyTypes) Is Nothing Then Continue For
-                TestApp.DialogsDuring(
+                DialogAnswers.During(
                     Sub()
                         Try
                             Using f As Form = DirectCast(Activator.CreateInstance(t), Form)

@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Runtime.Serialization
-Imports System.Threading
 Imports System.Windows.Forms
 
 ''' <summary>Lays the built program out in a folder of its own, as an installed copy.</summary>
@@ -30,7 +29,7 @@ Public Module TestApp
     ''' fDRAVIRIO. The MDIForm is made without running MDIForm.New, whose licence check stops at the
     ''' licence screen: Form's own constructor and MDIForm's InitializeComponent run on an
     ''' uninitialised MDIForm. Its autosave timer stays off. A message box shown meanwhile would
-    ''' block: call it inside DialogsDuring. Given the folder of a copy already used, it starts the
+    ''' block: call it inside DialogAnswers.During. Given the folder of a copy already used, it starts the
     ''' program there again.
     ''' </summary>
     Public Function LoadProgram(Optional ByVal dir As String = Nothing) As MDIForm
@@ -104,56 +103,5 @@ Public Module TestApp
             If bRan Then Exit For
         Next
         Return LoadProgram(dir)
-    End Function
-
-    ''' <summary>
-    ''' Runs work on this thread while a watcher closes every dialog that opens meanwhile (a
-    ''' message box would block the test) and returns what each said: its title and text. The
-    ''' splash screen, which closes itself, is no dialog here.
-    ''' </summary>
-    Public Function DialogsDuring(ByVal work As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim done As Boolean = False
-        Dim watcher As New Thread(
-            Sub()
-                Do Until Volatile.Read(done)
-                    Thread.Sleep(100)
-                    Dim forms As Form()
-                    Try
-                        forms = Application.OpenForms.Cast(Of Form)().ToArray()
-                    Catch
-                        Continue Do
-                    End Try
-                    For Each f As Form In forms
-                        If TypeOf f Is frmSplash OrElse Not f.Modal OrElse Not f.Visible Then Continue For
-                        SyncLock seen
-                            seen.Add(f.Text & ": " & DialogText(f))
-                        End SyncLock
-                        Try
-                            f.BeginInvoke(New MethodInvoker(Sub() f.Close()))
-                        Catch
-                        End Try
-                    Next
-                Loop
-            End Sub) With {.IsBackground = True}
-        watcher.Start()
-        Try
-            work()
-        Finally
-            Volatile.Write(done, True)
-            watcher.Join()
-        End Try
-        Return seen
-    End Function
-
-    ''' <summary>The text a dialog shows: a message box's message, or the text of its labels.</summary>
-    Private Function DialogText(ByVal f As Form) As String
-        For Each fi As FieldInfo In f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
-            If fi.FieldType Is GetType(String) AndAlso fi.Name.ToLower.Contains("text") Then
-                Dim s As String = TryCast(fi.GetValue(f), String)
-                If Not String.IsNullOrEmpty(s) Then Return s
-            End If
-        Next
-        Return String.Join(" ", f.Controls.OfType(Of Label)().Select(Function(l) l.Text))
     End Function
 End Module
