@@ -91,6 +91,26 @@ Public Class ConfigJobTests
         End Try
     End Sub
 
+    ' J32: Options > Restore brings the defaults (DRAVIRIODefault.INI) back over the user's settings.
+    <Fact>
+    Public Sub OptionsRestore_BringsBackTheDefaults()
+        Dim mdi As MDIForm = TestApp.LoadProgram()
+        Try
+            WriteSettingsFile("Settings", "Show grades", "False")
+            WriteSettingsFile("Font Settings", "Symptom Font", "Name;DejaVu Serif;14;True;-16777216;False;False")
+            WriteSettingsFile("Expert", "Weighting", "3")
+            Using answers As New DialogAnswers
+                answers.FormAnswer = InScreen(Of FrmOptions)(Sub(f) f.CmdRestore.PerformClick())
+                Click(fDRAVIRIO.MnuOptions)
+            End Using
+            Assert.True(bShowGrades)
+            Assert.Equal({"Arial", "10"}, {fntStd(1).Name, CStr(fntStd(1).Size)})
+            Assert.Equal(1.0F, g_sngExpWt)
+        Finally
+            mdi.Dispose()
+        End Try
+    End Sub
+
     ' J33: Tools > Appearance (the repertory cells) and Tools > Colour themes (the first theme);
     ' both come back after a restart.
     <Fact>
@@ -134,6 +154,29 @@ Public Class ConfigJobTests
         End Try
     End Sub
 
+    ' J33: Colour themes opens on the chosen theme (the second here) with its name and colours;
+    ' saved unchanged, Themes.ini stays as it was.
+    <Fact>
+    Public Sub ColourTheme_OpensOnTheChosenTheme()
+        Dim mdi As MDIForm = TestApp.LoadProgram()
+        Try
+            WriteSettingsFile("Settings", "Colour theme", "1")
+            LoadThemes()
+            Dim themes As String() = File.ReadAllLines(Path.Combine(sAppPath.TrimEnd("\"c), "Themes.ini"))
+            Using answers As New DialogAnswers
+                answers.FormAnswer = InScreen(Of FrmColourset)(
+                    Sub(c)
+                        Assert.Equal("Evening", c.TextBox1.Text)
+                        c.BSave.PerformClick()
+                    End Sub)
+                Click(fDRAVIRIO.MnuColourset)
+            End Using
+            Assert.Equal(themes, File.ReadAllLines(Path.Combine(sAppPath.TrimEnd("\"c), "Themes.ini")))
+        Finally
+            mdi.Dispose()
+        End Try
+    End Sub
+
     ' J34: Tools > Kingdoms. A double-click with no sub class selected opens nothing; the animals'
     ' picture ticks all animals; a double-click on the plants' sub class ticks it and opens its
     ' groups, where Finished with one group ticked applies the filter and closes both.
@@ -171,6 +214,45 @@ Public Class ConfigJobTests
                 Assert.Empty(answers.Messages)
             End Using
             Assert.Equal("Sub Class 2:SC2Key3:Monocots,Classification:Key 2:Minerals,Classification:Key 3:Plants,Sub Class 1:SC1Key3:Arthropods,Sub Class 1:SC1Key5:Molluscs,", sKFRFilter)
+        Finally
+            mdi.Dispose()
+        End Try
+    End Sub
+
+    ' J34: the kingdom filter on the remedy tree: all minerals (their picture), the molluscs, and
+    ' the monocots among the flowering plants (ticked, then unticked by the double-click that opens
+    ' their groups); Clear and Filter show all again.
+    <Fact>
+    Public Sub KingdomFilter_ShowsItsRemediesInTheRemedyTree_ClearShowsAll()
+        Dim mdi As MDIForm = TestApp.LoadProgram()
+        Try
+            Using answers As New DialogAnswers
+                Dim groups = InScreen(Of FrmSubClass)(
+                    Sub(s)
+                        s.ListView1.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "Monocots").Checked = True
+                        s.Button1.PerformClick()
+                    End Sub)
+                Dim kingdoms = InScreen(Of FrmKFilter)(
+                    Sub(k)
+                        ProgramCopy.Invoke(k, "Button1_Click", k.Button1, EventArgs.Empty)
+                        k.Treeview3.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Molluscs").Checked = True
+                        k.Treeview2.Nodes(0).Checked = True
+                        k.Treeview2.SelectedNode = k.Treeview2.Nodes(0)
+                        ProgramCopy.Invoke(k, "AxTList_ItemClick", k.Treeview2, EventArgs.Empty)
+                    End Sub)
+                answers.FormAnswer = Function(f) kingdoms(f) OrElse groups(f)
+                Click(fDRAVIRIO.MnuKFilter)
+                Assert.Equal({"Calx-v", "Ferr-r", "Lil-n", "Sep-al"}, fDRAVIRIO.TreeView3.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+
+                answers.FormAnswer = InScreen(Of FrmKFilter)(
+                    Sub(k)
+                        k.TreeView1.Nodes(0).Checked = True
+                        k.Button6.PerformClick()
+                        k.Button7.PerformClick()
+                    End Sub)
+                Click(fDRAVIRIO.MnuKFilter)
+                Assert.Equal(8, fDRAVIRIO.TreeView3.Nodes.Count)
+            End Using
         Finally
             mdi.Dispose()
         End Try
@@ -254,6 +336,27 @@ Public Class ConfigJobTests
         Finally
             mdi.Dispose()
             fPr = Nothing ' its progress window went with the program
+        End Try
+    End Sub
+
+    ' J35: a backup of a fresh copy, where no rubric note has been saved yet, finishes.
+    <Fact>
+    Public Sub Backup_OfAFreshCopy_Finishes()
+        Dim mdi As MDIForm = TestApp.LoadProgram()
+        fPr = Nothing
+        Try
+            Using answers As New DialogAnswers With {.FilePath = Path.Combine(sAppPath.TrimEnd("\"c), "fresh.zip")}
+                answers.FormAnswer = InScreen(Of FrmBackup)(
+                    Sub(f)
+                        f.ChkCases.Checked = False
+                        f.CmdBackup.PerformClick()
+                    End Sub)
+                Click(fDRAVIRIO.MnuBackup)
+                Assert.Equal("Finished", answers.Messages.Last())
+            End Using
+        Finally
+            mdi.Dispose()
+            fPr = Nothing
         End Try
     End Sub
 

@@ -9,9 +9,11 @@ Public Module TestApp
 
     Public Function CopyProgram() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "galrovex-" & Guid.NewGuid().ToString("N"))
-        For Each f As String In Directory.GetFiles(BuildDir, "*", SearchOption.AllDirectories)
+        For Each f As String In Directory.GetFileSystemEntries(BuildDir, "*", SearchOption.AllDirectories)
             Dim rel As String = f.Substring(BuildDir.Length).TrimStart(Path.DirectorySeparatorChar)
             If rel.StartsWith("tests" & Path.DirectorySeparatorChar) OrElse rel.StartsWith("setup" & Path.DirectorySeparatorChar) OrElse rel = "VisionSettings.mdb" Then Continue For
+            ' A folder is copied even when empty (Data/Notes of a new installation).
+            If Directory.Exists(f) Then Directory.CreateDirectory(Path.Combine(dir, rel)) : Continue For
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(dir, rel)))
             File.Copy(f, Path.Combine(dir, rel))
         Next

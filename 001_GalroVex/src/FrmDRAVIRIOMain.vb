@@ -465,9 +465,20 @@ Public Class FrmDRAVIRIOMain
         End Try
     End Sub
 
-    ''' <summary>FilterTree(3, 0): the remedy tree shows every remedy again.</summary>
+    ''' <summary>
+    ''' FilterTree(3, 0): the remedy tree shows every remedy again; FilterTree(3, 1): only those that
+    ''' the kingdom filter (sKFRFilter, "category:key:text," entries, all when empty) lets through,
+    ''' by their classification ("Key n") or sub classes ("SC1Keyn", "SC2Keyn").
+    ''' </summary>
     Friend Sub FilterTree(ByVal nTree As Integer, ByVal nFilter As Integer)
-        If nTree = 3 AndAlso (nFilter = 0 OrElse TreeView3.GetNodeCount(False) = 0) Then LoadBooks(3, False)
+        If nTree = 3 Then LoadBooks(3, False)
+        If nTree <> 3 OrElse nFilter = 0 OrElse sKFRFilter.Length = 0 Then Exit Sub
+        Dim asKeys As List(Of String) = sKFRFilter.TrimEnd(","c).Split(","c).Select(Function(s) s.Split(":"c)(1)).ToList()
+        Dim dv As New DataView(ReadTable("SELECT Remedy_Number, Classification, [Sub-Class 1], [Sub-Class 2] FROM Remedies;")) With {.Sort = "Remedy_Number"}
+        For Each nd As TreeNode In TreeView3.Nodes.Cast(Of TreeNode)().ToList()
+            Dim r As DataRowView = dv(dv.Find(CType(nd.Tag, RemData).RxNo))
+            If Not (asKeys.Contains("Key " & NulltoZero(r("Classification"))) OrElse asKeys.Contains("SC1Key" & NulltoZero(r("Sub-Class 1"))) OrElse asKeys.Contains("SC2Key" & NulltoZero(r("Sub-Class 2")))) Then nd.Remove()
+        Next
     End Sub
 
     ''' <summary>The dictionary words, from Books\Diction.nma (ReadChapSearch).</summary>
@@ -1895,8 +1906,11 @@ Public Class FrmDRAVIRIOMain
         ShowNew(f)
     End Sub
 
+    ''' <summary>The kingdom filter, built anew as the window opens with nothing ticked, on the remedy tree.</summary>
     Private Sub MnuKFilter_Click(sender As Object, e As EventArgs) Handles MnuKFilter.Click
+        sKFRFilter = ""
         ShowDialogScreen(New FrmKFilter)
+        FilterTree(3, 1)
     End Sub
 
     ''' <summary>
@@ -1922,8 +1936,20 @@ Public Class FrmDRAVIRIOMain
         PicDisplay.Invalidate()
     End Sub
 
+    ''' <summary>
+    ''' The chosen theme in FrmColourset: its place, name and colours as its Save reads them back
+    ''' (a theme that Themes.ini doesn't hold is saved as a new one).
+    ''' </summary>
     Private Sub MnuColourset_Click(sender As Object, e As EventArgs) Handles MnuColourset.Click
-        ShowDialogScreen(New FrmColourset)
+        Dim f As New FrmColourset With {.Index = MyColourThemes.IndexOf(CTChosenColourTheme)}
+        If f.Index < 0 Then f.Index = MyColourThemes.Count
+        f.TextBox1.Text = CTChosenColourTheme.Title
+        Dim b As Button() = {f.Button2, f.Button3, f.Button4, f.Button5, f.Button6, f.Button7, f.Button8, f.Button9, f.Button10, f.Button11, f.Button12, f.Button13}
+        For i As Integer = 0 To Math.Min(11, CTChosenColourTheme.Colors.Count - 1)
+            ' Colours 1 and 8 to 11 are the buttons' text colours, the others their backgrounds.
+            If i = 1 OrElse i >= 8 Then b(i).ForeColor = CTChosenColourTheme.Colors(i) Else b(i).BackColor = CTChosenColourTheme.Colors(i)
+        Next
+        ShowDialogScreen(f)
         LoadThemes()
         ReColourDisplay(True)
     End Sub

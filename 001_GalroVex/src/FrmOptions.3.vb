@@ -365,6 +365,13 @@ Partial Friend Class FrmOptions
 
     Private Sub CmdRestore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRestore.Click
         lpFileName = sAppPath & "DRAVIRIODefault.INI"
+        ' The settings database is read before the INI file, so the defaults ("key=value" under
+        ' "[section]") go into it first.
+        Dim sSection As String = ""
+        For Each sLine As String In IO.File.ReadAllLines(lpFileName)
+            If sLine.StartsWith("[") Then sSection = sLine.Trim("["c, "]"c)
+            If sLine.Contains("=") Then WriteSettingsFile(sSection, sLine.Split({"="c}, 2)(0), sLine.Split({"="c}, 2)(1))
+        Next
         LoadIniFileSettings()
         ' lpFileName is pointed at DRAVIRIODefault.INI only while LoadIniFileSettings reads the
         ' defaults, then set back to DRAVIRIO.INI so later WriteSettingsFile calls go to the user's

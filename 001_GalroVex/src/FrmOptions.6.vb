@@ -12,7 +12,7 @@ Partial Friend Class FrmOptions
         strColors = Color.CornflowerBlue.ToArgb & ";" & Color.White.ToArgb & ";" & Color.Gold.ToArgb & ";" & Color.White.ToArgb
         ' GetStringValue reads whatever file lpFileName names, so it points at the defaults file
         ' only for this read and is then restored for later reads and writes.
-        lpFileName = sAppPath & "DRAVIRIODefault.ini"
+        lpFileName = sAppPath & "DRAVIRIODefault.INI"
         strTmp = GetStringValue("Display", "Default Colours", strColors)
         lpFileName = sAppPath & "DRAVIRIO.INI"
 
