@@ -1946,8 +1946,14 @@ Public Class FrmDRAVIRIOMain
         f.TextBox1.Text = CTChosenColourTheme.Title
         Dim b As Button() = {f.Button2, f.Button3, f.Button4, f.Button5, f.Button6, f.Button7, f.Button8, f.Button9, f.Button10, f.Button11, f.Button12, f.Button13}
         For i As Integer = 0 To Math.Min(11, CTChosenColourTheme.Colors.Count - 1)
-            ' Colours 1 and 8 to 11 are the buttons' text colours, the others their backgrounds.
-            If i = 1 OrElse i >= 8 Then b(i).ForeColor = CTChosenColourTheme.Colors(i) Else b(i).BackColor = CTChosenColourTheme.Colors(i)
+            ' Colours 1 and 8 to 11 are the buttons' text colours (on grey, as their colour picker
+            ' sets them), the others their backgrounds.
+            If i = 1 OrElse i >= 8 Then
+                b(i).ForeColor = CTChosenColourTheme.Colors(i)
+                b(i).BackColor = If(b(i).ForeColor.ToArgb = Color.White.ToArgb, Color.DarkGray, Color.Silver)
+            Else
+                b(i).BackColor = CTChosenColourTheme.Colors(i)
+            End If
         Next
         ShowDialogScreen(f)
         LoadThemes()
