@@ -30,6 +30,9 @@ Public Class ChartJobTests
             ' materia medica of the first.
             Dim plants As FChart = Opened(Sub() DoubleClickAt(kingdoms, ItemPoint(kingdoms, 1)))
             Assert.Equal({"FLOWERING PLANTS=3"}, Items(plants))
+            ' The windows show the slices and the bars in their colours.
+            Assert.Equal(CType(kingdoms.Plot1.Model.Series(0), PieSeries).Slices.Select(Function(s) s.ActualFillColor), {0, 1, 2}.Select(Function(k) PaintedAt(kingdoms, k)))
+            Assert.Equal(CType(plants.Plot1.Model.Series(0), HistogramSeries).Items(0).Color, PaintedAt(plants, 0))
             Dim groups As FChart = Opened(Sub() DoubleClickAt(plants, ItemPoint(plants, 0)))
             Assert.Equal({"Dicots=2", "Monocots=1"}, Items(groups))
             Dim remedies As FChart = Opened(Sub() DoubleClickAt(groups, ItemPoint(groups, 0)))
@@ -201,6 +204,16 @@ Public Class ChartJobTests
                 Dim r As Double = Math.Min(model.PlotArea.Width, model.PlotArea.Height) / 4
                 Return New ScreenPoint(model.PlotArea.Center.X + r * Math.Cos(angle), model.PlotArea.Center.Y + r * Math.Sin(angle))
         End Select
+    End Function
+
+    ''' <summary>The colour that the chart window paints where item k is drawn.</summary>
+    Private Shared Function PaintedAt(ByVal f As FChart, ByVal k As Integer) As OxyColor
+        Dim p As ScreenPoint = ItemPoint(f, k)
+        Using b As New Bitmap(f.Plot1.Width, f.Plot1.Height)
+            f.Plot1.DrawToBitmap(b, New Rectangle(0, 0, b.Width, b.Height))
+            Dim c As Color = b.GetPixel(CInt(p.X), CInt(p.Y))
+            Return OxyColor.FromArgb(c.A, c.R, c.G, c.B)
+        End Using
     End Function
 
     ''' <summary>The pointer moved to p on the chart, then a double click (Plot1's MouseMove and DoubleClick).</summary>
