@@ -487,4 +487,18 @@ Public Class UserContentJobTests
             mdi.Dispose()
         End Using
     End Sub
+
+    ' A search that hits a note in a folder of My Notes (Clinic\Ideas) lists it under its folder.
+    <Fact>
+    Public Sub MyNotes_ANoteInAFolder_IsListedByASearch()
+        Using answers As New DialogAnswers
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            Assert.True(SearchAllBooks("compare"))
+            Dim notes As TreeNode = fDRAVIRIO.TvwMMSearch.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "My Notes")
+            Dim folder As TreeNode = Assert.Single(notes.Nodes.Cast(Of TreeNode)())
+            Assert.Equal("My Notes\Clinic\Ideas", Assert.Single(folder.Nodes.Cast(Of TreeNode)()).FullPath)
+            Assert.Empty(answers.Messages)
+            mdi.Dispose()
+        End Using
+    End Sub
 End Class

@@ -775,9 +775,9 @@ Partial Module modSearch
                                     For Each MyFolder As String In MyFolders
                                         'Check of the datefile is in the folder and if so, save only the name of the folder the file is located in.
                                         If File.Exists(MyFolder & "\" & aAddFiles(1)) = True Then
-                                            ' Removing the parent path and separator leaves only
-                                            ' the folder name in front of the file name.
-                                            lstAddFiles.Add(MyFolder.Replace(IO.Path.GetDirectoryName(MyFolder) & Path.DirectorySeparatorChar, "") & "\" & aAddFiles(1), aAddFiles(0))
+                                            ' Only the folder's name goes in front of the file
+                                            ' name (Mono's path ends it in "My Notes\/folder").
+                                            lstAddFiles.Add(Path.GetFileName(MyFolder) & "\" & aAddFiles(1), aAddFiles(0))
                                         End If
                                     Next
                                 End If
