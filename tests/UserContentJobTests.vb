@@ -149,7 +149,7 @@ Public Class UserContentJobTests
                                                     ' Delete Rx with no remedy chosen does nothing.
                                                     m.Button1.PerformClick()
                                                     m.TxtRubric.Text = rubrics.Dequeue()
-                                                    For Each sRem As String In {"Calx-v", "Lac-v"}
+                                                    For Each sRem As String In {"Apis-c", "Lac-v"}
                                                         m.LstRemedy.ClearSelected()
                                                         m.LstRemedy.SelectedItem = sRem
                                                         m.CmdAddlst.PerformClick()
@@ -160,13 +160,42 @@ Public Class UserContentJobTests
                                                 End Sub
             fDRAVIRIO.MnuMyRep.PerformClick()
             mdi = TestApp.RestartProgram(mdi)
-            ' A second rubric after the restart: the main window then shows My Repertory with both.
+            ' A second rubric after the restart, which shows Mind: the first keeps its Apis-c (next to
+            ' the Apis-c of the sample's last rubric, a duplicate to a check against Mind's rubrics);
+            ' the main window then shows My Repertory with both.
             fDRAVIRIO.MnuMyRep.PerformClick()
             Assert.Equal(38, nLoadedChapter)
             Dim s As Symptom = recSymptom.Single(Function(r) r.strRubric = "Craving; salt; evening")
-            Assert.Equal({10001, 30007}, Enumerable.Range(0, s.lCrossRef).Select(Function(j) GetRemedies(s.iNumRem, j, 38).iCodeRem).ToArray())
+            Assert.Equal({10006, 30007}, Enumerable.Range(0, s.lCrossRef).Select(Function(j) GetRemedies(s.iNumRem, j, 38).iCodeRem).ToArray())
             Assert.Contains(recSymptom, Function(r) r.strRubric = "Craving; sweets")
             Assert.Empty(Said(answers))
+            mdi.Dispose()
+        End Using
+    End Sub
+
+    ' FrmClip > My Repertory: the rubric marked in the clipboard, with its remedies and grades.
+    <Fact>
+    Public Sub MyRepertory_FromAClipboard_TakesTheRubricMarkedThere()
+        Using answers As New DialogAnswers
+            Dim user As New UserInput(answers)
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            fDRAVIRIO.Newcase(False, True)
+            fDRAVIRIO.CopyRubric(recSymptom, 0)
+            fDRAVIRIO.CopyRubric(recSymptom, 1)
+            fDRAVIRIO.MnuClipboards.MenuItems(0).PerformClick()
+            Dim shown As String = ""
+            user.Screens("FrmMyRepertory") = Sub(f)
+                                                    Dim m As FrmMyRepertory = CType(f, FrmMyRepertory)
+                                                    shown = m.TxtRubric.Text & "|" & Items(m.LstSelRemedy.Items) & "|" & Items(m.LstSelGrades.Items)
+                                                    m.CmdSave.PerformClick()
+                                                End Sub
+            ClipSymp(0, 1).bHighlight = True
+            Application.OpenForms.OfType(Of FrmClip)().First().MnuMyRep.PerformClick()
+            Assert.Equal("Anxiety; evening|Calx-v,Sep-al|2,1", shown)
+            Dim s As Symptom = recSymptom.Single(Function(r) r.strRubric = "Anxiety; evening")
+            Assert.Equal({20001, 10008}, Enumerable.Range(0, s.lCrossRef).Select(Function(j) GetRemedies(s.iNumRem, j, 38).iCodeRem).ToArray())
+            Assert.Empty(answers.Messages)
+            fDRAVIRIO.Newcase(False, True)
             mdi.Dispose()
         End Using
     End Sub
@@ -255,7 +284,7 @@ Public Class UserContentJobTests
                                                     m.CmdConnect.PerformClick()
                                                     m.Close()
                                                 End Sub
-            MarkMindRubric(4)
+            MarkMindRubric(0)
             fDRAVIRIO.MnuConnections.PerformClick()
 
             mdi = TestApp.RestartProgram(mdi)
@@ -265,9 +294,11 @@ Public Class UserContentJobTests
                                                     shown = Items(m.LstConnections.Items) & "|" & Items(m.LstSelConnections.Items)
                                                     m.Close()
                                                 End Sub
-            MarkMindRubric(4)
+            MarkMindRubric(0)
             fDRAVIRIO.MnuConnections.PerformClick()
             Assert.Equal("accompanied by,alternating with,followed by,Grief,Lymphatic|Grief,Lymphatic", shown)
+            ' Anxiety's words went to its own record: Anxiety; evening keeps its word.
+            Assert.Equal("followed by", acConnections.Single(Function(c) c.nIndex = 1).sConnection(0).TrimEnd(Chr(0), " "c))
             Assert.Empty(Said(answers))
             mdi.Dispose()
         End Using

@@ -45,9 +45,8 @@ Friend Class FrmConnections
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 		
 		For n = 0 To acConnections.GetUpperBound(0)
-			' Case-insensitive substring match: the first record whose rubric contains sRubric is
-			' the one updated.
-			If InStr(acConnections(n).strRubric.ToUpper, sRubric.ToUpper, CompareMethod.Text) > 0 Then
+			' The rubric's record is the one with its nIndex, as Load finds it.
+			If acConnections(n).nIndex = nIndex Then
 				bExist = True
 				Exit For
 			End If

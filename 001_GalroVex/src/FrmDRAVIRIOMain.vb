@@ -1856,9 +1856,19 @@ Public Class FrmDRAVIRIOMain
         ShowMyRepertory(True, nCurrentClip)
     End Sub
 
-    ''' <summary>My Repertory, for the rubrics of a clipboard (FrmClip calls it).</summary>
+    ''' <summary>
+    ''' My Repertory, for the rubric marked in a clipboard (FrmClip calls it), else a new one. The
+    ''' program stands at chapter 38 while it is edited, as LoadmyRepData takes it to: it checks the
+    ''' remedies it reads against the rubrics loaded, and sets nLoadedChapter to 38.
+    ''' </summary>
     Friend Sub ShowMyRepertory(ByVal bShow As Boolean, ByVal clipindex As Integer)
-        Dim f As New FrmMyRepertory With {.ClipIndex = clipindex, .nIndex = -1, .bEdit = False, .sSource = "CB"}
+        Dim i As Integer = -1
+        For j As Integer = 0 To ClipSymp.GetUpperBound(1)
+            If ClipSymp(clipindex, j).bHighlight Then i = j : Exit For
+        Next
+        Dim f As New FrmMyRepertory With {.ClipIndex = clipindex, .nIndex = i, .bEdit = False, .sSource = If(i < 0, "CB", "frmClip")}
+        If i >= 0 Then f.TxtRubric.Text = ClipSymp(clipindex, i).strRubric
+        If bShow AndAlso nLoadedChapter <> 38 Then LoadDisplay(38)
         If bShow Then ShowDialogScreen(f) Else f.Dispose()
         If nLoadedChapter = 38 Then LoadDisplay(38)
     End Sub
