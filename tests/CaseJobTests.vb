@@ -303,6 +303,7 @@ Public Class CaseJobTests
             Windows.Forms.Clipboard.SetText("Mind;Anxiety;night:2Lil-n.,Ros-m." & vbCr & vbLf & "Head;Pain;forehead (left):Calx-v.,Xyz.")
             Prop(Of ToolStripButton)(c, "TsbImport").PerformClick()
             Assert.Equal({"Select a case to import.", "Case imported."}, answers.Messages)
+            Assert.True(fDRAVIRIO.TsddRepertorise.Enabled)
             Assert.Equal({"Anxiety; night", "Pain; forehead"}, Clipboard0())
             Assert.Equal({"Mind", "Head"}, {ClipData(0, 0).Chapter, ClipData(0, 1).Chapter})
             ' Each rubric's remedies (weight * 10000 + number) from Firstrem to Lastrem; Xyz is unknown.
@@ -346,8 +347,9 @@ Public Class CaseJobTests
             File.Delete(sLog)
             fDRAVIRIO.TsbMM.PerformClick()
             Pick(fCase.LvPatient, "Muster")
+            ' The visit's notes, shorter than the clipboard's list that Tempfile.txt held: none of that is left.
             Answer(Of FrmCVConsultation)(answers, Sub(v)
-                                                      v.PnlWidget.Controls.OfType(Of RichTextBoxEx)().Single().Text = "Headache since March"
+                                                      v.PnlWidget.Controls.OfType(Of RichTextBoxEx)().Single().Text = "Headache"
                                                       v.BtnSaveVisit.PerformClick()
                                                   End Sub)
             fCase.BtnEditConsultation.PerformClick()
@@ -356,7 +358,7 @@ Public Class CaseJobTests
                                                       v.Close()
                                                   End Sub)
             fCase.BtnEditConsultation.PerformClick()
-            Assert.Equal({"Families /f:" & ApplicationFolder & "Tempfile.txt", "Headache since March", ""}, File.ReadAllLines(sLog))
+            Assert.Equal({"Families /f:" & ApplicationFolder & "Tempfile.txt", "Headache", ""}, File.ReadAllLines(sLog))
             Assert.Equal({"Families not found."}, answers.Messages)
             fCase.Close()
         End Using

@@ -438,6 +438,11 @@ err_GetFirstandLastRecord:
 
             Dim sTempFileName As String = ApplicationFolder & "Tempfile.txt"
 
+            ' Binary mode doesn't truncate: an earlier, longer file goes first, as FrmClip does.
+            Try
+                File.Delete(sTempFileName)
+            Catch
+            End Try
             FileOpen(iFam, sTempFileName, OpenMode.Binary)
             FilePut(iFam, s)
             FileClose(iFam)

@@ -175,6 +175,7 @@ Module modImport
             Next
             ' Puts Remedy back in its usual order for the rest of the program.
             Remedy.Sort(New ClsCompare.RLSorter)
+            fDRAVIRIO.TsddRepertorise.Enabled = True
             MessageBox.Show(GetLocalString("Case imported."))
         Else
             MessageBox.Show(GetLocalString("Select a case to import."))
