@@ -181,6 +181,39 @@ Public Class CaseJobTests
         End Using
     End Sub
 
+    ' J29: a visit listed in the main window's Visits pane opens by Enter or a double click as the
+    ' case manager opens one: the patient and the visit selected, its View/Edit; the repertorised
+    ' visit keeps its case file. Once the patient is deleted there, the pane lists nothing.
+    <Fact>
+    Public Sub VisitsPane_OpensTheVisitChosen_AndEmptiesOnceItsPatientIsDeleted()
+        Using mdi As MDIForm = Program(), answers As New DialogAnswers
+            fDRAVIRIO.TsbMM.PerformClick()
+            Pick(fCase.LvPatient, "Testperson")
+            Answer(Of FrmCVConsultation)(answers, Sub(c) c.BtnRepertorise.PerformClick())
+            fCase.BtnEditConsultation.PerformClick()
+            Dim sCase As String = CStr(Row("SELECT * FROM [Current Patient];")("Rep File Name"))
+            Assert.Equal(2, fDRAVIRIO.LstVisits.Items.Count)
+            Dim opened As New List(Of String)
+            Answer(Of FrmCVConsultation)(answers, Sub(c)
+                                                      opened.Add(c.CurrentID & " " & fCase.LvPatient.SelectedItems(0).Text & " " & CStr(fCase.LvConsultation.SelectedItems(0).Tag))
+                                                      c.Close()
+                                                  End Sub)
+            fDRAVIRIO.LstVisits.SelectedIndex = 1
+            ProgramCopy.Invoke(fDRAVIRIO, "LstVisits_Open", fDRAVIRIO.LstVisits, New KeyEventArgs(Keys.Enter))
+            Assert.Equal(sCase, Row("SELECT * FROM Consultation WHERE [Unique Id]=2;")("Repertorisation File Name"))
+            fDRAVIRIO.LstVisits.SelectedIndex = 0
+            ProgramCopy.Invoke(fDRAVIRIO, "LstVisits_Open", fDRAVIRIO.LstVisits, EventArgs.Empty)
+            Assert.Equal({"2 Testperson 2", "1 Testperson 1"}, opened)
+            Assert.True(fCase.Visible)
+
+            answers.Answer = "Yes"
+            fCase.BtnDeletePatient.PerformClick()
+            fCase.Close()
+            Assert.Empty(fDRAVIRIO.LstVisits.Items)
+            Assert.Equal({"Are you sure you want to delete TESTPERSON from database"}, answers.Messages)
+        End Using
+    End Sub
+
     ' J29: a remedy, potency or frequency typed into a visit that its list lacks is asked about
     ' (FrmMessage): a new potency or frequency is added to its table on Yes and kept out, with the
     ' focus left in the box, on No; an unknown remedy is added on No and, on Yes, looked for among

@@ -1435,9 +1435,13 @@ Public Class FrmDRAVIRIOMain
         RebuildBackMenu()
     End Sub
 
+    ''' <summary>The ids of the visits that LstVisits lists, in its order.</summary>
+    Private ReadOnly anPnlVisits As New List(Of Integer)
+
     ''' <summary>The visits of the patient in PnlVisits.Tag ("patient|visit"), from cases.mdb.</summary>
     Friend Sub LoadPnlVisits()
         LstVisits.Items.Clear()
+        anPnlVisits.Clear()
         TabVisits.Enabled = True
         If IsNothing(PnlVisits.Tag) Then Exit Sub
         Dim p() As String = CStr(PnlVisits.Tag).Split("|"c)
@@ -1449,11 +1453,57 @@ Public Class FrmDRAVIRIOMain
                 Call New OleDbDataAdapter(cmd).Fill(dt)
                 For Each r As DataRow In dt.Rows
                     LstVisits.Items.Add(NulltoBlank(r("Date")) & " " & NulltoBlank(r("Time")))
+                    anPnlVisits.Add(CInt(r("Unique Id")))
                 Next
             End Using
         Catch ex As Exception
             LstVisits.Items.Add(ex.Message)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A visit of the pane (double-click or Enter) shown as the case manager shows the visit that
+    ''' it takes up again (ReActivate, from [Current Patient]): the patient and the visit selected,
+    ''' its View/Edit. The row of a repertorised visit stays when that visit is chosen (ReActivate
+    ''' keeps its case file); else the row names the visit chosen.
+    ''' </summary>
+    Private Sub LstVisits_Open(ByVal sender As Object, ByVal e As EventArgs) Handles LstVisits.DoubleClick, LstVisits.KeyDown
+        If TypeOf e Is KeyEventArgs AndAlso CType(e, KeyEventArgs).KeyCode <> Keys.Enter Then Exit Sub
+        Dim i As Integer = LstVisits.SelectedIndex
+        If i < 0 OrElse i >= anPnlVisits.Count Then Exit Sub
+        Try
+            Using conn As New OleDbConnection("Data Source=""" & sDataBaseFolder & "cases.mdb"";Provider=""Microsoft.Jet.OLEDB.4.0"";")
+                conn.Open()
+                Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM [Current Patient] WHERE [Visit Unique ID]=?;", conn)
+                cmd.Parameters.AddWithValue("?", anPnlVisits(i))
+                If CInt(cmd.ExecuteScalar()) = 0 Then
+                    Call New OleDbCommand("DELETE FROM [Current Patient];", conn).ExecuteNonQuery()
+                    cmd = New OleDbCommand("INSERT INTO [Current Patient] ([Patient Unique ID], [Visit Unique ID]) VALUES (?, ?);", conn)
+                    cmd.Parameters.AddWithValue("?", CInt(Val(CStr(PnlVisits.Tag).Split("|"c)(0))))
+                    cmd.Parameters.AddWithValue("?", anPnlVisits(i))
+                    cmd.ExecuteNonQuery()
+                End If
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Exit Sub
+        End Try
+        fCase.bShowingRepChart = False
+        ShowScreen(fCase)
+        WatchCaseManager()
+        fCase.ReActivate(Nothing)
+    End Sub
+
+    ''' <summary>The visits pane is loaded again when the case manager is left or hidden: its patients and visits may have changed.</summary>
+    Private Sub WatchCaseManager()
+        RemoveHandler fCase.Deactivate, AddressOf CaseManager_Left
+        AddHandler fCase.Deactivate, AddressOf CaseManager_Left
+        RemoveHandler fCase.VisibleChanged, AddressOf CaseManager_Left
+        AddHandler fCase.VisibleChanged, AddressOf CaseManager_Left
+    End Sub
+
+    Private Sub CaseManager_Left(ByVal sender As Object, ByVal e As EventArgs)
+        If PnlVisits.Tag IsNot Nothing Then LoadPnlVisits()
     End Sub
 
 #End Region
@@ -1728,6 +1778,7 @@ Public Class FrmDRAVIRIOMain
             fCase.ReActivate(Nothing)
         End If
         ShowScreen(fCase)
+        WatchCaseManager()
     End Sub
 
     Private Sub MnuBackup_Click(sender As Object, e As EventArgs) Handles MnuBackup.Click
