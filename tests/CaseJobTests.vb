@@ -181,6 +181,39 @@ Public Class CaseJobTests
         End Using
     End Sub
 
+    ' J29: a visit listed in the main window's Visits pane opens by Enter or a double click as the
+    ' case manager opens one: the patient and the visit selected, its View/Edit; the repertorised
+    ' visit keeps its case file. Once the patient is deleted there, the pane lists nothing.
+    <Fact>
+    Public Sub VisitsPane_OpensTheVisitChosen_AndEmptiesOnceItsPatientIsDeleted()
+        Using mdi As MDIForm = Program(), answers As New DialogAnswers
+            fDRAVIRIO.TsbMM.PerformClick()
+            Pick(fCase.LvPatient, "Testperson")
+            Answer(Of FrmCVConsultation)(answers, Sub(c) c.BtnRepertorise.PerformClick())
+            fCase.BtnEditConsultation.PerformClick()
+            Dim sCase As String = CStr(Row("SELECT * FROM [Current Patient];")("Rep File Name"))
+            Assert.Equal(2, fDRAVIRIO.LstVisits.Items.Count)
+            Dim opened As New List(Of String)
+            Answer(Of FrmCVConsultation)(answers, Sub(c)
+                                                      opened.Add(c.CurrentID & " " & fCase.LvPatient.SelectedItems(0).Text & " " & CStr(fCase.LvConsultation.SelectedItems(0).Tag))
+                                                      c.Close()
+                                                  End Sub)
+            fDRAVIRIO.LstVisits.SelectedIndex = 1
+            ProgramCopy.Invoke(fDRAVIRIO, "LstVisits_Open", fDRAVIRIO.LstVisits, New KeyEventArgs(Keys.Enter))
+            Assert.Equal(sCase, Row("SELECT * FROM Consultation WHERE [Unique Id]=2;")("Repertorisation File Name"))
+            fDRAVIRIO.LstVisits.SelectedIndex = 0
+            ProgramCopy.Invoke(fDRAVIRIO, "LstVisits_Open", fDRAVIRIO.LstVisits, EventArgs.Empty)
+            Assert.Equal({"2 Testperson 2", "1 Testperson 1"}, opened)
+            Assert.True(fCase.Visible)
+
+            answers.Answer = "Yes"
+            fCase.BtnDeletePatient.PerformClick()
+            fCase.Close()
+            Assert.Empty(fDRAVIRIO.LstVisits.Items)
+            Assert.Equal({"Are you sure you want to delete TESTPERSON from database"}, answers.Messages)
+        End Using
+    End Sub
+
     ' J29: a remedy, potency or frequency typed into a visit that its list lacks is asked about
     ' (FrmMessage): a new potency or frequency is added to its table on Yes and kept out, with the
     ' focus left in the box, on No; an unknown remedy is added on No and, on Yes, looked for among
@@ -303,6 +336,7 @@ Public Class CaseJobTests
             Windows.Forms.Clipboard.SetText("Mind;Anxiety;night:2Lil-n.,Ros-m." & vbCr & vbLf & "Head;Pain;forehead (left):Calx-v.,Xyz.")
             Prop(Of ToolStripButton)(c, "TsbImport").PerformClick()
             Assert.Equal({"Select a case to import.", "Case imported."}, answers.Messages)
+            Assert.True(fDRAVIRIO.TsddRepertorise.Enabled)
             Assert.Equal({"Anxiety; night", "Pain; forehead"}, Clipboard0())
             Assert.Equal({"Mind", "Head"}, {ClipData(0, 0).Chapter, ClipData(0, 1).Chapter})
             ' Each rubric's remedies (weight * 10000 + number) from Firstrem to Lastrem; Xyz is unknown.
@@ -346,8 +380,9 @@ Public Class CaseJobTests
             File.Delete(sLog)
             fDRAVIRIO.TsbMM.PerformClick()
             Pick(fCase.LvPatient, "Muster")
+            ' The visit's notes, shorter than the clipboard's list that Tempfile.txt held: none of that is left.
             Answer(Of FrmCVConsultation)(answers, Sub(v)
-                                                      v.PnlWidget.Controls.OfType(Of RichTextBoxEx)().Single().Text = "Headache since March"
+                                                      v.PnlWidget.Controls.OfType(Of RichTextBoxEx)().Single().Text = "Headache"
                                                       v.BtnSaveVisit.PerformClick()
                                                   End Sub)
             fCase.BtnEditConsultation.PerformClick()
@@ -356,7 +391,7 @@ Public Class CaseJobTests
                                                       v.Close()
                                                   End Sub)
             fCase.BtnEditConsultation.PerformClick()
-            Assert.Equal({"Families /f:" & ApplicationFolder & "Tempfile.txt", "Headache since March", ""}, File.ReadAllLines(sLog))
+            Assert.Equal({"Families /f:" & ApplicationFolder & "Tempfile.txt", "Headache", ""}, File.ReadAllLines(sLog))
             Assert.Equal({"Families not found."}, answers.Messages)
             fCase.Close()
         End Using
