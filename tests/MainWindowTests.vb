@@ -167,7 +167,7 @@ Public Class MainWindowTests
     Public Shared ReadOnly Screens As New TheoryData(Of String, String) From {
         {"MnuSearch", "FrmSearch"}, {"MnuQSearch", "FrmQSearch"}, {"MnuFind", "FrmFind"},
         {"MnuStrSrch", "FrmStrSrch"}, {"MnuBCFind", "FrmBCFind"}, {"MnuRemSrch", "FrmRemSrch"},
-        {"MnuAuthorSearch", "FrmAuthorSearch"}, {"MnuMMBooks", "FrmMMBooks"},
+        {"MnuAuthorSearch", "FrmAuthorSearch"},
         {"MnuCaseManager", "FrmCVMain"}, {"MnuBackup", "FrmBackup"},
         {"MnuUserRubric", "FrmUserRubric"}, {"MnuMyRep", "FrmMyRepertory"}, {"MnuConnections", "FrmConnections"},
         {"MnuInsight", "FrmInsight"}, {"MnuPolarity", "FrmPolarity"}, {"MnuKFilter", "FrmKFilter"},

@@ -97,6 +97,12 @@ Public Class SearchJobTests
         Assert.Equal({"Pain", "Pain; knee", "Pain; knee; walking agg."}, Shown())
         Assert.Equal("Practical, Extremities", fDRAVIRIO.SRepLabel.Text)
         fDRAVIRIO.PicDisplay.Refresh()
+
+        ' The first book with hits is the one shown ("knee": Practical only).
+        OpenSearch(0)
+        Assert.Empty(Search("knee"))
+        Assert.Equal("Practical, Extremities", fDRAVIRIO.SRepLabel.Text)
+        Assert.Equal({"Pain; knee", "Pain; knee; walking agg."}, Shown())
     End Sub
 
     ' J4: themes and My Connections (the rubrics marked with them), and remedies by family,
@@ -138,12 +144,27 @@ Public Class SearchJobTests
         OpenSearch(1).ChkAutoCombine.Checked = True
         Assert.Empty(Search("fear"))
         Assert.True(fDRAVIRIO.TvwMMSearch.Visible)
+        Assert.False(fDRAVIRIO.TreeView5.Visible) ' the empty repertory tree isn't laid over it
         Assert.Contains("Fear that something will happen", fDRAVIRIO.RtbMM2.Text)
         fDRAVIRIO.TvwMMSearch.SelectedNode = fDRAVIRIO.TvwMMSearch.Nodes(1)
         Assert.Equal("Sample Materia Medica:Calx Viridis,Lilium Nocturnum;Sample Provings:Apis Caerulea,Lac Vulpinum", ResultTree())
         Assert.Equal("fear", ClipSymp(0, 0).strRubric.TrimEnd()) ' the search text, one line
         Assert.Equal({10001, 10003, 10006, 10007}, FirstClipboard()) ' Calx-v, Lil-n, Apis-c, Lac-v
         fSrch.ChkAutoCombine.Checked = False
+    End Sub
+
+    ' J4: materia medica results by remedy; a remedy shows its chapter.
+    <Fact>
+    Public Sub SearchDialog_MateriaMedicaByRemedy_ShowsTheRemedysChapter()
+        OpenSearch(1).RbDisplayRemedy.Checked = True
+        Try
+            Assert.Empty(Search("night"))
+            Assert.Equal("Ferrum roseum:Ferrum roseum;Lac vulpinum:Lac vulpinum;Lilium nocturnum:Lilium nocturnum", ResultTree())
+            fDRAVIRIO.TvwMMSearch.SelectedNode = fDRAVIRIO.TvwMMSearch.Nodes(1)
+            Assert.Contains("Cramps in the calves at night", fDRAVIRIO.RtbMM2.Text)
+        Finally
+            fSrch.RbDisplayBook.Checked = True
+        End Try
     End Sub
 
     ' J5: quick search in the book of the selected chapter; a word of fewer than 3 letters is
@@ -176,19 +197,51 @@ Public Class SearchJobTests
 
     ' J8: the rubric of the search results searched again in the displayed chapter, the book or all
     ' books and combined into the first clipboard, with the grades the dialog asks for; a repertory
-    ' search ("of": Combined Mind and Sleep, Practical Mind) or a materia medica one ("fear"). A
-    ' rubric without a name adds nothing.
+    ' search ("of": Combined Mind and Sleep, Practical Mind) or a materia medica one ("fear";
+    ' "night" shows Ferrum roseum first). A rubric without a name adds nothing; with "only remedies
+    ' in all rubrics" the remedies common to the rubrics, or to the books of materia medica.
     <Theory>
     <InlineData(0, "of", "of", "OptCurrent", "OptGrade1", New Integer() {10003, 10007})>
     <InlineData(0, "of", "of", "OptRepertory", "OptLow", New Integer() {10003, 20004, 10006, 20007})>
     <InlineData(0, "of", "of", "OptAll", "OptHigh", New Integer() {10001, 10003, 20004, 10006, 30007})>
     <InlineData(0, "of", "", "OptAll", "OptHigh", New Integer() {})>
+    <InlineData(0, "anxiety evening", "anxiety evening", "OptAll+OptCommRemedy", "OptHigh", New Integer() {20001})>
     <InlineData(1, "fear", "fear", "OptRepertory", "", New Integer() {10001, 10003})>
     <InlineData(1, "fear", "fear", "OptAll", "", New Integer() {10001, 10003, 10006, 10007})>
+    <InlineData(1, "night", "night", "OptCurrent", "", New Integer() {10002})>
+    <InlineData(1, "night", "night", "OptAll+OptCommRemedy", "", New Integer() {})>
     Public Sub CombineSearchResults_PutsTheRemediesOfTheScopeIntoAClipboard(ByVal nTab As Integer, ByVal sSearch As String, ByVal sRubric As String, ByVal sScope As String, ByVal sGrade As String, ByVal anRemedies As Integer())
         OpenSearch(nTab)
         Assert.Empty(Search(sSearch))
         fPr = Nothing ' as in a session that has shown no progress yet
+        Assert.Equal(sSearch, Combine(sRubric, sScope, sGrade))
+        Assert.True(mdi.Enabled AndAlso fSrch.Enabled, "the windows stay usable after the dialog")
+        Assert.Equal(If(sRubric = "", Nothing, sRubric), ClipSymp(0, 0).strRubric)
+        Assert.Equal(anRemedies, FirstClipboard())
+    End Sub
+
+    ' J8: materia medica results combined into a default clipboard other than the first: the
+    ' rubric goes to it and to the first clipboard, named after the book.
+    <Fact>
+    Public Sub CombineSearchResults_OfMateriaMedica_IntoAnotherDefaultClipboard()
+        OpenSearch(1)
+        Assert.Empty(Search("night"))
+        fDRAVIRIO.aCPHL.Add("CB3")
+        Try
+            Combine("night", "OptAll", "")
+        Finally
+            fDRAVIRIO.aCPHL.Clear()
+        End Try
+        Assert.Equal("night", ClipSymp(3, 0).strRubric)
+        Assert.Equal("night", ClipSymp(0, 0).strRubric)
+        Assert.Equal("Sample Materia Medica", ClipData(0, 0).Book)
+    End Sub
+
+    ''' <summary>
+    ''' Search > Combine, answering its dialog (FrmCboRubric) with the rubric, the options checked
+    ''' ("+" between them) and the grade; returns the rubric the dialog offered.
+    ''' </summary>
+    Private Shared Function Combine(ByVal sRubric As String, ByVal sOptions As String, ByVal sGrade As String) As String
         Dim sOffered As String = Nothing
         Using answers As New DialogAnswers
             answers.FormAnswer = Function(f)
@@ -196,7 +249,10 @@ Public Class SearchJobTests
                                      If c Is Nothing Then Return False
                                      sOffered = c.TxtRubric.Text
                                      c.TxtRubric.Text = sRubric
-                                     CType(GetType(FrmCboRubric).GetProperty(sScope).GetValue(c), RadioButton).Checked = True
+                                     c.OptAllRemedy.Checked = True
+                                     For Each sOption As String In sOptions.Split("+"c)
+                                         CType(GetType(FrmCboRubric).GetProperty(sOption).GetValue(c), RadioButton).Checked = True
+                                     Next
                                      If sGrade.Length > 0 Then CType(GetType(FrmCboRubric).GetProperty(sGrade).GetValue(c), RadioButton).Checked = True
                                      c.CmdOK.PerformClick()
                                      Return True
@@ -204,11 +260,8 @@ Public Class SearchJobTests
             fDRAVIRIO.MnuCopySearch.PerformClick()
             Assert.Empty(answers.Messages)
         End Using
-        Assert.Equal(sSearch, sOffered)
-        Assert.True(mdi.Enabled AndAlso fSrch.Enabled, "the windows stay usable after the dialog")
-        Assert.Equal(If(sRubric = "", Nothing, sRubric), ClipSymp(0, 0).strRubric)
-        Assert.Equal(anRemedies, FirstClipboard())
-    End Sub
+        Return sOffered
+    End Function
 
     ' J20: the rubrics of a chapter with remedies by an author, and the list saved; with no author
     ' chosen the search asks for one.

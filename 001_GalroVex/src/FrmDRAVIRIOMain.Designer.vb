@@ -38,7 +38,6 @@ Partial Class FrmDRAVIRIOMain
     Friend WithEvents MnuBkFind As MenuItem
     Friend WithEvents MnuRemSrch As MenuItem
     Friend WithEvents MnuAuthorSearch As MenuItem
-    Friend WithEvents MnuMMBooks As MenuItem
     Friend WithEvents MnuCase As MenuItem
     Friend WithEvents MnuClipboards As MenuItem
     Friend WithEvents MnuRepertorise As MenuItem
@@ -154,7 +153,6 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuBkFind = New MenuItem()
         Me.MnuRemSrch = New MenuItem()
         Me.MnuAuthorSearch = New MenuItem()
-        Me.MnuMMBooks = New MenuItem()
         Me.MnuCase = New MenuItem()
         Me.MnuClipboards = New MenuItem()
         Me.MnuRepertorise = New MenuItem()
@@ -269,7 +267,7 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuUndo.Enabled = False
         Me.MnuRBBack.Text = "&Back to"
         Me.MnuSearchTop.Text = "&Search"
-        Me.MnuSearchTop.MenuItems.AddRange(New MenuItem() {Me.MnuSearch, Me.MnuQSearch, Me.MnuCopySearch, Me.MnuFind, Me.MnuStrSrch, Me.MnuBCFind, Me.MnuBkFind, New MenuItem("-"), Me.MnuRemSrch, Me.MnuAuthorSearch, Me.MnuMMBooks})
+        Me.MnuSearchTop.MenuItems.AddRange(New MenuItem() {Me.MnuSearch, Me.MnuQSearch, Me.MnuCopySearch, Me.MnuFind, Me.MnuStrSrch, Me.MnuBCFind, Me.MnuBkFind, New MenuItem("-"), Me.MnuRemSrch, Me.MnuAuthorSearch})
         Me.MnuSearch.Text = "&Search..."
         Me.MnuSearch.Shortcut = Shortcut.F3
         Me.MnuQSearch.Text = "&Quick search..."
@@ -282,7 +280,6 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuBkFind.Text = "Go to &book..."
         Me.MnuRemSrch.Text = "&Remedy search and compare..."
         Me.MnuAuthorSearch.Text = "&Author search..."
-        Me.MnuMMBooks.Text = "&Materia medica books..."
         Me.MnuCase.Text = "&Case"
         Me.MnuCase.MenuItems.AddRange(New MenuItem() {Me.MnuClipboards, Me.MnuRepertorise, Me.MnuMultiAn})
         Me.MnuClipboards.Text = "&Clipboards"

@@ -163,7 +163,7 @@ Public Class FrmDRAVIRIOMain
                     If TreeView4.GetNodeCount(False) = 0 Then LoadBooks(4, False)
                 Case 5
                     TvwMMSearch.Visible = (srchIndex = 2 OrElse srchIndex = 4)
-                    TreeView5.Visible = Not TvwMMSearch.Visible
+                    TreeView5.Visible = Not (srchIndex = 2 OrElse srchIndex = 4)
                     If srchIndex = 1 Then SetScroll(SrchSymp)
                 Case 6
                     If TreeView6.GetNodeCount(False) = 0 Then LoadBooks(6, False)
@@ -1209,7 +1209,8 @@ Public Class FrmDRAVIRIOMain
     ''' <summary>
     ''' A node of the materia medica search results. Tags are "book;code;prefix;order;name;..." (a
     ''' note of My Notes has -1 as its code). A book opens onto the chapters the search found
-    ''' (srchLookup); a chapter or a note shows its text in RtbMM2.
+    ''' (srchLookup); a chapter or a note shows its text in RtbMM2. Results by remedy are tagged
+    ''' with the remedy's name.
     ''' </summary>
     Friend Sub TvwMMSearch_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TvwMMSearch.AfterSelect
         If e Is Nothing OrElse e.Node Is Nothing OrElse e.Node.Tag Is Nothing Then Exit Sub
@@ -1246,6 +1247,15 @@ Public Class FrmDRAVIRIOMain
                     Dim d As New MMData With {.Book = f(0), .Bookcode = nBook, .MMFP = f(2), .ChapterNumber = CInt(Val(f(5)))}
                     LoadMMChapter(d, RtbMM2, f(0) & ": " & e.Node.Text)
                 End If
+            ElseIf f.Length = 1 Then
+                ' Results by remedy: the tag is the remedy's name, and its first hit names the
+                ' book and chapter.
+                For Each sl As SLU In srchLookup
+                    If sl.sWord <> f(0) Then Continue For
+                    Dim dvBooks As New DataView(ReadTable("SELECT * FROM Books;")) With {.RowFilter = "[Book Code] = " & sl.nBk}
+                    If dvBooks.Count > 0 Then LoadMMChapter(New MMData With {.Book = CStr(dvBooks(0)("Book Name")), .Bookcode = sl.nBk, .MMFP = NulltoBlank(dvBooks(0)("MatMedFilePrefix")), .ChapterNumber = sl.nCh}, RtbMM2, dvBooks(0)("Book Name") & ": " & f(0))
+                    Exit For
+                Next
             End If
         Catch ex As Exception
             RtbMM2.Text = ex.Message
@@ -1827,10 +1837,6 @@ Public Class FrmDRAVIRIOMain
 
     Private Sub MnuAuthorSearch_Click(sender As Object, e As EventArgs) Handles MnuAuthorSearch.Click
         ShowNew(New FrmAuthorSearch)
-    End Sub
-
-    Private Sub MnuMMBooks_Click(sender As Object, e As EventArgs) Handles MnuMMBooks.Click
-        ShowDialogScreen(New FrmMMBooks)
     End Sub
 
     ''' <summary>The rubric the user marked in the rubric pane, else the first one shown.</summary>

@@ -1012,10 +1012,10 @@ Partial Module modSearch
                 .Refresh()
 
                 ' With the "All" node first, it has no chapter children, so the first result is
-                ' highlighted instead. Otherwise the first chapter is selected and its click
+                ' highlighted instead. Otherwise the first chapter of the first book with hits is selected and its click
                 ' handler is called directly to show the rubrics.
                 If .GetNodeCount(False) > 0 Then
-                    .SelectedNode = .Nodes.Item(0)
+                    .SelectedNode = If(.Nodes.Cast(Of System.Windows.Forms.TreeNode)().FirstOrDefault(Function(b) Not bRepSearchByAll AndAlso b.GetNodeCount(False) > 0), .Nodes.Item(0))
                     .Refresh()
                     If .SelectedNode.GetNodeCount(False) > 0 Then
                         .SelectedNode = .SelectedNode.FirstNode

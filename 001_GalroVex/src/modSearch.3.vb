@@ -84,6 +84,8 @@ Partial Module modSearch
                 End If
                 For Each nStart In oStartByChapter
                     Index = nStart
+                    ' The remedies in every rubric so far, for "Include only remedies in all rubrics".
+                    Dim nCommon As New HashSet(Of Integer), nRubrics As Integer = 0
                     OldGrade = 1
                     oRepData = CType(fDRAVIRIO.TreeView5.SelectedNode.Tag, RepData)
                     If oRepData.ChapterCode = -1 Then
@@ -176,6 +178,7 @@ Partial Module modSearch
                                     ' so 5001234 belongs to chapter 5. Only entries of the chapter
                                     ' just loaded are read.
                                     If ((SrchSymp(i).lOrdRef \ 1000000) = oRepData.ChapterCode) Then
+                                        Dim nInRubric As New HashSet(Of Integer)
                                         For lCounter = 0 To SrchSymp(i).lCrossRef - 1
                                             RemData = GetRemedies(SrchSymp(i).iNumRem, lCounter, SrchSymp(i).lOrdRef \ 1000000, False)
                                             ' iCodeRem packs the grade above the remedy number, so
@@ -198,6 +201,7 @@ Partial Module modSearch
                                             End Select
                                             If bChoice Then
                                                 bChoice = asAuthEx.IndexOf(RemData.iCodeSrc) > -1
+                                                If Not bChoice Then nInRubric.Add(RemData.iCodeRem Mod 10000)
                                                 For iDrug = 0 To rgDrug.Count - 1
                                                     ' A remedy already gathered from another chapter is
                                                     ' never added twice; its grade is merged instead. A
@@ -224,6 +228,8 @@ Partial Module modSearch
                                                 If bChoice = False Then rgDrug.Add(RemData)
                                             End If
                                         Next
+                                        If nRubrics = 0 Then nCommon.UnionWith(nInRubric) Else nCommon.IntersectWith(nInRubric)
+                                        nRubrics += 1
                                     End If
                                 Next
                             End If
@@ -234,6 +240,7 @@ Partial Module modSearch
                         End If
                     Next
                     If Not IsNothing(fPr) Then fPr.Hide()
+                    If frmCbo.OptCommRemedy.Checked Then rgDrug = New ArrayList(rgDrug.Cast(Of Drug)().Where(Function(d) nCommon.Contains(d.iCodeRem Mod 10000)).ToArray())
                     ' With nGrade 0 every gathered remedy is reset to grade 1 (OldGrade), so 30123
                     ' becomes 10123; entries marked -1 are left as they are.
                     If nGrade = 0 Then
@@ -388,6 +395,7 @@ Partial Module modSearch
     Public Sub CopySearchMM(ByRef Index As Short)
         Dim strRubric As String
         Dim nOption As Integer
+        Dim bCommon As Boolean
         Dim frmCbo As New FrmCboRubric
         Try
             Dim sKeywords As String = fSrch.Text1.Text
@@ -409,10 +417,11 @@ Partial Module modSearch
             ElseIf frmCbo.OptAll.Checked Then
                 nOption = 2
             End If
+            bCommon = frmCbo.OptCommRemedy.Checked
             frmCbo.Close()
             frmCbo.Dispose()
             ' An empty rubric starts no search.
-            If strRubric.Length > 0 Then CopySearchMM2(strRubric, Index, nOption)
+            If strRubric.Length > 0 Then CopySearchMM2(strRubric, Index, nOption, bCommon)
         Catch
             ' Fichier non trouvé...
         End Try

@@ -13,9 +13,10 @@ Partial Module modSearch
     ''' Adds the remedies found by the materia medica search as one "Virtual Rubric" clipping in
     ''' each target clipboard. When the target is not clipboard 0, it also adds the same clipping to
     ''' the main clipboard. nGrade picks which search entries count: 2 means all, 1 means the
-    ''' selected book, 0 means the selected entry.
+    ''' selected book, 0 means the selected entry. bCommon keeps only the remedies found in every
+    ''' book.
     ''' </summary>
-    Public Sub CopySearchMM2(ByVal strSymName As String, ByVal index As Integer, ByVal nGrade As Integer)
+    Public Sub CopySearchMM2(ByVal strSymName As String, ByVal index As Integer, ByVal nGrade As Integer, Optional ByVal bCommon As Boolean = False)
         Dim secd As Short
         Dim secd0 As Short
 
@@ -60,6 +61,7 @@ Partial Module modSearch
             ' raises, and the outer Catch ends the whole run.
             For Each indx In sko
                 index = indx
+                Dim aBookRem As New List(Of Integer())
 
                 If fDRAVIRIO.picrowindex < 0 Then
                     fDRAVIRIO.picrowindex = 0
@@ -179,8 +181,8 @@ Partial Module modSearch
                         For z = 0 To srchLookup.Count - 1
                             stlu = srchLookup.Item(z)
                             ' For grade 1, highind is compared with the entry's book. For grade 0,
-                            ' it is compared with the entry's position.
-                            If nGrade = 2 Or (nGrade = 1 And stlu.nBk = highind) Or (nGrade = 0 And highind = z) Then
+                            ' the entry's remedy is compared with the selected remedy node's.
+                            If nGrade = 2 Or (nGrade = 1 And stlu.nBk = highind) Or (nGrade = 0 AndAlso stlu.sWord = CStr(.SelectedNode.Tag)) Then
                                 ' Double quotes become apostrophes before any name is matched.
                                 tm1 = stlu.sWord.Replace(Chr(34), Chr(39))
                                 ' Find needs an exact match on the sort key. Three forms are tried
@@ -238,6 +240,7 @@ Partial Module modSearch
                                         End If
                                     End If
                                 End If
+                                If nFound > -1 Then aBookRem.Add(New Integer() {stlu.nBk, v})
                             End If
                             If nPbar Then
                                 If z Mod ndiv = 0 Then
@@ -278,7 +281,8 @@ Partial Module modSearch
 
                         For z = 0 To srchLookup.Count - 1
                             stlu = srchLookup.Item(z)
-                            If nGrade = 2 Or (nGrade = 1 And stlu.nBk = highind) Or (nGrade = 0 And highind = z) Then
+                            ' For grade 0, a chapter node also compares the entry's chapter.
+                            If nGrade = 2 Or (nGrade = 1 And stlu.nBk = highind) Or (nGrade = 0 AndAlso stlu.nBk = highind AndAlso (.SelectedNode.Parent Is Nothing OrElse stlu.nCh = Val(.SelectedNode.Tag.split(";")(5)))) Then
                                 tm1 = stlu.sWord.Replace(Chr(34), Chr(39))
                                 nFound = RemView.Find(tm1) 'find it in rem names
                                 If nFound = -1 Then 'trim in rem names
@@ -321,6 +325,7 @@ Partial Module modSearch
                                         End If
                                     End If
                                 End If
+                                If nFound > -1 Then aBookRem.Add(New Integer() {stlu.nBk, v})
                             End If
                             If nPbar Then
                                 If z Mod ndiv = 0 Then
@@ -331,6 +336,8 @@ Partial Module modSearch
                         Next z
                     End If
                 End With
+                ' Common remedies only: each book's hits count as one rubric.
+                If bCommon Then coll1 = New ArrayList(coll1.Cast(Of modDeclare.Drug)().Where(Function(d) aBookRem.Select(Function(p) p(0)).Distinct().All(Function(b) aBookRem.Exists(Function(p) p(0) = b AndAlso p(1) = d.iCodeRem Mod 10000))).ToArray())
 
                 MoveToEndRem(coll1, 0, 0, 0)
 
@@ -404,14 +411,14 @@ Partial Module modSearch
                         ReDim Preserve ClipData(ClipData.GetUpperBound(0), secd0)
                     End If
                     ClipData(0, secd0).Counter = j + 1
-                    ' A ChapterNumber of -1 means the selected node is itself the book, so its own
-                    ' text is the book name.
-                    If CType(fDRAVIRIO.TreeView5.SelectedNode.Tag, MMData).ChapterNumber = -1 Then
-                        ClipData(0, secd0).Book = fDRAVIRIO.TreeView5.SelectedNode.Text
+                    ' A selected node without a parent is itself the book, so its own text is
+                    ' the book name.
+                    If fDRAVIRIO.TvwMMSearch.SelectedNode.Parent Is Nothing Then
+                        ClipData(0, secd0).Book = fDRAVIRIO.TvwMMSearch.SelectedNode.Text
                     Else
-                        ClipData(0, secd0).Book = fDRAVIRIO.TreeView5.SelectedNode.Parent.Text
+                        ClipData(0, secd0).Book = fDRAVIRIO.TvwMMSearch.SelectedNode.Parent.Text
                     End If
-                    ClipData(0, secd0).Chapter = fDRAVIRIO.TreeView5.SelectedNode.Text
+                    ClipData(0, secd0).Chapter = fDRAVIRIO.TvwMMSearch.SelectedNode.Text
                     secd0 = CShort(ClipData.GetUpperBound(1))
                     For j = 0 To ClipData.GetUpperBound(1)
                         If ClipData(0, j).Counter = 0 Then
