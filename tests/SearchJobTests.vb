@@ -144,7 +144,6 @@ Public Class SearchJobTests
         OpenSearch(1).ChkAutoCombine.Checked = True
         Assert.Empty(Search("fear"))
         Assert.True(fDRAVIRIO.TvwMMSearch.Visible)
-        Assert.False(fDRAVIRIO.TreeView5.Visible) ' the empty repertory tree isn't laid over it
         Assert.Contains("Fear that something will happen", fDRAVIRIO.RtbMM2.Text)
         fDRAVIRIO.TvwMMSearch.SelectedNode = fDRAVIRIO.TvwMMSearch.Nodes(1)
         Assert.Equal("Sample Materia Medica:Calx Viridis,Lilium Nocturnum;Sample Provings:Apis Caerulea,Lac Vulpinum", ResultTree())
@@ -153,15 +152,21 @@ Public Class SearchJobTests
         fSrch.ChkAutoCombine.Checked = False
     End Sub
 
-    ' J4: materia medica results by remedy; a remedy shows its chapter.
+    ' J4: materia medica results by remedy, searched with the main window on another tab; a remedy
+    ' shows its chapter.
     <Fact>
     Public Sub SearchDialog_MateriaMedicaByRemedy_ShowsTheRemedysChapter()
         OpenSearch(1).RbDisplayRemedy.Checked = True
+        fDRAVIRIO.BuildDisplay(1)
         Try
             Assert.Empty(Search("night"))
+            Assert.True(fDRAVIRIO.TvwMMSearch.Visible)
+            Assert.False(fDRAVIRIO.TreeView5.Visible) ' the empty repertory tree isn't laid over it
             Assert.Equal("Ferrum roseum:Ferrum roseum;Lac vulpinum:Lac vulpinum;Lilium nocturnum:Lilium nocturnum", ResultTree())
             fDRAVIRIO.TvwMMSearch.SelectedNode = fDRAVIRIO.TvwMMSearch.Nodes(1)
             Assert.Contains("Cramps in the calves at night", fDRAVIRIO.RtbMM2.Text)
+            Combine("night", "OptCurrent", "") ' the remedy shown
+            Assert.Equal({10007}, FirstClipboard())
         Finally
             fSrch.RbDisplayBook.Checked = True
         End Try
