@@ -1012,8 +1012,8 @@ Partial Module modSearch
                 .Refresh()
 
                 ' With the "All" node first, it has no chapter children, so the first result is
-                ' highlighted instead. Otherwise the first chapter of the first book with hits is selected and its click
-                ' handler is called directly to show the rubrics.
+                ' highlighted instead. Otherwise the first chapter of the first book with hits is
+                ' selected and its click handler is called directly to show the rubrics.
                 If .GetNodeCount(False) > 0 Then
                     .SelectedNode = If(.Nodes.Cast(Of System.Windows.Forms.TreeNode)().FirstOrDefault(Function(b) Not bRepSearchByAll AndAlso b.GetNodeCount(False) > 0), .Nodes.Item(0))
                     .Refresh()

@@ -281,7 +281,8 @@ Partial Module modSearch
 
                         For z = 0 To srchLookup.Count - 1
                             stlu = srchLookup.Item(z)
-                            ' For grade 0, a chapter node also compares the entry's chapter.
+                            ' For grade 0, the entry's book is compared with the selected node's, and
+                            ' for a chapter node its chapter too.
                             If nGrade = 2 Or (nGrade = 1 And stlu.nBk = highind) Or (nGrade = 0 AndAlso stlu.nBk = highind AndAlso (.SelectedNode.Parent Is Nothing OrElse stlu.nCh = Val(.SelectedNode.Tag.split(";")(5)))) Then
                                 tm1 = stlu.sWord.Replace(Chr(34), Chr(39))
                                 nFound = RemView.Find(tm1) 'find it in rem names
