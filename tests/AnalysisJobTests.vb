@@ -369,6 +369,24 @@ Public Class AnalysisJobTests
         End Using
     End Sub
 
+    ' Remedy mm opens the materia medica of the remedy chosen in the chart, whichever remedy the
+    ' main window's remedy page shows meanwhile.
+    <Fact>
+    Public Sub RemedyMM_IsOfTheRemedyChosenInTheChart()
+        Program()
+        Dim fc As FrmClip = Nothing
+        Dim fr As FrmRepert = Repertorised(fc)
+        Dim k As Integer = fr.assort.Where(Function(a) a.Val0 > 0).ToList().FindIndex(Function(a) a.sAbb = "Lil-n")
+        ProgramCopy.Invoke(fr, "PicRem_MouseDown", fr.PicRem, New MouseEventArgs(MouseButtons.Left, 1, CInt(nRemWid * (k + 0.5 - fr.HScroll2.Value)), 5, 0))
+        fDRAVIRIO.TabControl2.SelectedIndex = 2
+        fDRAVIRIO.TreeView3.SelectedNode = TVFindvalue(fDRAVIRIO.TreeView3, "Sep-al", "abbrev")
+        fDRAVIRIO.UcRemedy1.Refresh()
+        fr.TsbMMRx.PerformClick()
+        Dim book As TreeNode = fDRAVIRIO.TreeView6.Nodes.Cast(Of TreeNode)().Last()
+        Assert.Equal("Sample Materia Medica: Lilium Nocturnum", book.Text & ": " & String.Join(", ", book.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text)))
+        fDRAVIRIO.TabControl2.SelectedIndex = 0
+    End Sub
+
     <Fact>
     Public Sub PolarityJob_ShowsTheMarkedRubricWithItsRemediesInTheirGradeColours()
         Program()

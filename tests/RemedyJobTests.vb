@@ -249,6 +249,21 @@ Public Class RemedyJobTests
         Assert.Equal(sDone, sOut)
     End Sub
 
+    ' Remedy mm opens the materia medica of the remedy chosen in the comparison, whichever remedy
+    ' the main window's remedy page shows meanwhile.
+    <Fact>
+    Public Sub ComparisonMateriaMedica_IsOfTheChosenRemedy()
+        Program()
+        Dim r As FrmRSDisp = Compare({"Lil-n", "Calx-v"})
+        ChooseRemedy(r, "Lil-n")
+        fDRAVIRIO.TabControl2.SelectedIndex = 2
+        fDRAVIRIO.TreeView3.SelectedNode = TVFindvalue(fDRAVIRIO.TreeView3, "Sep-al", "abbrev")
+        fDRAVIRIO.UcRemedy1.Refresh()
+        r.TsbMMRx.PerformClick()
+        Assert.Equal("Sample Materia Medica: Lilium Nocturnum", Tree(fDRAVIRIO.TreeView6).Last())
+        r.Close()
+    End Sub
+
     ' Show book / Show chapter (in Preferences) set their option and save it.
     <Theory>
     <InlineData("CheckBox2", "Show book remedy compare chart")>

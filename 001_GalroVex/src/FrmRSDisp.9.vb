@@ -300,6 +300,7 @@ Partial Friend Class FrmRSDisp
     End Sub
 
     Public Sub CmMnuMatMed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmMnuMatMed.Click, TsbMMRx.Click
+        SetMatMedRemedy(strRemedy)
         MatMedLink()
         WindowState = FormWindowState.Minimized
 

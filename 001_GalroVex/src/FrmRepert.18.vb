@@ -104,6 +104,7 @@ Partial Friend Class FrmRepert
     End Sub
     Private Sub TsbMMRx_Click(sender As Object, e As EventArgs) Handles TsbMMRx.Click
         If Not IsNothing(strRemedy) Then
+            SetMatMedRemedy(strRemedy)
             MatMedLink()
             ' The form is minimised so fDRAVIRIO can come forward.
             WindowState = FormWindowState.Minimized

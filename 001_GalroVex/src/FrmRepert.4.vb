@@ -405,6 +405,7 @@ Partial Friend Class FrmRepert
 	End Sub
 	
     Sub Menuitem6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmMnuMatMed.Click
+        SetMatMedRemedy(strRemedy)
         MatMedLink()
         Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
     End Sub

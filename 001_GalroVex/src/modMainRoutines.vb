@@ -86,6 +86,26 @@ Partial Module modMain
         Return sAbbrev & "." & sExt
     End Function
 
+    ''' <summary>
+    ''' Makes sAbb the remedy whose materia medica MatMedLink opens, as FChart does before its call:
+    ''' MatMedLink reads sRemed and lngPos(0), which the main window's remedy page rewrites whenever
+    ''' it repaints.
+    ''' </summary>
+    Public Sub SetMatMedRemedy(ByVal sAbb As String)
+        Dim dt As New DataTable
+        Using cmd As New OleDb.OleDbCommand("SELECT Long_Name, [Common Name] FROM Remedies WHERE Abbreviation=?", OledbConnection1), da As New OleDb.OleDbDataAdapter(cmd)
+            cmd.Parameters.AddWithValue("?", sAbb)
+            da.Fill(dt)
+        End Using
+        lngPosMM = 0
+        lngPos(0).nCodeNo = 0
+        lngPos(0).sAbb = sAbb
+        lngPos(0).sLongname = If(dt.Rows.Count > 0, NulltoBlank(dt.Rows(0)("Long_Name")), "")
+        lngPos(0).sCommonname = If(dt.Rows.Count > 0, NulltoBlank(dt.Rows(0)("Common Name")), "")
+        lngPos(0).Y = 0
+        sRemed = sAbb
+    End Sub
+
     ''' <summary>Saves the standard font fntStd(index) under the settings key it is loaded from.</summary>
     Public Sub SaveChangedFontSettings(ByVal index As Integer)
         SaveFontSettings(asStdFontKeys(index), fntStd(index))
