@@ -264,6 +264,24 @@ Public Class RemedyJobTests
         r.Close()
     End Sub
 
+    ' Copy results saves the comparison as BMP.bmp beside the program and opens it with the
+    ' desktop's program for it, or says where it is.
+    <Fact>
+    Public Sub CopyResults_SavesTheComparisonBesideTheProgram()
+        Program()
+        Dim sBmp As String = Path.Combine(sAppPath.TrimEnd("\"c), "BMP.bmp")
+        If File.Exists(sBmp) Then File.Delete(sBmp)
+        Dim r As FrmRSDisp = Compare({"Lil-n", "Calx-v"})
+        Using answers As New DialogAnswers
+            r.TsbCopy.PerformClick()
+            Assert.All(answers.Messages, Sub(m) Assert.EndsWith("BMP.bmp.", m))
+        End Using
+        Using b As New Drawing.Bitmap(sBmp)
+            Assert.Equal(r.Width, b.Width)
+        End Using
+        r.Close()
+    End Sub
+
     ' Show book / Show chapter (in Preferences) set their option and save it.
     <Theory>
     <InlineData("CheckBox2", "Show book remedy compare chart")>

@@ -637,11 +637,19 @@ Partial Friend Class FrmRSDisp
         If nMaxWid < bm.Height Then nMaxWid = bm.Height
         pic.SetBounds(0, 0, bm.Width, CInt(nMaxWid))
         pic.Image = bm
-        pic.Image.Save(sAppPath & "BMP.bmp")
+        ' Through a stream, whose path MONO_IOMAP maps as it maps File.Exists's below.
+        Using fs As FileStream = File.Create(sAppPath & "BMP.bmp")
+            pic.Image.Save(fs, Imaging.ImageFormat.Bmp)
+        End Using
         'Show bm in paint if needed
         If File.Exists(sAppPath & "BMP.bmp") Then
-            ' Opens the saved file with the shell's default handler for .bmp.
-            System.Diagnostics.Process.Start(sAppPath & "BMP.bmp")
+            ' Opens the saved file with the shell's default handler for .bmp; without one, says
+            ' where the file was saved.
+            Try
+                System.Diagnostics.Process.Start(sAppPath & "BMP.bmp")
+            Catch ex As System.ComponentModel.Win32Exception
+                MessageBox.Show(ex.Message & vbCrLf & GetLocalString("The output has been saved as") & " " & sAppPath & "BMP.bmp.")
+            End Try
         End If
         pic.Dispose()
 
