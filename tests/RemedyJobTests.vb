@@ -142,6 +142,22 @@ Public Class RemedyJobTests
         End Using
     End Sub
 
+    ' A remedy's page shows its picture above its keynotes, the user's own (Ros-m) as the shipped
+    ' one (Lil-n); a remedy without one, or another view, shows none.
+    <Fact>
+    Public Sub RemedyPage_ShowsTheRemedysPicture()
+        Program()
+        fDRAVIRIO.TabControl2.SelectedIndex = 2
+        Dim pic As PictureBox = fDRAVIRIO.PicImage
+        Dim shown = Function(sRem As String)
+                        fDRAVIRIO.TreeView3.SelectedNode = TVFindvalue(fDRAVIRIO.TreeView3, sRem, "abbrev")
+                        Return pic.Visible AndAlso pic.Bottom <= fDRAVIRIO.PnlRx.Top AndAlso CType(pic.Image, Drawing.Bitmap).GetPixel(8, 8).ToArgb() = Drawing.Color.MediumPurple.ToArgb()
+                    End Function
+        Assert.Equal({True, True, False, True}, {"Lil-n", "Ros-m", "Calx-v", "Lil-n"}.Select(shown))
+        fDRAVIRIO.TabControl2.SelectedIndex = 0
+        Assert.False(pic.Visible)
+    End Sub
+
     ' Reset asks first; Yes deletes the user's keynotes and shows the shipped ones again.
     <Theory>
     <InlineData("Yes")>

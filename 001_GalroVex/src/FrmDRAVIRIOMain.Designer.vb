@@ -490,7 +490,8 @@ Partial Class FrmDRAVIRIOMain
         Me.PicWizard.Dock = DockStyle.Fill
         Me.PicWizard.Visible = False
         Me.PicImage.Name = "PicImage"
-        Me.PicImage.Dock = DockStyle.Fill
+        Me.PicImage.Dock = DockStyle.Top
+        Me.PicImage.Height = 160
         Me.PicImage.SizeMode = PictureBoxSizeMode.Zoom
         Me.PicImage.Visible = False
         Me.PicRemPopup.Name = "PicRemPopup"

@@ -201,6 +201,7 @@ Public Class FrmDRAVIRIOMain
         For Each c As Control In New Control() {PnlRep, PnlExplorer, PnlMM, RtbMM2, PnlRx}
             c.Visible = c Is p
         Next
+        PicImage.Visible = p Is PnlRx AndAlso PicImage.Image IsNot Nothing
         LblRepDragDrop.Visible = (n = 5 AndAlso srchIndex = 1)
         p.BringToFront()
         If p Is PnlRep Then PicDisplay.Invalidate()
@@ -1157,6 +1158,16 @@ Public Class FrmDRAVIRIOMain
         SRepLabel.Text = sAbb & If(String.IsNullOrEmpty(nd.ToolTipText), "", " - " & nd.ToolTipText)
         TabControl3.SelectedIndex = 0
         UcRemedy1.Refresh()
+        ' The remedy's picture (LoadMMFile, the user's own first) above its keynotes, if it has one.
+        Dim sSound As String = "", sImage As String = "", sMovie As String = ""
+        If TypeOf nd.Tag Is RemData Then LoadMMFile(CType(nd.Tag, RemData).RxNo, sSound, sImage, sMovie)
+        PicImage.Image = Nothing
+        If sImage.Length > 0 Then
+            Using fs As FileStream = File.OpenRead(sImage), img As Image = Image.FromStream(fs)
+                PicImage.Image = New Bitmap(img)
+            End Using
+        End If
+        PicImage.Visible = PnlRx.Visible AndAlso PicImage.Image IsNot Nothing
     End Sub
 
     Private Shared Sub LoadRxText(ByVal rtb As RichTextBox, ByVal sFolder As String, ByVal sAbb As String, ByVal sExt As String)

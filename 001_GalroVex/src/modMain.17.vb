@@ -102,8 +102,8 @@ Partial Module modMain
                 End If
             Next
         End If
-        ' Videos share the "s" prefix with sounds and differ only by extension. Movie and image
-        ' paths are lower-cased, sound paths are not.
+        ' Videos share the "s" prefix with sounds and differ only by extension. Movie paths are
+        ' lower-cased; sound and picture paths keep their case, as Linux file names do.
         For a = 0 To sVidSuffix.GetUpperBound(0)
             If File.Exists(sAppPath & "Media\s" & Format(nRemCode, "0000000") & ".user" & sVidSuffix(a)) Then
                 sMovie = LCase(sAppPath & "Media\s" & Format(nRemCode, "0000000") & ".user" & sVidSuffix(a))
@@ -120,14 +120,14 @@ Partial Module modMain
         End If
         For a = 0 To UBound(sPictSuffix)
             If File.Exists(sAppPath & "Media\p" & Format(nRemCode, "0000000") & ".user" & sPictSuffix(a)) Then
-                sImage = LCase(sAppPath & "Media\p" & Format(nRemCode, "0000000") & ".user" & sPictSuffix(a))
+                sImage = sAppPath & "Media\p" & Format(nRemCode, "0000000") & ".user" & sPictSuffix(a)
                 Exit For
             End If
         Next
         If Len(sImage) = 0 Then
             For a = 0 To UBound(sPictSuffix)
                 If File.Exists(sAppPath & "Media\p" & Format(nRemCode, "0000000") & sPictSuffix(a)) Then
-                    sImage = LCase(sAppPath & "Media\p" & Format(nRemCode, "0000000") & sPictSuffix(a))
+                    sImage = sAppPath & "Media\p" & Format(nRemCode, "0000000") & sPictSuffix(a)
                     Exit For
                 End If
             Next
