@@ -451,4 +451,21 @@ Public Class AnalysisJobTests
         fi.Close()
         fDRAVIRIO.TabControl2.SelectedIndex = 0
     End Sub
+
+    ' Resting on a remedy of the insights pops up its vital sensation.
+    <Fact>
+    Public Sub Insights_RemedyTooltip_ShowsItsSensation()
+        Program()
+        fDRAVIRIO.MnuInsight.PerformClick()
+        Dim fi As FrmInsight = Application.OpenForms.OfType(Of FrmInsight)().Last()
+        fi.Lstfamily.SelectedItem = "Roses"
+        Dim t0 As Date = Date.Now
+        Do While fi.TmrAnim.Enabled AndAlso (Date.Now - t0).TotalSeconds < 30
+            Application.DoEvents()
+        Loop
+        ProgramCopy.Invoke(fi, "LstRemedy_MouseMove", fi.LstRemedy, New MouseEventArgs(MouseButtons.None, 0, 5, 2, 0))
+        Assert.True(fi.PicTooltip.Visible)
+        Assert.EndsWith("Ros-a Vital Sensation" & vbCrLf & " - - - - - - - - - - - - - " & vbCrLf & "Trampled in the open", CStr(ProgramCopy.GetField(fi, "sTooltip")))
+        fi.Close()
+    End Sub
 End Class

@@ -185,10 +185,15 @@ Public Class RemedyJobTests
     Public Sub FamilyAndKingdom_OfARemedy_ShowTheirSheetsAndMembers()
         Program()
         Using answers As New DialogAnswers
-            ShowRemedyOf("Ros-m")
+            Dim rowsOf = Function(sRem As String)
+                             ShowRemedyOf(sRem)
+                             Return lngPos.Skip(1).Where(Function(l) l.Y > 0).ToList()
+                         End Function
+            Assert.Equal({"Mineral", "Iron series", "Stage 2", "Metals", "Chilly"}, rowsOf("Calx-v").Select(Function(l) l.sLongname))
+            Assert.Equal({"Plant", "Flowering plants", "Monocots", "Lilies", "Warm-blooded"}, rowsOf("Lil-n").Select(Function(l) l.sLongname))
             Dim uc As UCRemedy = fDRAVIRIO.UcRemedy1
-            Dim rows = lngPos.Skip(1).Where(Function(l) l.Y > 0).ToList()
-            Assert.Equal({"Plant", "Flowering plants", "Dicots", "Roses"}, rows.Select(Function(l) l.sLongname))
+            Dim rows = rowsOf("Ros-m")
+            Assert.Equal({"Plant", "Flowering plants", "Dicots", "Roses", "Chilly"}, rows.Select(Function(l) l.sLongname))
             ' A group without a sheet says there is none.
             ClickRemedyPage(rows(1).Y)
             Assert.Contains(Application.OpenForms.OfType(Of FrmFadeMsg)(), Function(m) m.Label1.Text = GetLocalString("No further information is available for your selection"))
@@ -236,7 +241,7 @@ Public Class RemedyJobTests
     <Theory>
     <InlineData("TsbRxInfo", "view 3: Ros-m")>
     <InlineData("TsbMMRx", "view 6: Sample Provings: Rosa Montana")>
-    <InlineData("TsbFamMembers", "FrmFamily: Dicots, Roses")>
+    <InlineData("TsbFamMembers", "FrmFamily: Dicots, Roses, Chilly")>
     <InlineData("TsbChart", "FChart")>
     <InlineData("TsbRep", "FrmRepert")>
     Public Sub ComparisonToolbar_ActsOnTheChosenRemedy(ByVal sButton As String, ByVal sDone As String)

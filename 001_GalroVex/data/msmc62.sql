@@ -72,7 +72,8 @@ CREATE TABLE [Remedies] (
   [General_5] LONG,
   [StateType] LONG,
   [Size] LONG,
-  [FamilyTheme] LONG
+  [FamilyTheme] LONG,
+  [Sensation] LONGTEXT COLLATE NOCASE
 );
 
 CREATE TABLE [Families] (
@@ -204,19 +205,20 @@ INSERT INTO [Chapters] VALUES
   (1001, 'Practical', 'Mind', 'Mind'),
   (1002, 'Practical', 'Extremities', 'Extremities');
 
--- Remedy_Number is the remedy code of the rubrics (grade * 10000 + number).
+-- Remedy_Number is the remedy code of the rubrics (grade * 10000 + number). The codes of sub
+-- classes, families and generals start at 2: the program takes a code of 1 or less as none.
 INSERT INTO [Remedies] VALUES
-  (1, 'Calx-v', 'Calx viridis', 'Green chalk', 2, 1, 0, 0, 1, 0, 0, 1, 1, 5, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL),
-  (2, 'Ferr-r', 'Ferrum roseum', 'Rosy iron ore', 2, 1, 0, 1, 0, 0, 0, 1, 2, 5, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, NULL),
-  (3, 'Lil-n', 'Lilium nocturnum', 'Night lily', 3, 0, 1, 0, 0, 0, 0, 2, 3, 1, NULL, NULL, NULL, NULL, NULL, 2, NULL, NULL, NULL, NULL, 2, 4, 1),
-  (4, 'Ros-m', 'Rosa montana', 'Mountain rose', 3, 1, 1, 0, 0, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 1, 2, 2),
-  (5, 'Ros-a', 'Rosa arvensis', 'Field rose', 3, 0, 0, 0, 1, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 3, NULL, NULL, NULL, NULL, -1, 5, 2),
-  (6, 'Apis-c', 'Apis caerulea', 'Blue bee', 4, 0, 1, 0, 0, 0, 1, 3, 5, 3, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, 3),
-  (7, 'Lac-v', 'Lac vulpinum', 'Fox milk', 4, 0, 0, 1, 0, 1, 0, 4, 6, 4, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 4, NULL),
-  (8, 'Sep-al', 'Sepia alba', 'White cuttlefish ink', 4, 1, 1, 0, 0, 0, 0, 5, 7, 6, NULL, NULL, NULL, NULL, NULL, 1, NULL, NULL, NULL, NULL, 2, 3, NULL);
+  (1, 'Calx-v', 'Calx viridis', 'Green chalk', 2, 1, 0, 0, 1, 0, 0, 7, 8, 5, NULL, NULL, NULL, NULL, NULL, 4, NULL, NULL, NULL, NULL, 2, 3, NULL, 'Crumbling under pressure'),
+  (2, 'Ferr-r', 'Ferrum roseum', 'Rosy iron ore', 2, 1, 0, 1, 0, 0, 0, 7, 2, 5, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, NULL, 'Must hold firm and perform'),
+  (3, 'Lil-n', 'Lilium nocturnum', 'Night lily', 3, 0, 1, 0, 0, 0, 0, 2, 3, 7, NULL, NULL, NULL, NULL, NULL, 2, NULL, NULL, NULL, NULL, 2, 4, 1, 'Restless in the dark'),
+  (4, 'Ros-m', 'Rosa montana', 'Mountain rose', 3, 1, 1, 0, 0, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 4, NULL, NULL, NULL, NULL, 1, 2, 2, 'Pricked and exposed'),
+  (5, 'Ros-a', 'Rosa arvensis', 'Field rose', 3, 0, 0, 0, 1, 0, 0, 2, 4, 2, NULL, NULL, NULL, NULL, NULL, 3, NULL, NULL, NULL, NULL, -1, 5, 2, 'Trampled in the open'),
+  (6, 'Apis-c', 'Apis caerulea', 'Blue bee', 4, 0, 1, 0, 0, 0, 1, 3, 5, 3, NULL, NULL, NULL, NULL, NULL, 2, 3, NULL, NULL, NULL, 1, 1, 3, 'Stung and swollen'),
+  (7, 'Lac-v', 'Lac vulpinum', 'Fox milk', 4, 0, 0, 1, 0, 1, 0, 4, 6, 4, NULL, NULL, NULL, NULL, NULL, 4, NULL, NULL, NULL, NULL, 2, 4, NULL, 'Hunted and alone'),
+  (8, 'Sep-al', 'Sepia alba', 'White cuttlefish ink', 4, 1, 1, 0, 0, 0, 0, 5, 7, 6, NULL, NULL, NULL, NULL, NULL, 4, NULL, NULL, NULL, NULL, 2, 3, NULL, 'Dragged down and detached');
 
 INSERT INTO [Families] VALUES
-  (1, 'Lilies', 'Lilien', 'Gigli'),
+  (7, 'Lilies', 'Lilien', 'Gigli'),
   (2, 'Roses', 'Rosen', 'Rose'),
   (3, 'Insects', 'Insekten', 'Insetti'),
   (4, 'Milks', 'Milchmittel', 'Latti'),
@@ -238,7 +240,7 @@ INSERT INTO [Classifications] VALUES
   (5, 'Other Energies', 'Andere Energien', 'Altre energie');
 
 INSERT INTO [Sub Class 1] VALUES
-  (1, 2, 'Iron series', 'Eisenserie', 'Serie del ferro'),
+  (7, 2, 'Iron series', 'Eisenserie', 'Serie del ferro'),
   (2, 3, 'Flowering plants', 'Blütenpflanzen', 'Piante da fiore'),
   (3, 4, 'Arthropods', 'Gliederfüßer', 'Artropodi'),
   (4, 4, 'Vertebrates', 'Wirbeltiere', 'Vertebrati'),
@@ -246,8 +248,8 @@ INSERT INTO [Sub Class 1] VALUES
   (6, 5, 'Imponderables', 'Imponderabilien', 'Imponderabili');
 
 INSERT INTO [Sub Class 2] VALUES
-  (1, 1, 'Stage 2', 'Stufe 2', 'Stadio 2'),
-  (2, 1, 'Stage 8', 'Stufe 8', 'Stadio 8'),
+  (8, 7, 'Stage 2', 'Stufe 2', 'Stadio 2'),
+  (2, 7, 'Stage 8', 'Stufe 8', 'Stadio 8'),
   (3, 2, 'Monocots', 'Einkeimblättrige', 'Monocotiledoni'),
   (4, 2, 'Dicots', 'Zweikeimblättrige', 'Dicotiledoni'),
   (5, 3, 'Insects', 'Insekten', 'Insetti'),
@@ -259,7 +261,7 @@ INSERT INTO [States] VALUES
   (2, 'Chronic', 'Slow and lasting', 'Chronisch', 'Langsam und dauernd', 'Cronico', 'Lento e duraturo');
 
 INSERT INTO [Generals] VALUES
-  (1, 'Chilly', 'Fröstelnd', 'Freddoloso'),
+  (4, 'Chilly', 'Fröstelnd', 'Freddoloso'),
   (2, 'Warm-blooded', 'Warmblütig', 'Caloroso'),
   (3, 'Thirsty', 'Durstig', 'Assetato');
 
