@@ -142,6 +142,22 @@ Public Class RemedyJobTests
         End Using
     End Sub
 
+    ' A remedy's page shows its picture above its keynotes, the user's own (Ros-m) as the shipped
+    ' one (Lil-n); a remedy without one, or another view, shows none.
+    <Fact>
+    Public Sub RemedyPage_ShowsTheRemedysPicture()
+        Program()
+        fDRAVIRIO.TabControl2.SelectedIndex = 2
+        Dim pic As PictureBox = fDRAVIRIO.PicImage
+        Dim shown = Function(sRem As String)
+                        fDRAVIRIO.TreeView3.SelectedNode = TVFindvalue(fDRAVIRIO.TreeView3, sRem, "abbrev")
+                        Return pic.Visible AndAlso pic.Bottom <= fDRAVIRIO.PnlRx.Top AndAlso CType(pic.Image, Drawing.Bitmap).GetPixel(8, 8).ToArgb() = Drawing.Color.MediumPurple.ToArgb()
+                    End Function
+        Assert.Equal({True, True, False, True}, {"Lil-n", "Ros-m", "Calx-v", "Lil-n"}.Select(shown))
+        fDRAVIRIO.TabControl2.SelectedIndex = 0
+        Assert.False(pic.Visible)
+    End Sub
+
     ' Reset asks first; Yes deletes the user's keynotes and shows the shipped ones again.
     <Theory>
     <InlineData("Yes")>
@@ -169,10 +185,15 @@ Public Class RemedyJobTests
     Public Sub FamilyAndKingdom_OfARemedy_ShowTheirSheetsAndMembers()
         Program()
         Using answers As New DialogAnswers
-            ShowRemedyOf("Ros-m")
+            Dim rowsOf = Function(sRem As String)
+                             ShowRemedyOf(sRem)
+                             Return lngPos.Skip(1).Where(Function(l) l.Y > 0).ToList()
+                         End Function
+            Assert.Equal({"Mineral", "Iron series", "Stage 2", "Metals", "Chilly"}, rowsOf("Calx-v").Select(Function(l) l.sLongname))
+            Assert.Equal({"Plant", "Flowering plants", "Monocots", "Lilies", "Warm-blooded"}, rowsOf("Lil-n").Select(Function(l) l.sLongname))
             Dim uc As UCRemedy = fDRAVIRIO.UcRemedy1
-            Dim rows = lngPos.Skip(1).Where(Function(l) l.Y > 0).ToList()
-            Assert.Equal({"Plant", "Flowering plants", "Dicots", "Roses"}, rows.Select(Function(l) l.sLongname))
+            Dim rows = rowsOf("Ros-m")
+            Assert.Equal({"Plant", "Flowering plants", "Dicots", "Roses", "Chilly"}, rows.Select(Function(l) l.sLongname))
             ' A group without a sheet says there is none.
             ClickRemedyPage(rows(1).Y)
             Assert.Contains(Application.OpenForms.OfType(Of FrmFadeMsg)(), Function(m) m.Label1.Text = GetLocalString("No further information is available for your selection"))
@@ -220,7 +241,7 @@ Public Class RemedyJobTests
     <Theory>
     <InlineData("TsbRxInfo", "view 3: Ros-m")>
     <InlineData("TsbMMRx", "view 6: Sample Provings: Rosa Montana")>
-    <InlineData("TsbFamMembers", "FrmFamily: Dicots, Roses")>
+    <InlineData("TsbFamMembers", "FrmFamily: Dicots, Roses, Chilly")>
     <InlineData("TsbChart", "FChart")>
     <InlineData("TsbRep", "FrmRepert")>
     Public Sub ComparisonToolbar_ActsOnTheChosenRemedy(ByVal sButton As String, ByVal sDone As String)
@@ -247,6 +268,39 @@ Public Class RemedyJobTests
         End Using
         r.Close()
         Assert.Equal(sDone, sOut)
+    End Sub
+
+    ' Remedy mm opens the materia medica of the remedy chosen in the comparison, whichever remedy
+    ' the main window's remedy page shows meanwhile.
+    <Fact>
+    Public Sub ComparisonMateriaMedica_IsOfTheChosenRemedy()
+        Program()
+        Dim r As FrmRSDisp = Compare({"Lil-n", "Calx-v"})
+        ChooseRemedy(r, "Lil-n")
+        fDRAVIRIO.TabControl2.SelectedIndex = 2
+        fDRAVIRIO.TreeView3.SelectedNode = TVFindvalue(fDRAVIRIO.TreeView3, "Sep-al", "abbrev")
+        fDRAVIRIO.UcRemedy1.Refresh()
+        r.TsbMMRx.PerformClick()
+        Assert.Equal("Sample Materia Medica: Lilium Nocturnum", Tree(fDRAVIRIO.TreeView6).Last())
+        r.Close()
+    End Sub
+
+    ' Copy results saves the comparison as BMP.bmp beside the program and opens it with the
+    ' desktop's program for it, or says where it is.
+    <Fact>
+    Public Sub CopyResults_SavesTheComparisonBesideTheProgram()
+        Program()
+        Dim sBmp As String = Path.Combine(sAppPath.TrimEnd("\"c), "BMP.bmp")
+        If File.Exists(sBmp) Then File.Delete(sBmp)
+        Dim r As FrmRSDisp = Compare({"Lil-n", "Calx-v"})
+        Using answers As New DialogAnswers
+            r.TsbCopy.PerformClick()
+            Assert.All(answers.Messages, Sub(m) Assert.EndsWith("BMP.bmp.", m))
+        End Using
+        Using b As New Drawing.Bitmap(sBmp)
+            Assert.Equal(r.Width, b.Width)
+        End Using
+        r.Close()
     End Sub
 
     ' Show book / Show chapter (in Preferences) set their option and save it.
