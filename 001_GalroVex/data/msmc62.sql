@@ -185,6 +185,7 @@ CREATE TABLE [MM Browse] (
 
 -- Sample rows, invented for the tests and the jobs (see the README's "Sample data"). Book codes:
 -- repertories 9 and 10 (chapter code = book * 100 + n; files Data\SYMnnnnn.bin and the rest),
+-- the quick repertory 17 (its chapter in 1700-1799, as the program's quick-repertory code takes it),
 -- My Repertory 0 (chapter 38), materia medica books 51 and 52 and the dictionary 1000 (the program's
 -- code for it), each Books\<MatMedFilePrefix>.txt (text) and .nma (chapter names).
 -- The repertory names are among those the program lists for a full licence (modMain.2.vb).
@@ -194,7 +195,8 @@ INSERT INTO [Books] ([Book Code], [Book Name], [Book Screen Display Order], [Boo
   (0, 'My Repertory', 3, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, NULL, NULL, 'English', 'MyRep', 'My Repertory'),
   (51, 'Sample Materia Medica', 4, 'Materia Medica', 0, 'SMPLMM', 'Classic', 1, 1, 0, 4, 'A. Example', 1999, 'English', 'SMM', 'Sample Materia Medica'),
   (52, 'Sample Provings', 5, 'Materia Medica', 0, 'SMPLPR', 'Provings', 1, 1, 0, 3, 'C. Writer', 2010, 'English', 'SPr', 'Sample Provings'),
-  (1000, 'Dictionary', 6, 'Dictionary', 0, 'Diction', NULL, 0, 1, 0, 5, 'B. Sample', 2012, 'English', 'Dict', 'Dictionary');
+  (1000, 'Dictionary', 6, 'Dictionary', 0, 'Diction', NULL, 0, 1, 0, 5, 'B. Sample', 2012, 'English', 'Dict', 'Dictionary'),
+  (17, 'Sherr Qrep', 7, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, 'D. Brief', 2015, 'English', 'QRep', 'Sherr Qrep');
 
 INSERT INTO [Chapters] VALUES
   (38, 'My Repertory', 'My Repertory', 'My Repertory'),
@@ -202,7 +204,8 @@ INSERT INTO [Chapters] VALUES
   (902, 'Combined', 'Head', 'Head'),
   (903, 'Combined', 'Sleep', 'Sleep'),
   (1001, 'Practical', 'Mind', 'Mind'),
-  (1002, 'Practical', 'Extremities', 'Extremities');
+  (1002, 'Practical', 'Extremities', 'Extremities'),
+  (1701, 'Sherr Qrep', 'Mind', 'Mind');
 
 -- Remedy_Number is the remedy code of the rubrics (grade * 10000 + number).
 INSERT INTO [Remedies] VALUES
