@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' The repertory jobs, from the main window behind the licence on the sample data: browsing a book
 ''' and coming back to the last place (J1), cross-references and the way back (J2), going to a
-''' chapter or a book (J3), the structured find (J6) and finding text in the page (J7); then the
-''' rules they rest on.
+''' chapter or a book (J3), the structured find (J6), finding text in the page (J7) and the quick
+''' repertory; then the rules they rest on.
 ''' </summary>
 Public Class RepertoryJobTests
     Implements IDisposable
@@ -145,6 +145,79 @@ Public Class RepertoryJobTests
         End Using
     End Sub
 
+    ''' <summary>A click (or double click) on rubric i of the quick repertory, where PnlQRep drew it.</summary>
+    Private Shared Sub ClickQRep(ByVal i As Integer, ByVal nClicks As Integer)
+        fDRAVIRIO.PnlQRep.Refresh()
+        Dim r As RectangleF = QRepRow(i)
+        ProgramCopy.Invoke(fDRAVIRIO, "PnlQRep_MouseDown", fDRAVIRIO.PnlQRep, New MouseEventArgs(MouseButtons.Left, nClicks, CInt(r.X + r.Width / 2), CInt(r.Y + r.Height / 2), 0))
+    End Sub
+
+    ''' <summary>Where PnlQRep drew rubric i.</summary>
+    Private Shared Function QRepRow(ByVal i As Integer) As RectangleF
+        Dim rows As IList = CType(GetType(FrmDRAVIRIOMain).GetField("aQRows", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fDRAVIRIO), IList)
+        Dim row As Object = rows.Cast(Of Object)().First(Function(r) CInt(r.GetType().GetField("nIndex").GetValue(r)) = i)
+        Return CType(row.GetType().GetField("rRubric").GetValue(row), RectangleF)
+    End Function
+
+    ''' <summary>Whether PnlQRep, drawn, has a pixel of colour c about rubric i.</summary>
+    Private Shared Function QRepShows(ByVal i As Integer, ByVal c As Color) As Boolean
+        Dim p As Panel = fDRAVIRIO.PnlQRep
+        Using bmp As New Bitmap(p.Width, p.Height)
+            p.DrawToBitmap(bmp, New Rectangle(0, 0, p.Width, p.Height))
+            Dim r As Rectangle = Rectangle.Intersect(Rectangle.Inflate(Rectangle.Round(QRepRow(i)), 1, 1), New Rectangle(0, 0, p.Width, p.Height))
+            For x As Integer = r.Left To r.Right - 1
+                For y As Integer = r.Top To r.Bottom - 1
+                    If bmp.GetPixel(x, y).ToArgb() = c.ToArgb() Then Return True
+                Next
+            Next
+        End Using
+        Return False
+    End Function
+
+    ' The quick repertory: its chapter shows its rubrics on PnlQRep; a click picks one, a double
+    ' click copies it into the current clipboard, where it shows highlighted until it leaves the
+    ' clipboard; another book brings the rubric pane back.
+    <Fact>
+    Public Sub QuickRepertory_PicksCopiesAndMarksItsRubrics()
+        Program()
+        Using answers As New DialogAnswers
+            fDRAVIRIO.TreeView1.SelectedNode = TVFindvalue(fDRAVIRIO.TreeView1, 1701, "Chaptercode")
+            Assert.True(bIsQRep)
+            Assert.True(fDRAVIRIO.PnlQRep.Visible)
+            Assert.False(fDRAVIRIO.PnlRep.Visible)
+            Assert.Equal(4, qItem.Length)
+            ClickQRep(2, 1)
+            ClickQRep(1, 1)
+            ClickQRep(1, 2)
+            Assert.Equal({"Fear: Apis-c 3, Lac-v 2, Ros-m 1"}, Clipboard(0))
+            Assert.Equal("Sherr Qrep, Mind", ClipData(0, 0).Book & ", " & ClipData(0, 0).Chapter)
+            Assert.Equal({False, True, True, False}, qItem.Select(Function(q) q.Selected))
+            Assert.Equal({False, True, False, False}, qItem.Select(Function(q) q.Highlight))
+            Dim high As Color = Color.FromArgb(255, 255, 200)
+            Assert.True(QRepShows(1, high))
+            Assert.False(QRepShows(2, high))
+            Assert.True(QRepShows(2, SystemColors.Highlight))
+            Assert.False(QRepShows(0, SystemColors.Highlight))
+
+            ' Removed from the clipboard, the rubric is no longer highlighted.
+            fDRAVIRIO.MnuClipboards.MenuItems(0).PerformClick()
+            Dim fc As FrmClip = CType(cClipForm("C0"), FrmClip)
+            fc.PicDisplay.Refresh()
+            Dim rc As RectangleF = CType(ProgramCopy.GetField(fc, "arrCRep"), RectangleF())(0)
+            ProgramCopy.Invoke(fc, "PicDisplay_MouseUp", fc.PicDisplay, New MouseEventArgs(MouseButtons.Left, 1, CInt(rc.X + 2), CInt(rc.Y + rc.Height / 2), 0))
+            fc.MnuRemCB.PerformClick()
+            Assert.Empty(Clipboard(0))
+            Assert.False(qItem(1).Highlight)
+            Assert.False(QRepShows(1, high))
+
+            ShowChapter(0, 0)
+            Assert.False(bIsQRep)
+            Assert.True(fDRAVIRIO.PnlRep.Visible)
+            Assert.False(fDRAVIRIO.PnlQRep.Visible)
+            Assert.Empty(answers.Messages)
+        End Using
+    End Sub
+
     ' J3: go to a chapter of the current book (its list in the view the user keeps), or to a book
     ' (its first chapter); Enter or Select with nothing chosen leaves the list open.
     <Fact>
@@ -166,7 +239,7 @@ Public Class RepertoryJobTests
 
         fDRAVIRIO.MnuBkFind.PerformClick()
         f = Application.OpenForms.OfType(Of FrmBCFind)().Last()
-        Assert.Equal({"Combined", "Practical"}, f.LstFindBk.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.Equal({"Combined", "Practical", "Sherr Qrep"}, f.LstFindBk.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         f.Button1.PerformClick()
         Assert.False(f.IsDisposed)
         f.LstFindBk.FindItemWithText("Practical").Selected = True

@@ -47,6 +47,7 @@ Public Class FrmDRAVIRIOMain
     End Structure
     Private ReadOnly aRows As New List(Of RowHit)
     Private ReadOnly aHierRows As New List(Of RectangleF)
+    Private ReadOnly aQRows As New List(Of RowHit)
 
     Public Sub New()
         InitializeComponent()
@@ -184,7 +185,7 @@ Public Class FrmDRAVIRIOMain
         Dim p As Control
         Select Case n
             Case 1
-                p = If(booCompressRubric, CType(PnlExplorer, Control), PnlRep)
+                p = If(bIsQRep, CType(PnlQRep, Control), If(booCompressRubric, CType(PnlExplorer, Control), PnlRep))
             Case 2, 6
                 p = PnlMM
             Case 3
@@ -198,13 +199,14 @@ Public Class FrmDRAVIRIOMain
             Case Else
                 p = RtbMM2
         End Select
-        For Each c As Control In New Control() {PnlRep, PnlExplorer, PnlMM, RtbMM2, PnlRx}
+        For Each c As Control In New Control() {PnlRep, PnlExplorer, PnlMM, RtbMM2, PnlRx, PnlQRep}
             c.Visible = c Is p
         Next
         LblRepDragDrop.Visible = (n = 5 AndAlso srchIndex = 1)
         p.BringToFront()
         If p Is PnlRep Then PicDisplay.Invalidate()
         If p Is PnlExplorer Then PnlExplorer.Invalidate()
+        If p Is PnlQRep Then PnlQRep.Invalidate()
     End Sub
 
     ''' <summary>
@@ -574,6 +576,9 @@ Public Class FrmDRAVIRIOMain
         If FileExists(sBase & "SDA" & sCh) Then AuthorReader(nChapter, aAuth) Else aAuth = Nothing
         If nChapter \ 100 <> nLoadedBook OrElse IsNothing(tXRefData) Then LoadXRef(nChapter \ 100, tXRefData)
         FilterRubricData(0)
+        ' A quick-repertory chapter (1700-1799, 6100-6199) is shown on PnlQRep from its qItem list.
+        bIsQRep = (nChapter \ 100 = 17 OrElse nChapter \ 100 = 61)
+        If bIsQRep Then FillQRep()
     End Sub
 
     ''' <summary>recSymptom from LoadRecSymptom: all rubrics (0), or only those with remedies (1).</summary>
@@ -843,6 +848,77 @@ Public Class FrmDRAVIRIOMain
             If CType(o, Hyper).Rect.Contains(e.X, e.Y) Then bLink = True : Exit For
         Next
         PicDisplay.Cursor = If(bLink, Cursors.Hand, Cursors.Default)
+    End Sub
+
+#End Region
+
+#Region "The quick repertory: PnlQRep"
+
+    ''' <summary>
+    ''' qItem for the loaded quick-repertory chapter: one entry per rubric, at its ordinal (lOrdRef Mod
+    ''' 1000000). The picks (Selected) are kept (an imported case clears them); Highlight marks the
+    ''' rubrics that a clipboard holds, by the test the copying routines make.
+    ''' </summary>
+    Private Sub FillQRep()
+        ReDim Preserve qItem(LoadRecSymptom.GetUpperBound(0))
+        For i As Integer = 0 To qItem.GetUpperBound(0)
+            qItem(i).Highlight = False
+        Next
+        If IsNothing(ClipSymp) Then Exit Sub
+        For Each c As Symptom In ClipSymp
+            If (c.lOrdRef \ 100000000 = 17 OrElse c.lOrdRef \ 100000000 = 61) AndAlso c.lOrdRef Mod 1000000 < qItem.GetLength(0) Then qItem(CInt(c.lOrdRef Mod 1000000)).Highlight = True
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The rubrics of the quick repertory, column after column: one in a clipboard on the highlight
+    ''' colour of the rubric pane, one picked (Selected) in a frame.
+    ''' </summary>
+    Private Sub PnlQRep_Paint(sender As Object, e As PaintEventArgs) Handles PnlQRep.Paint
+        aQRows.Clear()
+        If Not bIsQRep OrElse IsNothing(recSymptom) Then Exit Sub
+        Dim g As Graphics = e.Graphics
+        Using fnt As Font = MakeFont(fntStd(1), FontStyle.Regular), brRub As New SolidBrush(If(fntStd(1).Colour.A = 0, Color.Black, fntStd(1).Colour)), brHigh As New SolidBrush(Color.FromArgb(255, 255, 200))
+            Dim h As Single = fnt.GetHeight(g) + 3
+            Dim x As Single = 4, y As Single = 2, wCol As Single = 0
+            For i As Integer = 0 To recSymptom.GetUpperBound(0)
+                Dim k As Long = recSymptom(i).lOrdRef Mod 1000000
+                If String.IsNullOrEmpty(recSymptom(i).strRubric) OrElse k >= qItem.GetLength(0) Then Continue For
+                Dim sz As SizeF = g.MeasureString(recSymptom(i).strRubric, fnt)
+                If y + h > PnlQRep.ClientSize.Height AndAlso y > 2 Then x += wCol + 12 : y = 2 : wCol = 0
+                Dim r As New RectangleF(x, y, sz.Width, h - 1)
+                If qItem(CInt(k)).Highlight Then g.FillRectangle(brHigh, r)
+                g.DrawString(recSymptom(i).strRubric, fnt, brRub, x, y + 1)
+                If qItem(CInt(k)).Selected Then g.DrawRectangle(SystemPens.Highlight, r.X, r.Y, r.Width, r.Height)
+                aQRows.Add(New RowHit With {.nIndex = i, .rRubric = r})
+                wCol = Math.Max(wCol, sz.Width)
+                y += h
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A click picks a rubric or lets it go (Selected); a double click copies it to the current
+    ''' clipboard (CopyQReptoClipboard, which copies a highlighted rubric) and marks it in qItem.
+    ''' </summary>
+    Private Sub PnlQRep_MouseDown(sender As Object, e As MouseEventArgs) Handles PnlQRep.MouseDown
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        For Each row As RowHit In aQRows
+            If Not row.rRubric.Contains(e.X, e.Y) Then Continue For
+            Dim s As Symptom = recSymptom(row.nIndex)
+            Dim k As Integer = CInt(s.lOrdRef Mod 1000000)
+            If e.Clicks > 1 Then
+                qItem(k).Selected = True
+                s.bHighlight = True
+                CopyQReptoClipboard(s, nCurrentClip)
+                FillQRep()
+                PicClips.Invalidate()
+            Else
+                qItem(k).Selected = Not qItem(k).Selected
+            End If
+            PnlQRep.Invalidate()
+            Exit For
+        Next
     End Sub
 
 #End Region
