@@ -28,7 +28,7 @@ Public Class DataTests
         Try
             Assert.NotNull(fDRAVIRIO)
             Assert.Equal(7, dsRem.Tables(0).Rows.Count)           ' materia medica chapters by remedy
-            Assert.Equal({"Combined", "Practical"}, asRepBook.Cast(Of String)().Where(Function(s) s <> "My Repertory").ToArray())
+            Assert.Equal({"Combined", "Practical", "Sherr Qrep"}, asRepBook.Cast(Of String)().Where(Function(s) s <> "My Repertory").ToArray())
             Assert.Equal({"Sample Materia Medica", "Sample Provings"}, asMMBook.Cast(Of String)().ToArray())
             Assert.Equal(3, aCross.Count)                         ' XRef.dat
             Assert.Equal(3, aConnWords.Count)                     ' Connections.dat

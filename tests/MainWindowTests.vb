@@ -67,7 +67,7 @@ Public Class MainWindowTests
         Assert.Empty(Application.OpenForms.OfType(Of FrmTrial)())
         ' The licensed repertories in the user's order, each with its chapters; the first chapter
         ' loaded, and its rubrics drawn with their remedies (one link per remedy).
-        Assert.Equal("Combined:Mind,Head,Sleep;Practical:Mind,Extremities", sFirstTree)
+        Assert.Equal("Combined:Mind,Head,Sleep;Practical:Mind,Extremities;Sherr Qrep:Mind", sFirstTree)
         Assert.Equal(901, nFirstChapter)
         Assert.True(nFirstRubrics = 10, "rubrics: " & nFirstRubrics & ", " & sFirstStatus)
         Assert.True(nFirstLinks >= 20, "remedies drawn: " & nFirstLinks)

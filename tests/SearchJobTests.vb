@@ -90,7 +90,7 @@ Public Class SearchJobTests
         Assert.Empty(Search("pain"))
         Assert.False(fSrch.Visible)
         Assert.Equal(5, nTabCtlIndex)
-        Assert.Equal("Combined:Head;Practical:Extremities", ResultTree())
+        Assert.Equal("Combined:Head;Practical:Extremities;Sherr Qrep:", ResultTree())
         Assert.True(fDRAVIRIO.PnlRep.Visible)
         Assert.Equal({"Pain", "Pain; morning", "Pain; forehead", "Pain; forehead; stooping agg."}, Shown())
         fDRAVIRIO.TreeView5.SelectedNode = fDRAVIRIO.TreeView5.Nodes(1).Nodes(0)
@@ -102,9 +102,9 @@ Public Class SearchJobTests
     ' J4: themes and My Connections (the rubrics marked with them), and remedies by family,
     ' kingdom, miasm or state; the second chapter of a theme search shows its own rubrics.
     <Theory>
-    <InlineData("Themes", "Sensitivity", "Combined:Mind;Practical:", "Anxiety; about health|Weeping; consolation agg.")>
-    <InlineData("Themes", "Anticipation", "Combined:Mind,Sleep;Practical:", "Dreams; of falling")>
-    <InlineData("Connections", "accompanied by", "Combined:Mind,Sleep;Practical:", "Sleeplessness")>
+    <InlineData("Themes", "Sensitivity", "Combined:Mind;Practical:;Sherr Qrep:", "Anxiety; about health|Weeping; consolation agg.")>
+    <InlineData("Themes", "Anticipation", "Combined:Mind,Sleep;Practical:;Sherr Qrep:", "Dreams; of falling")>
+    <InlineData("Connections", "accompanied by", "Combined:Mind,Sleep;Practical:;Sherr Qrep:", "Sleeplessness")>
     <InlineData("ChkRxFamilies", "Insects|Lilies", "Remedy Search:Apis-c,Lil-n", "")>
     <InlineData("ChkRxKingdoms", "Arthropods", "Remedy Search:Apis-c", "")>
     <InlineData("ChkRxMiasm", "Cancer", "Remedy Search:Lac-v", "")>
@@ -286,12 +286,12 @@ Public Class SearchJobTests
             bFull = bWasFull
         End Try
         If sOptions.Contains("chapter") Then
-            Assert.Equal("Combined:Head;Practical:", ResultTree())
+            Assert.Equal("Combined:Head;Practical:;Sherr Qrep:", ResultTree())
         Else
             Assert.Equal(sHits.Split(" "c), Hits())
         End If
         If sOptions.Contains("by all") Then
-            Assert.Equal("All:;Combined:Mind,Sleep;Practical:Mind", ResultTree())
+            Assert.Equal("All:;Combined:Mind,Sleep;Practical:Mind;Sherr Qrep:", ResultTree())
             Assert.Equal({"Fear; of disease", "Dreams; of falling", "Fear; of falling"}, Shown())
             fDRAVIRIO.TreeView5.SelectedNode = fDRAVIRIO.TreeView5.Nodes(1)
             Assert.Equal({"Fear; of disease", "Dreams; of falling"}, Shown())
