@@ -209,6 +209,11 @@ Public Class RepertoryJobTests
             Assert.Empty(Clipboard(0))
             Assert.False(qItem(1).Highlight)
             Assert.False(QRepShows(1, high))
+            ' Nor after a new case.
+            ClickQRep(3, 2)
+            Assert.True(qItem(3).Highlight)
+            fDRAVIRIO.Newcase(False, True)
+            Assert.False(QRepShows(3, high))
 
             ShowChapter(0, 0)
             Assert.False(bIsQRep)

@@ -1571,6 +1571,10 @@ Public Class FrmDRAVIRIOMain
         aCombinedSymp(0).Initialize()
         ReDim aCombinedData(0)
         anRubrictoClip.Clear()
+        ' No rubric of the quick repertory is in a clipboard now (LoadFile clears them so too).
+        For i As Integer = 0 To qItem.GetUpperBound(0)
+            qItem(i).Highlight = False
+        Next
         aCPHL.Clear()
         SaveFileName = ""
         bChangedClipboards = False
@@ -1584,6 +1588,7 @@ Public Class FrmDRAVIRIOMain
             End Try
         End If
         PicClips.Invalidate()
+        PnlQRep.Invalidate()
     End Sub
 
     Private Sub MnuNew_Click(sender As Object, e As EventArgs) Handles MnuNew.Click, TsbNew.Click
@@ -1598,6 +1603,7 @@ Public Class FrmDRAVIRIOMain
         WriteSettingsFile("Settings", "Current case", SaveFileName)
         bChangedClipboards = False
         PicClips.Invalidate()
+        PnlQRep.Invalidate()
     End Sub
 
     Private Sub MnuOpen_Click(sender As Object, e As EventArgs) Handles MnuOpen.Click, TsbOpen.Click
