@@ -278,6 +278,8 @@ Public Class ConfigJobTests
                 d.Show()
                 ProgramCopy.Invoke(d, "Button1_Click", Nothing, EventArgs.Empty)
                 Assert.True(d.Visible)
+                d.CancelButton.PerformClick()
+                Assert.True(d.IsDisposed)
 
                 Dim r As New ReVerifyNow(ta, 14, 7)
                 r.Show()
@@ -285,7 +287,6 @@ Public Class ConfigJobTests
                 Assert.True(r.noLongerActivated)
                 Assert.Equal(DialogResult.Cancel, r.DialogResult)
                 Assert.Equal({"Deactivation failed: The product needs to be activated.", "Vision is no longer activated on this computer."}, answers.Messages)
-                d.Close()
             End Using
         Finally
             mdi.Dispose()

@@ -419,8 +419,7 @@ Public Class FrmTrial
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' End stops the process at once after Exit, so no later form or code runs.
-        Application.Exit()
+        ' End stops the process at once, so no later form or code runs.
         End
     End Sub
 

@@ -9,7 +9,7 @@ Public Class frmDeactivate
 
     Private Label1 As New Label With {.Location = New Point(12, 12), .Size = New Size(336, 60)}
     Private WithEvents Button1 As New Button With {.Location = New Point(156, 84), .Size = New Size(105, 23)}
-    Private Button2 As New Button With {.Location = New Point(267, 84), .Size = New Size(81, 23), .DialogResult = DialogResult.Cancel}
+    Private WithEvents Button2 As New Button With {.Location = New Point(267, 84), .Size = New Size(81, 23), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
@@ -33,11 +33,16 @@ Public Class frmDeactivate
         Try
             ta.Deactivate(True)
         Catch ex As TurboActivateException
-            MessageBox.Show(GetLocalString("Deactivation failed") & ": " & ex.Message, Me.Text)
+            MessageBox.Show(Me, GetLocalString("Deactivation failed") & ": " & ex.Message, Me.Text)
             Exit Sub
         End Try
         MessageBox.Show(GetLocalString("Vision has been deactivated on this computer and will now close."), Me.Text)
         Application.Exit()
         End
+    End Sub
+
+    ''' <summary>FrmTrial shows this window modelessly, where the button's DialogResult closes nothing.</summary>
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
+        Me.Close()
     End Sub
 End Class
