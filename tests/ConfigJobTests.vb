@@ -318,8 +318,7 @@ Public Class ConfigJobTests
     End Sub
 
     ' J38: no updater beside the program, so the start checked nothing; the update window as a
-    ' check that found the latest version shows it (the main window's Check for updates gives it
-    ' no versions), with automatic checks switched off; a web page (which nothing opens yet)
+    ' check that found the latest version shows it, with automatic checks switched off; a web page (which nothing opens yet)
     ' closes with Escape and keeps its place; Help > Contents says that its viewer is missing.
     <Fact>
     Public Sub UpdateWebPageAndHelp_FailOrAnswerWithoutAServer()
@@ -346,6 +345,80 @@ Public Class ConfigJobTests
                 Click(fDRAVIRIO.MnuHelpContents)
                 Assert.Single(answers.Messages)
             End Using
+        Finally
+            mdi.Dispose()
+        End Try
+    End Sub
+
+    ' J38: Help > Check for updates offers the newer version that the update server gives.
+    <Fact>
+    Public Sub CheckForUpdates_FromTheMenu_OffersTheServersNewerVersion()
+        Dim dir As String = TestApp.CopyProgram()
+        Dim mdi As MDIForm = TestApp.LoadProgram(dir)
+        Try
+            SetLatestVersion(dir, "9.1.0")
+            Dim sText As String = Nothing
+            Using answers As New DialogAnswers
+                answers.FormAnswer = InScreen(Of frmDRAVIRIOUpdate)(Sub(f) sText = If(f.Button1.Visible, f.Label1.Text, ""))
+                Click(fDRAVIRIO.MnuUpdate)
+            End Using
+            Assert.EndsWith("the latest version is 9.1.0", sText)
+        Finally
+            mdi.Dispose()
+        End Try
+    End Sub
+
+    ' J38: with Check for updates on, the start offers a newer version of the update server; once
+    ' the user has excluded it there, the next start offers nothing.
+    <Fact>
+    Public Sub CheckForUpdates_AtStart_OffersANewerVersionUntilItIsExcluded()
+        Dim dir As String = TestApp.CopyProgram()
+        SetLatestVersion(dir, "9.1.0")
+        For Each bOffered As Boolean In {True, False}
+            Dim n As Integer = 0
+            Dim mdi As MDIForm
+            Using answers As New DialogAnswers
+                answers.FormAnswer = InScreen(Of frmDRAVIRIOUpdate)(Sub(f)
+                                                                        n += 1
+                                                                        f.CheckBox1.Checked = True
+                                                                    End Sub)
+                mdi = TestApp.LoadProgram(dir)
+            End Using
+            mdi.Dispose()
+            Assert.Equal(If(bOffered, 1, 0), n)
+        Next
+    End Sub
+
+    ''' <summary>Makes the update server (Version Link in DRAVIRIOWeb.ini) answer sVersion.</summary>
+    Private Shared Sub SetLatestVersion(ByVal dir As String, ByVal sVersion As String)
+        File.WriteAllText(Path.Combine(dir, "Version.txt"), sVersion)
+        Dim ini As String = Path.Combine(dir, "DRAVIRIOWeb.ini")
+        File.WriteAllText(ini, File.ReadAllText(ini).Replace("Version Link=", "Version Link=Version.txt"))
+    End Sub
+
+    ' J38: Help's web links open in the system's browser, as the licence screen's links do (here
+    ' the Manual's link names a script, which the system runs); an empty link does nothing.
+    <Fact>
+    Public Sub WebLinks_OpenInTheSystemsBrowser_AnEmptyOneDoesNothing()
+        Dim dir As String = TestApp.CopyProgram()
+        Dim mdi As MDIForm = TestApp.LoadProgram(dir)
+        Try
+            Dim sScript As String = Path.Combine(dir, "manual.sh")
+            File.WriteAllText(sScript, "#!/bin/sh" & vbLf & "echo opened > """ & sScript & ".out""" & vbLf)
+            Process.Start("chmod", "+x """ & sScript & """").WaitForExit()
+            ' As CheckLimeTrial, behind which the tests begin, reads them from DRAVIRIOWeb.ini.
+            sManualLink = sScript
+            sFAQLink = ""
+            Using answers As New DialogAnswers
+                Click(fDRAVIRIO.MnuFAQ)
+                Click(fDRAVIRIO.MnuManual)
+                Assert.Empty(answers.Messages)
+            End Using
+            For i As Integer = 1 To 50
+                If File.Exists(sScript & ".out") Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.True(File.Exists(sScript & ".out"))
         Finally
             mdi.Dispose()
         End Try

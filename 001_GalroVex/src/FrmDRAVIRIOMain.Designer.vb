@@ -60,6 +60,11 @@ Partial Class FrmDRAVIRIOMain
     Friend WithEvents MnuHelpContents As MenuItem
     Friend WithEvents MnuRegister As MenuItem
     Friend WithEvents MnuUpdate As MenuItem
+    Friend WithEvents MnuManual As MenuItem
+    Friend WithEvents MnuFAQ As MenuItem
+    Friend WithEvents MnuVidsTuts As MenuItem
+    Friend WithEvents MnuNotes As MenuItem
+    Friend WithEvents MnuMoreInfo As MenuItem
 
     Friend WithEvents ToolStrip1 As ToolStrip
     Friend WithEvents TsbNew As ToolStripButton
@@ -176,6 +181,11 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuHelpContents = New MenuItem()
         Me.MnuRegister = New MenuItem()
         Me.MnuUpdate = New MenuItem()
+        Me.MnuManual = New MenuItem()
+        Me.MnuFAQ = New MenuItem()
+        Me.MnuVidsTuts = New MenuItem()
+        Me.MnuNotes = New MenuItem()
+        Me.MnuMoreInfo = New MenuItem()
         Me.ToolStrip1 = New ToolStrip()
         Me.TsbNew = New ToolStripButton()
         Me.TsbOpen = New ToolStripButton()
@@ -304,11 +314,16 @@ Partial Class FrmDRAVIRIOMain
         Me.MnuAppearance.Text = "&Appearance..."
         Me.MnuColourset.Text = "&Colour themes..."
         Me.MnuHelp.Text = "&Help"
-        Me.MnuHelp.MenuItems.AddRange(New MenuItem() {Me.MnuHelpContents, Me.MnuRegister, Me.MnuUpdate})
+        Me.MnuHelp.MenuItems.AddRange(New MenuItem() {Me.MnuHelpContents, Me.MnuManual, Me.MnuFAQ, Me.MnuVidsTuts, Me.MnuNotes, Me.MnuMoreInfo, Me.MnuRegister, Me.MnuUpdate})
         Me.MnuHelpContents.Text = "&Contents"
         Me.MnuHelpContents.Shortcut = Shortcut.F1
         Me.MnuRegister.Text = "&Register..."
         Me.MnuUpdate.Text = "Check for &updates..."
+        Me.MnuManual.Text = "&Manual"
+        Me.MnuFAQ.Text = "&FAQ"
+        Me.MnuVidsTuts.Text = "&Videos and tutorials"
+        Me.MnuNotes.Text = "&Notes"
+        Me.MnuMoreInfo.Text = "More &information"
         '
         'ToolStrip1: the main toolbar
         '

@@ -129,6 +129,7 @@ Public Class FrmDRAVIRIOMain
             MenuItem13.MenuItems.Add(m)
         Next
         SetDisplay(1)
+        If bCheckForUpdates Then CheckForUpdates(True)
     End Sub
 
     Private Sub FrmDRAVIRIOMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -1940,9 +1941,39 @@ Public Class FrmDRAVIRIOMain
         ShowDialogScreen(New FrmRegister)
     End Sub
 
-    ''' <summary>The update window for the running version (no newer version is known here).</summary>
+    ''' <summary>
+    ''' The web links of DRAVIRIOWeb.ini (CheckLimeTrial reads them), opened in the system's browser
+    ''' as FrmTrial opens its links; an empty link does nothing there either.
+    ''' </summary>
+    Private Sub MnuWebLink_Click(sender As Object, e As EventArgs) Handles MnuManual.Click, MnuFAQ.Click, MnuVidsTuts.Click, MnuNotes.Click, MnuMoreInfo.Click
+        Dim sLink As String = If(sender Is MnuManual, sManualLink, If(sender Is MnuFAQ, sFAQLink, If(sender Is MnuVidsTuts, sVidsTutsLink, If(sender Is MnuNotes, sNotesLink, sMoreInfoLink))))
+        If sLink.Length > 0 Then
+            Try
+                Process.Start(sLink)
+            Catch
+                MessageBox.Show(GetLocalString("You have no default internet client installed."))
+            End Try
+        End If
+    End Sub
+
+    ''' <summary>The update window for the latest version that the update server gives.</summary>
     Private Sub MnuUpdate_Click(sender As Object, e As EventArgs) Handles MnuUpdate.Click
-        ShowDialogScreen(New frmDRAVIRIOUpdate With {.bUpdate = False, .nVerInfo = If(sDravirioVersion, "").Split("."c)})
+        CheckForUpdates(False)
+    End Sub
+
+    ''' <summary>
+    ''' Asks the update server (UpdateServer) for the latest version; without an answer the running
+    ''' version counts as the latest. At start (bStart) the window shows only a newer version that the
+    ''' user hasn't excluded ("Update/Excluded download").
+    ''' </summary>
+    Private Sub CheckForUpdates(ByVal bStart As Boolean)
+        Dim f As New frmDRAVIRIOUpdate With {.nVerInfo = If(UpdateServer.LatestVersion(), sDravirioVersion).Split("."c)}
+        f.bUpdate = f.NewVersion(f.nVerInfo, sDravirioVersion)
+        If bStart AndAlso Not (f.bUpdate AndAlso f.NewVersion(f.nVerInfo, GetStringValue("Update", "Excluded download", ""))) Then
+            f.Dispose()
+        Else
+            ShowDialogScreen(f)
+        End If
     End Sub
 
 #End Region
