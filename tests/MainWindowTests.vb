@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -71,6 +72,9 @@ Public Class MainWindowTests
         Assert.Equal(901, nFirstChapter)
         Assert.True(nFirstRubrics = 10, "rubrics: " & nFirstRubrics & ", " & sFirstStatus)
         Assert.True(nFirstLinks >= 20, "remedies drawn: " & nFirstLinks)
+        ' The window, with the rubric pane's scroll bar and the right-hand pane, is on the screen.
+        Dim r As Rectangle = fDRAVIRIO.RectangleToScreen(fDRAVIRIO.ClientRectangle)
+        Assert.True(Screen.PrimaryScreen.Bounds.Contains(r), "main window " & r.ToString)
     End Sub
 
     <Fact>

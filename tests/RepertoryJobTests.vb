@@ -64,12 +64,12 @@ Public Class RepertoryJobTests
     End Function
 
     ' J1: a book opens onto its chapters, a chapter shows its rubrics with their remedies in their
-    ' grades; the place the user left (as MDIForm_Closed saves it when the option is on) comes back.
+    ' grades from its first rubric; the place the user left comes back after File, Exit (one
+    ' question) and a new start, when the option is on.
     <Fact>
     Public Sub J1_BrowsingABook_ShowsRubricsAndGrades_AndTheLastPlaceComesBack()
-        Dim dir As String = TestApp.CopyProgram()
-        Using answers As New DialogAnswers
-            TestApp.LoadProgram(dir)
+        Using answers As New DialogAnswers With {.Answer = "Yes"}
+            Dim mdi As MDIForm = TestApp.LoadProgram()
             Dim tv As TreeView = fDRAVIRIO.TreeView1
             tv.SelectedNode = tv.Nodes(1)
             Assert.True(tv.Nodes(1).IsExpanded)
@@ -79,19 +79,18 @@ Public Class RepertoryJobTests
             Dim drawn = arrRLink.Cast(Of Hyper)().Where(Function(h) h.nMkr = 1).Select(Function(h) h.hypertext & " " & GetGradeValue(h.dRem.iCodeRem))
             Assert.Equal({"Ros-m 3"}, drawn)
             Assert.Equal(10, arrRLink.Count)
+            fDRAVIRIO.VScrollBar1.Value = 3
+            ShowChapter(1, 0)
+            Assert.Equal(0, fDRAVIRIO.VScrollBar1.Value)
 
-            ShowChapter(0, 2)
             fDRAVIRIO.VScrollBar1.Value = 2
             bRememberRep = True
-            WriteSettingsFile("Remember Last Position", "Remember", CStr(bRememberRep))
-            WriteSettingsFile("Remember last position", "Last position", tv.SelectedNode.FullPath & ":" & VscrValue(1).Listindex & ":" & fDRAVIRIO.VScrollBar1.Value)
-
-            TestApp.LoadProgram(dir)
-            Assert.Equal("Combined\Sleep", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
-            Assert.Equal(903, nLoadedChapter)
+            mdi = TestApp.RestartProgram(mdi)
+            Assert.Equal("Practical\Mind", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
+            Assert.Equal(1001, nLoadedChapter)
             Assert.Equal(2, fDRAVIRIO.VScrollBar1.Value)
             Assert.Equal(2, intFirst)
-            Assert.Empty(answers.Messages)
+            Assert.Equal({"Do you want to quit GalroVex?"}, answers.Messages)
         End Using
     End Sub
 

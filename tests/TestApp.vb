@@ -68,7 +68,11 @@ Public Module TestApp
         If thr IsNot Nothing AndAlso thr.IsAlive Then thr.Join(60000)
         fSpl = New frmSplash
         LoadThemes()
-        LoadConfiguration(mdi)
+        ' LoadConfiguration runs in the MDI window's Load, as MDIForm_Load runs it: Mono scales a form
+        ' to its font as it first shows, before Load, so the bounds that LoadConfiguration gives the
+        ' window stand (scaled after them, it was wider than the screen).
+        AddHandler mdi.Load, Sub() LoadConfiguration(mdi)
+        mdi.Show()
         fDRAVIRIO.Refresh()
         ' The splash screen closes itself when its bar is full.
         thr.Join(60000)
@@ -88,7 +92,7 @@ Public Module TestApp
             ev.AddEventHandler(mdi, [Delegate].CreateDelegate(ev.EventHandlerType, mdi, "MDIForm_" & sEvent))
         Next
         fDRAVIRIO.MnuExit.PerformClick()
-        ' MDIForm_Closed ends with Application.Exit, which ends the message loops of the process.
+        ' MDIForm_Closed ends with Application.ExitThread, which ends the message loops of the thread.
         ' Here the process goes on and the next modal loops would end at once (leaving the windows
         ' they disabled so): empty dialogs take those ends, until one runs.
         Dim bRan As Boolean = False

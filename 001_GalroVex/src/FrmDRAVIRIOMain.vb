@@ -36,6 +36,7 @@ Public Class FrmDRAVIRIOMain
     Private zmKey, zmRel As Toolbar.ZoomToolBar
     Private nCurrentClip As Integer
     Private bSwitchingTab As Boolean
+    Private bClosingWithMdi As Boolean
     Private dvRemedies As DataView
     Private nSelHier As Integer
     Private aClipRects(MaxClipboards - 1) As Rectangle
@@ -132,8 +133,18 @@ Public Class FrmDRAVIRIOMain
     End Sub
 
     Private Sub FrmDRAVIRIOMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        bClosingWithMdi = (e.CloseReason = CloseReason.MdiFormClosing)
         SaveToolStripLayout(ToolStrip1)
         SaveOpenNote()
+    End Sub
+
+    ''' <summary>
+    ''' Closed with its MDI window, this window stays whole until the MDI window's own Closed
+    ''' (MDIForm_Closed) has saved the place the user left, and goes with the MDI window: Mono's MDI
+    ''' client disposes a child on the child's Closed, which comes first.
+    ''' </summary>
+    Protected Overrides Sub OnClosed(e As EventArgs)
+        If Not bClosingWithMdi Then MyBase.OnClosed(e)
     End Sub
 
 #Region "Views: tabs, panes, colours"
@@ -522,6 +533,7 @@ Public Class FrmDRAVIRIOMain
         Try
             LoadData(nChapterCode)
             intFirst = 0
+            VScrollBar1.Value = 0
             SetScroll(recSymptom)
             If booCompressRubric Then LoadtvExplorer()
             If nTabCtlIndex = 1 Then SetDisplay(1)

@@ -532,7 +532,7 @@ Public Class MDIForm
             End If
 
             If bLog Then LogData("Vision closed down")
-            System.Windows.Forms.Application.Exit()
+            System.Windows.Forms.Application.ExitThread()
         Catch exCL As Exception
         Finally
             ' The log file stays open for the whole session and is closed only here.
@@ -547,7 +547,7 @@ Public Class MDIForm
             If Not IsNothing(cLinkConnection) Then cLinkConnection.Dispose()
             ' Exit is called on both the normal and the error path, so the application always ends
             ' after the main form closes.
-            System.Windows.Forms.Application.Exit()
+            System.Windows.Forms.Application.ExitThread()
         End Try
     End Sub
     Private Sub MDIForm_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
