@@ -144,6 +144,23 @@ Public Class RepertoryJobTests
         End Using
     End Sub
 
+    ' J2 in the repertorisation: each of the sample's rubrics with cross-references has its own
+    ' there, in both books.
+    <Fact>
+    Public Sub J2_EveryRubricWithCrossReferences_HasThemInTheRepertorisation()
+        Program()
+        Using answers As New DialogAnswers
+            For Each p In {(0, 0, 3), (0, 0, 4), (0, 0, 5), (0, 2, 3), (1, 0, 2), (1, 1, 4)}
+                ShowChapter(p.Item1, p.Item2)
+                fDRAVIRIO.CopyRubric(recSymptom, p.Item3)
+            Next
+            CType(fDRAVIRIO.TsddRepertorise.DropDownItems(0), ToolStripMenuItem).PerformClick()
+            Dim found = asRepXRefData.Select(Function(x) x.nChapter & " " & x.nSymRef & " " & x.nEntries)
+            Assert.Equal({"901 3 2", "901 4 2", "901 5 1", "903 3 1", "1001 2 1", "1002 4 1"}, found)
+            Assert.Empty(answers.Messages)
+        End Using
+    End Sub
+
     ' J3: go to a chapter of the current book (its list in the view the user keeps), or to a book
     ' (its first chapter); Enter or Select with nothing chosen leaves the list open.
     <Fact>

@@ -280,13 +280,15 @@ Module SampleData
     End Sub
 
     ''' <summary>
-    ''' Data\sxrBB00.wcx, one 20-byte record per rubric with cross-references (chapter, rubric,
-    ''' its reference number, the last of its pointers in scd, how many), sorted by chapter and
-    ''' rubric; Data\scdBB00.wcx, the pointers: the reference numbers of the rubrics referred to.
+    ''' Data\sxrBB00.wcx, one 20-byte record per rubric of the book's chapters (chapter, rubric,
+    ''' its reference number, the last of its pointers in scd, how many: none for most), sorted by
+    ''' chapter and rubric, as RepReadXRef reads them: it looks first at the record numbered as the
+    ''' rubric, then searches the chapter, and gives up past the end of the file; Data\scdBB00.wcx,
+    ''' the pointers: the reference numbers of the rubrics referred to.
     ''' </summary>
     Private Sub WriteCrossReferences(ByVal nBook As Integer, ByVal rubrics As List(Of Rubric))
-        Dim linked As List(Of Rubric) = rubrics.Concat(rubrics.SelectMany(Function(r) r.XRefs)).Where(Function(r) r.XRefs.Count > 0 AndAlso r.Chapter \ 100 = nBook).Distinct().OrderBy(Function(r) r.Chapter).ThenBy(Function(r) r.Index).ToList()
-        If linked.Count = 0 Then Return
+        If Not rubrics.Any(Function(r) r.XRefs.Count > 0) Then Return
+        Dim linked As List(Of Rubric) = rubrics.OrderBy(Function(r) r.Chapter).ThenBy(Function(r) r.Index).ToList()
         Dim refNo As New Dictionary(Of Rubric, Integer)
         For i As Integer = 0 To linked.Count - 1
             refNo(linked(i)) = i + 1
