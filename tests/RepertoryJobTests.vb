@@ -246,6 +246,15 @@ Public Class RepertoryJobTests
             fFind.CmdNext.PerformClick()
             Assert.Equal(1, fDRAVIRIO.VScrollBar1.Value)
             Assert.Equal({LocGetStr(ELocGuruStringID.Hardcode102_str)}, answers.Messages)
+            ' Whole words: a word that ends a rubric, or is all of it, is found there.
+            fFind.Check11.Checked = True
+            For Each w In {(1, 1, "knee", "Pain; knee"), (0, 0, "health", "Anxiety; about health"), (0, 0, "fear", "Fear")}
+                ShowChapter(w.Item1, w.Item2)
+                fFind.Text1.Text = w.Item3
+                fFind.CmdOK.PerformClick()
+                Assert.Equal(w.Item4, recSymptom(fDRAVIRIO.VScrollBar1.Value).strRubric)
+            Next
+            fFind.Check11.Checked = False
 
             fDRAVIRIO.TabControl2.SelectedIndex = 1
             Dim mm As TreeView = fDRAVIRIO.TreeView2

@@ -235,11 +235,11 @@ Partial Module modMain
                     ' occurrence is not found.
                     lngRecord = recSymptom(recFind).strRubric.ToUpper.IndexOf(strSearch.ToUpper)
                     If lngRecord = 0 Then
-                        If Mid(recSymptom(recFind).strRubric, lngRecord + Len(strSearch) + 1, 1) Like "[!a-zA-Z0-9]" Then
+                        If Mid(recSymptom(recFind).strRubric & " ", lngRecord + Len(strSearch) + 1, 1) Like "[!a-zA-Z0-9]" Then
                             Call Moveentry(recFind) : FindString = True : Exit Function
                         End If
                     ElseIf lngRecord = recSymptom(recFind).strRubric.Length - strSearch.Length And lngRecord > -1 Then
-                        If Mid(recSymptom(recFind).strRubric, lngRecord - 1, 1) Like "[!a-zA-Z0-9]" And Mid(recSymptom(recFind).strRubric, lngRecord + Len(strSearch), 1) Like "[!a-zA-Z0-9]" Then
+                        If Mid(recSymptom(recFind).strRubric, lngRecord, 1) Like "[!a-zA-Z0-9]" Then
                             Call Moveentry(recFind) : FindString = True : Exit Function
                         End If
                     ElseIf lngRecord > -1 Then
