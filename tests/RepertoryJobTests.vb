@@ -265,6 +265,20 @@ Public Class RepertoryJobTests
             Assert.Null(bar.Items("btnSave"))
             bar.Items("btnFind").PerformClick()
             Assert.Equal({"FrmMMFind: &Find", GetLocalString("No items found")}, answers.Messages.Skip(1))
+            ' Search, Find in page opens the same finder on this tab.
+            Dim sFound As String = Nothing
+            answers.FormAnswer = Function(f)
+                                     Dim mf As FrmMMFind = TryCast(f, FrmMMFind)
+                                     If mf Is Nothing Then Return False
+                                     mf.Text1.Text = "worse"
+                                     mf.CmdOK.PerformClick()
+                                     sFound = fDRAVIRIO.RtbMM1.SelectedText
+                                     mf.CmdCancel.PerformClick()
+                                     Return True
+                                 End Function
+            fDRAVIRIO.MnuFind.PerformClick()
+            Assert.Equal("worse", sFound, ignoreCase:=True)
+            answers.FormAnswer = Nothing
 
             Dim rtb As RichTextBoxEx = fDRAVIRIO.RtbMM1
             Using f As New FrmMMFind With {.rtb = rtb}

@@ -1795,6 +1795,8 @@ Public Class FrmDRAVIRIOMain
     End Sub
 
     Private Sub MnuFind_Click(sender As Object, e As EventArgs) Handles MnuFind.Click, TsbFind.Click
+        ' FrmFind searches the rubrics; the materia medica text has the finder of its pane's toolbar.
+        If nTabCtlIndex = 2 Then ShowDialogScreen(New FrmMMFind With {.rtb = RtbMM1}) : Exit Sub
         ShowScreen(fFind)
     End Sub
 
