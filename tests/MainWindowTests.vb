@@ -77,6 +77,17 @@ Public Class MainWindowTests
         Assert.True(Screen.PrimaryScreen.Bounds.Contains(r), "main window " & r.ToString)
     End Sub
 
+    ' The Case menu and the Repertorise list name each clipboard as its window and the strip do.
+    <Fact>
+    Public Sub ClipboardMenus_NameTheClipboardsAsTheirWindowsDo()
+        Program()
+        fDRAVIRIO.MnuClipboards.MenuItems(3).PerformClick()
+        Dim f As FrmClip = Application.OpenForms.OfType(Of FrmClip)().Single(Function(c) c.clipindex = 3)
+        Assert.Equal(f.Text, fDRAVIRIO.MnuClipboards.MenuItems(3).Text)
+        Assert.Equal(f.Text, fDRAVIRIO.TsddRepertorise.DropDownItems(3).Text)
+        f.Close()
+    End Sub
+
     <Fact>
     Public Sub MissingChapterFile_ShowsAnEmptyChapter()
         Program()

@@ -78,10 +78,10 @@ Public Class FrmDRAVIRIOMain
             ToolStrip2.Items.Add(b)
         Next
         For n As Integer = 0 To MaxClipboards - 1
-            Dim m As New MenuItem(GetLocalString("Clipboard") & " " & (n + 1)) With {.Tag = n}
+            Dim m As New MenuItem(ClipName(n)) With {.Tag = n}
             AddHandler m.Click, AddressOf ClipboardMenu_Click
             MnuClipboards.MenuItems.Add(m)
-            Dim r As New ToolStripMenuItem(GetLocalString("Clipboard") & " " & (n + 1)) With {.Tag = n}
+            Dim r As New ToolStripMenuItem(ClipName(n)) With {.Tag = n}
             AddHandler r.Click, AddressOf Repertorise_Click
             TsddRepertorise.DropDownItems.Add(r)
         Next
