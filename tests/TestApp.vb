@@ -68,11 +68,11 @@ Public Module TestApp
         If thr IsNot Nothing AndAlso thr.IsAlive Then thr.Join(60000)
         fSpl = New frmSplash
         LoadThemes()
-        ' LoadConfiguration runs in the MDI window's Load, as MDIForm_Load runs it: Mono scales a form
-        ' to its font as it first shows, before Load, so the bounds that LoadConfiguration gives the
-        ' window stand (scaled after them, it was wider than the screen).
-        AddHandler mdi.Load, Sub() LoadConfiguration(mdi)
+        ' The MDI window shows before LoadConfiguration, as Application.Run(MDIForm) shows it before
+        ' MDIForm_Load: Mono scales a form to its font as it first shows, so the bounds that
+        ' LoadConfiguration gives the window stand (scaled after them, it was wider than the screen).
         mdi.Show()
+        LoadConfiguration(mdi)
         fDRAVIRIO.Refresh()
         ' The splash screen closes itself when its bar is full.
         thr.Join(60000)
