@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -71,6 +72,20 @@ Public Class MainWindowTests
         Assert.Equal(901, nFirstChapter)
         Assert.True(nFirstRubrics = 10, "rubrics: " & nFirstRubrics & ", " & sFirstStatus)
         Assert.True(nFirstLinks >= 20, "remedies drawn: " & nFirstLinks)
+        ' The window, with the rubric pane's scroll bar and the right-hand pane, is on the screen.
+        Dim r As Rectangle = fDRAVIRIO.RectangleToScreen(fDRAVIRIO.ClientRectangle)
+        Assert.True(Screen.PrimaryScreen.Bounds.Contains(r), "main window " & r.ToString)
+    End Sub
+
+    ' The Case menu and the Repertorise list name each clipboard as its window and the strip do.
+    <Fact>
+    Public Sub ClipboardMenus_NameTheClipboardsAsTheirWindowsDo()
+        Program()
+        fDRAVIRIO.MnuClipboards.MenuItems(3).PerformClick()
+        Dim f As FrmClip = Application.OpenForms.OfType(Of FrmClip)().Single(Function(c) c.clipindex = 3)
+        Assert.Equal(f.Text, fDRAVIRIO.MnuClipboards.MenuItems(3).Text)
+        Assert.Equal(f.Text, fDRAVIRIO.TsddRepertorise.DropDownItems(3).Text)
+        f.Close()
     End Sub
 
     <Fact>

@@ -64,12 +64,12 @@ Public Class RepertoryJobTests
     End Function
 
     ' J1: a book opens onto its chapters, a chapter shows its rubrics with their remedies in their
-    ' grades; the place the user left (as MDIForm_Closed saves it when the option is on) comes back.
+    ' grades from its first rubric; the place the user left comes back after File, Exit (one
+    ' question) and a new start, when the option is on.
     <Fact>
     Public Sub J1_BrowsingABook_ShowsRubricsAndGrades_AndTheLastPlaceComesBack()
-        Dim dir As String = TestApp.CopyProgram()
-        Using answers As New DialogAnswers
-            TestApp.LoadProgram(dir)
+        Using answers As New DialogAnswers With {.Answer = "Yes"}
+            Dim mdi As MDIForm = TestApp.LoadProgram()
             Dim tv As TreeView = fDRAVIRIO.TreeView1
             tv.SelectedNode = tv.Nodes(1)
             Assert.True(tv.Nodes(1).IsExpanded)
@@ -79,19 +79,18 @@ Public Class RepertoryJobTests
             Dim drawn = arrRLink.Cast(Of Hyper)().Where(Function(h) h.nMkr = 1).Select(Function(h) h.hypertext & " " & GetGradeValue(h.dRem.iCodeRem))
             Assert.Equal({"Ros-m 3"}, drawn)
             Assert.Equal(10, arrRLink.Count)
+            fDRAVIRIO.VScrollBar1.Value = 3
+            ShowChapter(1, 0)
+            Assert.Equal(0, fDRAVIRIO.VScrollBar1.Value)
 
-            ShowChapter(0, 2)
             fDRAVIRIO.VScrollBar1.Value = 2
             bRememberRep = True
-            WriteSettingsFile("Remember Last Position", "Remember", CStr(bRememberRep))
-            WriteSettingsFile("Remember last position", "Last position", tv.SelectedNode.FullPath & ":" & VscrValue(1).Listindex & ":" & fDRAVIRIO.VScrollBar1.Value)
-
-            TestApp.LoadProgram(dir)
-            Assert.Equal("Combined\Sleep", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
-            Assert.Equal(903, nLoadedChapter)
+            mdi = TestApp.RestartProgram(mdi)
+            Assert.Equal("Practical\Mind", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
+            Assert.Equal(1001, nLoadedChapter)
             Assert.Equal(2, fDRAVIRIO.VScrollBar1.Value)
             Assert.Equal(2, intFirst)
-            Assert.Empty(answers.Messages)
+            Assert.Equal({"Do you want to quit GalroVex?"}, answers.Messages)
         End Using
     End Sub
 
@@ -223,6 +222,23 @@ Public Class RepertoryJobTests
         End Using
     End Sub
 
+    ' J2 in the repertorisation: each of the sample's rubrics with cross-references has its own
+    ' there, in both books.
+    <Fact>
+    Public Sub J2_EveryRubricWithCrossReferences_HasThemInTheRepertorisation()
+        Program()
+        Using answers As New DialogAnswers
+            For Each p In {(0, 0, 3), (0, 0, 4), (0, 0, 5), (0, 2, 3), (1, 0, 2), (1, 1, 4)}
+                ShowChapter(p.Item1, p.Item2)
+                fDRAVIRIO.CopyRubric(recSymptom, p.Item3)
+            Next
+            CType(fDRAVIRIO.TsddRepertorise.DropDownItems(0), ToolStripMenuItem).PerformClick()
+            Dim found = asRepXRefData.Select(Function(x) x.nChapter & " " & x.nSymRef & " " & x.nEntries)
+            Assert.Equal({"901 3 2", "901 4 2", "901 5 1", "903 3 1", "1001 2 1", "1002 4 1"}, found)
+            Assert.Empty(answers.Messages)
+        End Using
+    End Sub
+
     ' J3: go to a chapter of the current book (its list in the view the user keeps), or to a book
     ' (its first chapter); Enter or Select with nothing chosen leaves the list open.
     <Fact>
@@ -308,6 +324,15 @@ Public Class RepertoryJobTests
             fFind.CmdNext.PerformClick()
             Assert.Equal(1, fDRAVIRIO.VScrollBar1.Value)
             Assert.Equal({LocGetStr(ELocGuruStringID.Hardcode102_str)}, answers.Messages)
+            ' Whole words: a word that ends a rubric, or is all of it, is found there.
+            fFind.Check11.Checked = True
+            For Each w In {(1, 1, "knee", "Pain; knee"), (0, 0, "health", "Anxiety; about health"), (0, 0, "fear", "Fear")}
+                ShowChapter(w.Item1, w.Item2)
+                fFind.Text1.Text = w.Item3
+                fFind.CmdOK.PerformClick()
+                Assert.Equal(w.Item4, recSymptom(fDRAVIRIO.VScrollBar1.Value).strRubric)
+            Next
+            fFind.Check11.Checked = False
 
             fDRAVIRIO.TabControl2.SelectedIndex = 1
             Dim mm As TreeView = fDRAVIRIO.TreeView2
@@ -318,6 +343,20 @@ Public Class RepertoryJobTests
             Assert.Null(bar.Items("btnSave"))
             bar.Items("btnFind").PerformClick()
             Assert.Equal({"FrmMMFind: &Find", GetLocalString("No items found")}, answers.Messages.Skip(1))
+            ' Search, Find in page opens the same finder on this tab.
+            Dim sFound As String = Nothing
+            answers.FormAnswer = Function(f)
+                                     Dim mf As FrmMMFind = TryCast(f, FrmMMFind)
+                                     If mf Is Nothing Then Return False
+                                     mf.Text1.Text = "worse"
+                                     mf.CmdOK.PerformClick()
+                                     sFound = fDRAVIRIO.RtbMM1.SelectedText
+                                     mf.CmdCancel.PerformClick()
+                                     Return True
+                                 End Function
+            fDRAVIRIO.MnuFind.PerformClick()
+            Assert.Equal("worse", sFound, ignoreCase:=True)
+            answers.FormAnswer = Nothing
 
             Dim rtb As RichTextBoxEx = fDRAVIRIO.RtbMM1
             Using f As New FrmMMFind With {.rtb = rtb}

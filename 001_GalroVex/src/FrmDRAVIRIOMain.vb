@@ -36,6 +36,7 @@ Public Class FrmDRAVIRIOMain
     Private zmKey, zmRel As Toolbar.ZoomToolBar
     Private nCurrentClip As Integer
     Private bSwitchingTab As Boolean
+    Private bClosingWithMdi As Boolean
     Private dvRemedies As DataView
     Private nSelHier As Integer
     Private aClipRects(MaxClipboards - 1) As Rectangle
@@ -78,10 +79,10 @@ Public Class FrmDRAVIRIOMain
             ToolStrip2.Items.Add(b)
         Next
         For n As Integer = 0 To MaxClipboards - 1
-            Dim m As New MenuItem(GetLocalString("Clipboard") & " " & (n + 1)) With {.Tag = n}
+            Dim m As New MenuItem(ClipName(n)) With {.Tag = n}
             AddHandler m.Click, AddressOf ClipboardMenu_Click
             MnuClipboards.MenuItems.Add(m)
-            Dim r As New ToolStripMenuItem(GetLocalString("Clipboard") & " " & (n + 1)) With {.Tag = n}
+            Dim r As New ToolStripMenuItem(ClipName(n)) With {.Tag = n}
             AddHandler r.Click, AddressOf Repertorise_Click
             TsddRepertorise.DropDownItems.Add(r)
         Next
@@ -134,8 +135,18 @@ Public Class FrmDRAVIRIOMain
     End Sub
 
     Private Sub FrmDRAVIRIOMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        bClosingWithMdi = (e.CloseReason = CloseReason.MdiFormClosing)
         SaveToolStripLayout(ToolStrip1)
         SaveOpenNote()
+    End Sub
+
+    ''' <summary>
+    ''' Closed with its MDI window, this window stays whole until the MDI window's own Closed
+    ''' (MDIForm_Closed) has saved the place the user left, and goes with the MDI window: Mono's MDI
+    ''' client disposes a child on the child's Closed, which comes first.
+    ''' </summary>
+    Protected Overrides Sub OnClosed(e As EventArgs)
+        If Not bClosingWithMdi Then MyBase.OnClosed(e)
     End Sub
 
 #Region "Views: tabs, panes, colours"
@@ -537,6 +548,7 @@ Public Class FrmDRAVIRIOMain
         Try
             LoadData(nChapterCode)
             intFirst = 0
+            VScrollBar1.Value = 0
             SetScroll(recSymptom)
             If booCompressRubric Then LoadtvExplorer()
             If nTabCtlIndex = 1 Then SetDisplay(1)
@@ -1949,6 +1961,8 @@ Public Class FrmDRAVIRIOMain
     End Sub
 
     Private Sub MnuFind_Click(sender As Object, e As EventArgs) Handles MnuFind.Click, TsbFind.Click
+        ' FrmFind searches the rubrics; the materia medica text has the finder of its pane's toolbar.
+        If nTabCtlIndex = 2 Then ShowDialogScreen(New FrmMMFind With {.rtb = RtbMM1}) : Exit Sub
         ShowScreen(fFind)
     End Sub
 
