@@ -14,9 +14,16 @@ Public Module TestApp
             ' A folder is copied even when empty (Data/Notes of a new installation).
             If Directory.Exists(f) Then Directory.CreateDirectory(Path.Combine(dir, rel)) : Continue For
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(dir, rel)))
-            File.Copy(f, Path.Combine(dir, rel))
+            ' The native libraries (SkiaSharp's, most of the program's size) are hard-linked where
+            ' the file system allows: the program never writes them.
+            Dim native As Boolean = Path.GetFileName(f).StartsWith("lib") AndAlso {".so", ".dylib", ".dll"}.Contains(Path.GetExtension(f))
+            If Not (native AndAlso link(f, Path.Combine(dir, rel)) = 0) Then File.Copy(f, Path.Combine(dir, rel))
         Next
         Return dir
+    End Function
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Function link(ByVal oldpath As String, ByVal newpath As String) As Integer
     End Function
 
     <Runtime.InteropServices.DllImport("__Internal")>
@@ -64,10 +71,6 @@ Public Module TestApp
         GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(mdi, Nothing)
         GetType(MDIForm).GetMethod("InitializeComponent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mdi, Nothing)
         mdi.TmrSave.Stop()
-        ' The splash screen is one form for the process, shown once by the program; a later load
-        ' in the same test run gets a new one after the last has closed itself.
-        If thr IsNot Nothing AndAlso thr.IsAlive Then thr.Join(60000)
-        fSpl = New frmSplash
         LoadThemes()
         ' The MDI window shows before LoadConfiguration, as Application.Run(MDIForm) shows it before
         ' MDIForm_Load: Mono scales a form to its font as it first shows, so the bounds that
@@ -75,7 +78,6 @@ Public Module TestApp
         mdi.Show()
         LoadConfiguration(mdi)
         fDRAVIRIO.Refresh()
-        ' The splash screen closes itself when its bar is full.
         thr.Join(60000)
         Return mdi
     End Function

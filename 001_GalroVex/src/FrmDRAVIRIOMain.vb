@@ -92,26 +92,7 @@ Public Class FrmDRAVIRIOMain
         RebuildBackMenu()
     End Sub
 
-    ''' <summary>
-    ''' The data is loaded once this window opens, so the splash that LoadConfiguration runs on a
-    ''' thread of its own is closed first: two threads drawing windows at once hang Mono's X11
-    ''' driver.
-    ''' </summary>
-    Private Shared Sub EndSplash()
-        Try
-            If thr Is Nothing OrElse Not thr.IsAlive Then Exit Sub
-            Dim t0 As Date = Date.Now
-            Do While thr.IsAlive AndAlso Not fSpl.IsHandleCreated AndAlso (Date.Now - t0).TotalSeconds < 3
-                Threading.Thread.Sleep(20)
-            Loop
-            If fSpl.IsHandleCreated Then fSpl.BeginInvoke(New MethodInvoker(AddressOf fSpl.Close))
-            thr.Join(3000)
-        Catch
-        End Try
-    End Sub
-
     Private Sub FrmDRAVIRIOMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        EndSplash()
         Try
             SplitConClip.SplitterDistance = 60
             SplitConMain.SplitterDistance = 200

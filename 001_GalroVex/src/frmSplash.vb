@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The splash window shown on its own thread while LoadConfiguration loads the data. Its timer
-''' steps the progress bar and closes the window when the bar is full.
+''' steps the progress bar and closes the window when the bar is full. Not shown under Mono
+''' (see ShowDialog).
 ''' </summary>
 Public Class frmSplash
     Inherits System.Windows.Forms.Form
@@ -19,6 +20,16 @@ Public Class frmSplash
         Me.Controls.Add(Label1)
         Me.Controls.Add(ProgressBar1)
     End Sub
+
+    ''' <summary>
+    ''' Under Mono, shows nothing: LoadConfiguration shows the splash on a thread of its own while it
+    ''' goes on loading and drawing, and Mono's WinForms crashes natively now and then when two
+    ''' threads draw windows at once.
+    ''' </summary>
+    Public Shadows Function ShowDialog() As DialogResult
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return MyBase.ShowDialog()
+        Return DialogResult.None
+    End Function
 
     Private Sub frmSplash_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         Timer1.Start()
