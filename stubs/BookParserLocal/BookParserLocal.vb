@@ -11,7 +11,7 @@
 Imports System.Text
 Imports System.Text.RegularExpressions
 
-Module BookParserLocal
+Public Module BookParserLocal
 
     Function Main(ByVal args() As String) As Integer
         Dim opt As New Dictionary(Of String, String)
@@ -44,8 +44,17 @@ Module BookParserLocal
         Next
         Directory.CreateDirectory(opt("-o"))
         File.WriteAllLines(opt("-a"), list)
+        WriteIndex(Path.Combine(opt("-o"), opt("-i")), hits)
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' The index files sIndex.ix1 and sIndex.ix2 of the hits (word, then book, chapter, section,
+    ''' paragraph, sentence, word), as described above; the sample data's generator writes the
+    ''' books' indexes with it too.
+    ''' </summary>
+    Public Sub WriteIndex(ByVal sIndex As String, ByVal hits As List(Of Tuple(Of String, Integer())))
         Dim sorted = hits.OrderBy(Function(h) h.Item1, StringComparer.Ordinal).ToList()
-        Dim sIndex As String = Path.Combine(opt("-o"), opt("-i"))
         File.WriteAllLines(sIndex & ".ix2", sorted.Select(Function(h) h.Item1 & vbTab & String.Join(vbTab, h.Item2)), New UTF8Encoding(False))
         Using w As New BinaryWriter(File.Create(sIndex & ".ix1"), Encoding.GetEncoding(1252))
             Dim nLine As Integer = 0
@@ -56,8 +65,7 @@ Module BookParserLocal
                 nLine += g.Count()
             Next
         End Using
-        Return 0
-    End Function
+    End Sub
 
     ''' <summary>The text of a rich text file: its groups of fonts, colours and the like, control words and braces dropped.</summary>
     Private Function PlainText(ByVal s As String) As String

@@ -347,7 +347,7 @@ Module SampleData
                 w.Write(s)
             Next
         End Using
-        WriteBookIndex(sPrefix, hits)
+        GalroVex.BookParserLocal.WriteIndex(Path.Combine(app, "Index", sPrefix), hits)
     End Sub
 
     ''' <summary>
@@ -381,21 +381,6 @@ Module SampleData
         Return hits
     End Function
 
-    ''' <summary>The index of a book or of My Notes, PREFIX.ix1 and PREFIX.ix2, as above.</summary>
-    Private Sub WriteBookIndex(ByVal sPrefix As String, ByVal hits As List(Of Tuple(Of String, Integer())))
-        Dim sorted = hits.OrderBy(Function(h) h.Item1, StringComparer.Ordinal).ToList()
-        File.WriteAllLines(Path.Combine(app, "Index", sPrefix & ".ix2"), sorted.Select(Function(h) h.Item1 & vbTab & String.Join(vbTab, h.Item2)), New UTF8Encoding(False))
-        Using w As New BinaryWriter(File.Create(Path.Combine(app, "Index", sPrefix & ".ix1")), cp1252)
-            Dim nLine As Integer = 0
-            For Each g In sorted.GroupBy(Function(h) h.Item1)
-                w.Write(g.Key)
-                w.Write(g.Count())
-                w.Write(nLine)
-                nLine += g.Count()
-            Next
-        End Using
-    End Sub
-
     ''' <summary>
     ''' My Notes: My Notes\[folder\]name.rtf, their list MyNotes.dta (written by the program's
     ''' SaveMyNotesFiles), Index\MyIndex.txt ("number,file" a line) and the index Index\MyIndex.ix1
@@ -418,6 +403,6 @@ Module SampleData
         Next
         Run("SaveMyNotesFiles")
         File.WriteAllLines(Path.Combine(app, "Index", "MyIndex.txt"), index)
-        WriteBookIndex("MyIndex", hits)
+        GalroVex.BookParserLocal.WriteIndex(Path.Combine(app, "Index", "MyIndex"), hits)
     End Sub
 End Module
