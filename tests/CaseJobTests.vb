@@ -183,7 +183,8 @@ Public Class CaseJobTests
 
     ' J29: a visit listed in the main window's Visits pane opens by Enter or a double click as the
     ' case manager opens one: the patient and the visit selected, its View/Edit; the repertorised
-    ' visit keeps its case file. Once the patient is deleted there, the pane lists nothing.
+    ' visit keeps its case file when another is opened first. Once the patient is deleted there,
+    ' the pane lists nothing.
     <Fact>
     Public Sub VisitsPane_OpensTheVisitChosen_AndEmptiesOnceItsPatientIsDeleted()
         Using mdi As MDIForm = Program(), answers As New DialogAnswers
@@ -198,12 +199,12 @@ Public Class CaseJobTests
                                                       opened.Add(c.CurrentID & " " & fCase.LvPatient.SelectedItems(0).Text & " " & CStr(fCase.LvConsultation.SelectedItems(0).Tag))
                                                       c.Close()
                                                   End Sub)
-            fDRAVIRIO.LstVisits.SelectedIndex = 1
+            fDRAVIRIO.LstVisits.SelectedIndex = 0
             ProgramCopy.Invoke(fDRAVIRIO, "LstVisits_Open", fDRAVIRIO.LstVisits, New KeyEventArgs(Keys.Enter))
             Assert.Equal(sCase, Row("SELECT * FROM Consultation WHERE [Unique Id]=2;")("Repertorisation File Name"))
-            fDRAVIRIO.LstVisits.SelectedIndex = 0
+            fDRAVIRIO.LstVisits.SelectedIndex = 1
             ProgramCopy.Invoke(fDRAVIRIO, "LstVisits_Open", fDRAVIRIO.LstVisits, EventArgs.Empty)
-            Assert.Equal({"2 Testperson 2", "1 Testperson 1"}, opened)
+            Assert.Equal({"1 Testperson 1", "2 Testperson 2"}, opened)
             Assert.True(fCase.Visible)
 
             answers.Answer = "Yes"

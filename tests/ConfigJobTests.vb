@@ -221,7 +221,7 @@ Public Class ConfigJobTests
 
     ' J34: the kingdom filter on the remedy tree: all minerals (their picture), the molluscs, and
     ' the monocots among the flowering plants (ticked, then unticked by the double-click that opens
-    ' their groups); Clear and Filter show all again.
+    ' their groups); Cancel keeps the filter; Clear and Filter show all again.
     <Fact>
     Public Sub KingdomFilter_ShowsItsRemediesInTheRemedyTree_ClearShowsAll()
         Dim mdi As MDIForm = TestApp.LoadProgram()
@@ -243,6 +243,10 @@ Public Class ConfigJobTests
                 answers.FormAnswer = Function(f) kingdoms(f) OrElse groups(f)
                 Click(fDRAVIRIO.MnuKFilter)
                 Assert.Equal({"Calx-v", "Ferr-r", "Lil-n", "Sep-al"}, fDRAVIRIO.TreeView3.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                ' Cancel leaves the filter in force.
+                answers.FormAnswer = InScreen(Of FrmKFilter)(Sub(k) k.Button5.PerformClick())
+                Click(fDRAVIRIO.MnuKFilter)
+                Assert.Equal(4, fDRAVIRIO.TreeView3.Nodes.Count)
 
                 answers.FormAnswer = InScreen(Of FrmKFilter)(
                     Sub(k)
@@ -284,8 +288,8 @@ Public Class ConfigJobTests
     End Sub
 
     ' J35: File > Backup, beyond StandInTests' cases and settings: the user's own notes, keynotes,
-    ' relationships, My Repertory and the rest, every category ticked as the window opens. Closing
-    ' the question where the case files are cancels the backup; without "My Cases" it runs, and a
+    ' relationships, My Repertory, DRAVIRIO.INI and the rest, every category ticked as the window
+    ' opens. Closing the question where the case files are cancels the backup; without "My Cases" it runs, and a
     ' restore brings the deleted files back.
     <Fact>
     Public Sub Backup_OfTheUsersFiles_IsRestored()
@@ -300,7 +304,7 @@ Public Class ConfigJobTests
             n.Show()
             n.RichTextBox1.Text = "Worse at night"
             n.Button1.PerformClick()
-            Dim own As String() = {Path.Combine("Data", "Notes", "SYN00901.brn"), Path.Combine("My KeyNotes", "Ferr-r.user.key"), Path.Combine("Relate", "Ferr-r.user.rel")}
+            Dim own As String() = {Path.Combine("Data", "Notes", "SYN00901.brn"), Path.Combine("My KeyNotes", "Ferr-r.user.key"), Path.Combine("Relate", "Ferr-r.user.rel"), "DRAVIRIO.INI"}
             File.WriteAllText(Path.Combine(dir, own(1)), "{\rtf1 Iron keynote}")
             File.WriteAllText(Path.Combine(dir, own(2)), "{\rtf1 Iron relations}")
 
@@ -323,6 +327,7 @@ Public Class ConfigJobTests
                             File.Delete(Path.Combine(dir, e))
                         Next
                         answers.Messages.Clear()
+                        f.ChkRConfig.Checked = True
                         f.CmdRestore.PerformClick()
                         Assert.Equal("Finished", answers.Messages.Last())
                     End Sub)
@@ -429,6 +434,8 @@ Public Class ConfigJobTests
         DialogAnswers.During(Sub() mdi = TestApp.LoadProgram())
         Try
             Assert.False(File.Exists(sAppPath & "VisionUpdater.exe"))
+            ' The version shown and compared is the program's own, without the build's commit id.
+            Assert.Equal("1.0.0", FileVersionInfo.GetVersionInfo(GetType(MDIForm).Assembly.Location).ProductVersion)
             Dim u As New frmDRAVIRIOUpdate With {.bUpdate = False}
             u.Show()
             Assert.Contains("You are running the latest version of Vision", u.Label1.Text)

@@ -143,7 +143,7 @@ Public Class UserContentJobTests
         Using answers As New DialogAnswers With {.Answer = "Yes"}
             Dim user As New UserInput(answers)
             Dim mdi As MDIForm = TestApp.LoadProgram()
-            Dim rubrics As New Queue(Of String)({"Craving; salt; evening", "Craving; sweets"})
+            Dim rubrics As New Queue(Of String)({"Craving; salt; evening", "Craving; sweets", "craving; sweets"})
             user.Screens("FrmMyRepertory") = Sub(f)
                                                     Dim m As FrmMyRepertory = CType(f, FrmMyRepertory)
                                                     ' Delete Rx with no remedy chosen does nothing.
@@ -168,6 +168,12 @@ Public Class UserContentJobTests
             Dim s As Symptom = recSymptom.Single(Function(r) r.strRubric = "Craving; salt; evening")
             Assert.Equal({10006, 30007}, Enumerable.Range(0, s.lCrossRef).Select(Function(j) GetRemedies(s.iNumRem, j, 38).iCodeRem).ToArray())
             Assert.Contains(recSymptom, Function(r) r.strRubric = "Craving; sweets")
+            ' A rubric's text saved again (in any case) replaces that rubric.
+            Dim nRubrics As Integer = recSymptom.Length
+            fDRAVIRIO.MnuMyRep.PerformClick()
+            Assert.Equal(nRubrics, recSymptom.Length)
+            Assert.Contains(recSymptom, Function(r) r.strRubric = "craving; sweets")
+            Assert.Contains(recSymptom, Function(r) r.strRubric = "Craving; salt; evening")
             Assert.Empty(Said(answers))
             mdi.Dispose()
         End Using
@@ -300,6 +306,32 @@ Public Class UserContentJobTests
             ' Anxiety's words went to its own record: Anxiety; evening keeps its word.
             Assert.Equal("followed by", acConnections.Single(Function(c) c.nIndex = 1).sConnection(0).TrimEnd(Chr(0), " "c))
             Assert.Empty(Said(answers))
+            mdi.Dispose()
+        End Using
+    End Sub
+
+    ' J26: a word connected to the first rubric of a chapter that had no connections is found.
+    <Fact>
+    Public Sub Connections_OfTheFirstRubricOfANewChapter_AreFoundBySearch()
+        Using answers As New DialogAnswers
+            Dim user As New UserInput(answers)
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            user.Screens("FrmConnections") = Sub(f)
+                                                    Dim m As FrmConnections = CType(f, FrmConnections)
+                                                    m.LstConnections.SelectedItem = "accompanied by"
+                                                    m.CmdAddlst.PerformClick()
+                                                    m.CmdConnect.PerformClick()
+                                                    m.Close()
+                                                End Sub
+            fDRAVIRIO.TreeView1.SelectedNode = fDRAVIRIO.TreeView1.Nodes(0).Nodes(1)
+            recSymptom(0).bHighlight = True
+            fDRAVIRIO.MnuConnections.PerformClick()
+            fDRAVIRIO.MnuSearch.PerformClick()
+            fSrch.OptConnections.Checked = True
+            fSrch.TvThemes.SelectedNode = fSrch.TvThemes.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "accompanied by")
+            ProgramCopy.Invoke(fSrch, "TvThemes_DoubleClick", fSrch.TvThemes, EventArgs.Empty)
+            fSrch.Command12.PerformClick()
+            Assert.Contains("Head", fDRAVIRIO.TreeView5.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
             mdi.Dispose()
         End Using
     End Sub

@@ -234,7 +234,7 @@ Friend Class FrmBackup
 
         If ChkConfig.Checked = True Then
             ' Config files
-            sFiles = IO.Directory.GetFiles(sAppPath, "*.ini")
+            sFiles = Array.FindAll(IO.Directory.GetFiles(sAppPath), Function(s) s Like "*.ini")
             iTotalFiles = iTotalFiles + sFiles.GetLength(0)
             sFiles = IO.Directory.GetFiles(sAppPath, "*.dta")
             iTotalFiles = iTotalFiles + sFiles.GetLength(0)
@@ -390,7 +390,7 @@ Friend Class FrmBackup
 
         If ChkConfig.Checked = True Then
             ' Config files
-            sFiles = IO.Directory.GetFiles(sAppPath, "*.ini")
+            sFiles = Array.FindAll(IO.Directory.GetFiles(sAppPath), Function(s) s Like "*.ini")
             AddFiles(C1Zip, sFiles)
 
             sFiles = IO.Directory.GetFiles(sAppPath, "*.dta")

@@ -69,8 +69,8 @@ Friend Class FrmConnections
 			acConnections(n).Initialize()
 
 			acConnections(n).nIndex = nIndex
-			acConnections(n).strRubric = sRubric
 		End If
+		acConnections(n).strRubric = sRubric
 		
 		' Clear all eleven slots first so links removed from the list do not survive in the
 		' record.

@@ -1579,6 +1579,8 @@ Public Class FrmDRAVIRIOMain
                 Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM [Current Patient] WHERE [Visit Unique ID]=?;", conn)
                 cmd.Parameters.AddWithValue("?", anPnlVisits(i))
                 If CInt(cmd.ExecuteScalar()) = 0 Then
+                    ' The repertorised visit keeps its case file, saved as ReActivate saves it.
+                    Call New OleDbCommand("UPDATE Consultation SET [Repertorisation File Name]=(SELECT [Rep File Name] FROM [Current Patient]) WHERE [Unique Id] IN (SELECT [Visit Unique ID] FROM [Current Patient] WHERE [Rep File Name] IS NOT NULL);", conn).ExecuteNonQuery()
                     Call New OleDbCommand("DELETE FROM [Current Patient];", conn).ExecuteNonQuery()
                     cmd = New OleDbCommand("INSERT INTO [Current Patient] ([Patient Unique ID], [Visit Unique ID]) VALUES (?, ?);", conn)
                     cmd.Parameters.AddWithValue("?", CInt(Val(CStr(PnlVisits.Tag).Split("|"c)(0))))
@@ -2064,8 +2066,11 @@ Public Class FrmDRAVIRIOMain
 
     ''' <summary>The kingdom filter, built anew as the window opens with nothing ticked, on the remedy tree.</summary>
     Private Sub MnuKFilter_Click(sender As Object, e As EventArgs) Handles MnuKFilter.Click
+        ' The window builds the filter afresh; closed without Filter, it leaves the one in force.
+        Dim sFilter As String = sKFRFilter, f As New FrmKFilter
         sKFRFilter = ""
-        ShowDialogScreen(New FrmKFilter)
+        ShowDialogScreen(f)
+        If f.DialogResult <> DialogResult.OK Then sKFRFilter = sFilter
         FilterTree(3, 1)
     End Sub
 

@@ -218,6 +218,7 @@ Public Class FrmKFilter
         Else
             AddtoFilter(Treeview4)
         End If
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

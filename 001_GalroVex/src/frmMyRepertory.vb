@@ -65,6 +65,7 @@ Friend Class FrmMyRepertory
                     ' count as the same.
                     If StrComp(strItem, TxtRubric.Text, 1) = 0 Then
                         Located = True
+                        nIndex = N
                         Exit For
                     End If
                 Next
