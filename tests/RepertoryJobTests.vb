@@ -94,6 +94,34 @@ Public Class RepertoryJobTests
         End Using
     End Sub
 
+    ' J1: the rubric the user left on the Repertory view comes back after a restart, when the
+    ' program was closed on another view; also when a search had shown its results meanwhile.
+    <Fact>
+    Public Sub J1_TheRubricLeftOnTheRepertoryComesBack_WhenClosedOnAnotherView()
+        Using answers As New DialogAnswers With {.Answer = "Yes"}
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            ShowChapter(1, 0)
+            fDRAVIRIO.VScrollBar1.Value = 1
+            fDRAVIRIO.TabControl2.SelectedIndex = 1
+            bRememberRep = True
+            mdi = TestApp.RestartProgram(mdi)
+            Assert.Equal("Practical\Mind", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
+            Assert.Equal(1, intFirst)
+
+            ShowChapter(0, 2)
+            fDRAVIRIO.VScrollBar1.Value = 2
+            fDRAVIRIO.MnuSearch.PerformClick()
+            fSrch.Text1.Text = "pain"
+            fSrch.Command12.PerformClick()
+            Assert.Equal(5, nTabCtlIndex)
+            fDRAVIRIO.TabControl2.SelectedIndex = 2
+            bRememberRep = True
+            mdi = TestApp.RestartProgram(mdi)
+            Assert.Equal("Combined\Sleep", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
+            Assert.Equal(2, intFirst)
+        End Using
+    End Sub
+
     ' J2: a rubric's cross-references: jump to one and go back; combine the rubric with all of them;
     ' copy one into the first clipboard.
     <Fact>

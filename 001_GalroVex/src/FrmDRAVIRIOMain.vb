@@ -134,6 +134,8 @@ Public Class FrmDRAVIRIOMain
 
     Private Sub TabControl2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl2.SelectedIndexChanged
         If bSwitchingTab Then Exit Sub
+        ' Leaving the Repertory view keeps its place for MDIForm_Closed, as that keeps the shown view's.
+        If nTabCtlIndex = 1 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
         nTabCtlIndex = TabControl2.SelectedIndex + 1
         BuildDisplay(nTabCtlIndex)
     End Sub
@@ -143,6 +145,9 @@ Public Class FrmDRAVIRIOMain
     ''' 5 shows TvwMMSearch for a materia medica search (srchIndex 2) and TreeView5 otherwise.
     ''' </summary>
     Friend Sub BuildDisplay(ByVal nTab As Integer)
+        ' Leaving the Repertory view by code keeps its place too; callers may set nTabCtlIndex first,
+        ' so the tab still selected tells the view being left.
+        If nTab <> 1 AndAlso TabControl2.SelectedIndex = 0 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
         Try
             Select Case nTab
                 Case 1
