@@ -242,6 +242,22 @@ Public Class SearchJobTests
         Assert.Equal("Sample Materia Medica", ClipData(0, 0).Book)
     End Sub
 
+    ' J8: search results combined into the first clipboard while its window is open: the window
+    ' draws the rubric added (its rows as last drawn), of repertory or materia medica results.
+    <Theory>
+    <InlineData(0, "pain")>
+    <InlineData(1, "night")>
+    Public Sub CombineSearchResults_IntoAnOpenClipboard_AreShownThere(ByVal nTab As Integer, ByVal sSearch As String)
+        OpenSearch(nTab)
+        Assert.Empty(Search(sSearch))
+        Combine("first", "OptCurrent", "")
+        fDRAVIRIO.OpenClipboard(0)
+        Combine("second", "OptCurrent", "")
+        Assert.Equal("second", ClipSymp(0, 1).strRubric)
+        Dim drawn As Drawing.RectangleF() = CType(ProgramCopy.GetField(cClipForm("C0"), "arrCRep"), Drawing.RectangleF())
+        Assert.True(drawn.Length > 1 AndAlso drawn(1).Width > 0, "the rubric added is drawn")
+    End Sub
+
     ''' <summary>
     ''' Search > Combine, answering its dialog (FrmCboRubric) with the rubric, the options checked
     ''' ("+" between them) and the grade; returns the rubric the dialog offered.

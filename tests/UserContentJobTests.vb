@@ -519,6 +519,32 @@ Public Class UserContentJobTests
         End Using
     End Sub
 
+    ' J7: Search > Find in page on the My Notes tab finds the word in the note shown, and says when
+    ' it is not there.
+    <Fact>
+    Public Sub MyNotes_FindInPage_SearchesTheNoteShown()
+        Using answers As New DialogAnswers
+            Dim user As New UserInput(answers)
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            fDRAVIRIO.TabControl2.SelectedIndex = 5
+            fDRAVIRIO.TreeView6.SelectedNode = fDRAVIRIO.TreeView6.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Observations")
+            Dim sFound As String = Nothing
+            user.Screens("FrmMMFind") = Sub(f)
+                                            Dim mf As FrmMMFind = CType(f, FrmMMFind)
+                                            mf.Text1.Text = "damp"
+                                            mf.CmdOK.PerformClick()
+                                            sFound = fDRAVIRIO.RtbMM1.SelectedText
+                                            mf.Text1.Text = "zebra"
+                                            mf.CmdOK.PerformClick()
+                                            mf.CmdCancel.PerformClick()
+                                        End Sub
+            fDRAVIRIO.MnuFind.PerformClick()
+            Assert.Equal("damp", sFound)
+            Assert.Equal({GetLocalString("No items found")}, answers.Messages)
+            mdi.Dispose()
+        End Using
+    End Sub
+
     ' A search that hits a note in a folder of My Notes (Clinic\Ideas) lists it under its folder.
     <Fact>
     Public Sub MyNotes_ANoteInAFolder_IsListedByASearch()

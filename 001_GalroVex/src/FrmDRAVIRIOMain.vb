@@ -1921,6 +1921,8 @@ Public Class FrmDRAVIRIOMain
     Private Sub MnuCopySearch_Click(sender As Object, e As EventArgs) Handles MnuCopySearch.Click
         If srchIndex = 1 Then CopySearchRep(0, True)
         If srchIndex = 2 Then CopySearchMM(0)
+        ' An open clipboard shows the rubric added to it.
+        For Each f As FrmClip In cClipForm : f.PicDisplay.Refresh() : Next
     End Sub
 
     ''' <summary>Shows a rubric in its chapter: selects the chapter and scrolls to the rubric.</summary>
@@ -1942,8 +1944,9 @@ Public Class FrmDRAVIRIOMain
     End Sub
 
     Private Sub MnuFind_Click(sender As Object, e As EventArgs) Handles MnuFind.Click, TsbFind.Click
-        ' FrmFind searches the rubrics; the materia medica text has the finder of its pane's toolbar.
-        If nTabCtlIndex = 2 Then ShowDialogScreen(New FrmMMFind With {.rtb = RtbMM1}) : Exit Sub
+        ' FrmFind searches the rubrics; the materia medica text and My Notes' note have the finder
+        ' of their pane's toolbar.
+        If nTabCtlIndex = 2 OrElse nTabCtlIndex = 6 Then ShowDialogScreen(New FrmMMFind With {.rtb = RtbMM1}) : Exit Sub
         ShowScreen(fFind)
     End Sub
 
