@@ -255,7 +255,7 @@ Public Class AnalysisJobTests
     End Function
 
     Public Shared ReadOnly Filters As New TheoryData(Of Integer, String, String) From {
-        {1, "Plant", "Lil-n, Ros-a, Ros-m"},
+        {1, "Plants", "Lil-n, Ros-a, Ros-m"},
         {2, "Roses;Metals", "Calx-v, Ferr-r, Ros-a, Ros-m"},
         {4, "Frequent", "Apis-c, Ferr-r"},
         {5, "Sycosis", "Apis-c, Lil-n, Ros-m, Sep-al"},

@@ -23,10 +23,10 @@ Public Class ChartJobTests
             Dim rep As FrmRepert = Repertorised(AllRemedies)
             Dim kingdoms As FChart = Opened(Sub() rep.Combo4.SelectedIndex = 2)
             Assert.Equal(0, rep.Combo4.SelectedIndex)
-            Assert.Equal({"ANIMAL=3", "PLANT=3", "MINERAL=2"}, Items(kingdoms))
+            Assert.Equal({"ANIMALS=3", "PLANTS=3", "MINERALS=2"}, Items(kingdoms))
             Assert.IsType(Of PieSeries)(kingdoms.Plot1.Model.Series.Single())
 
-            ' A double click on Plant, then on each first item, down to the remedies and the
+            ' A double click on Plants, then on each first item, down to the remedies and the
             ' materia medica of the first.
             Dim plants As FChart = Opened(Sub() DoubleClickAt(kingdoms, ItemPoint(kingdoms, 1)))
             Assert.Equal({"FLOWERING PLANTS=3"}, Items(plants))
@@ -36,7 +36,7 @@ Public Class ChartJobTests
             Dim groups As FChart = Opened(Sub() DoubleClickAt(plants, ItemPoint(plants, 0)))
             Assert.Equal({"Dicots=2", "Monocots=1"}, Items(groups))
             Dim remedies As FChart = Opened(Sub() DoubleClickAt(groups, ItemPoint(groups, 0)))
-            Assert.Equal("PLANT,FLOWERING PLANTS,Dicots", remedies.sDDSearch)
+            Assert.Equal("PLANTS,FLOWERING PLANTS,Dicots", remedies.sDDSearch)
             Assert.Equal({"Ros-a=1", "Ros-m=1"}, Items(remedies))
             Assert.Null(Opened(Sub() DoubleClickAt(remedies, ItemPoint(remedies, 1))))
             Assert.Equal("Ros-m", sRemed)
@@ -58,6 +58,14 @@ Public Class ChartJobTests
             Assert.Equal({"FERR-R=2", "CALX-V=1"}, Items(metals))
             Assert.Empty(answers.Messages)
         End Using
+    End Sub
+
+    ''' <summary>J11: the kingdoms' pie draws each kingdom in its chart colour ([Charts]: Animals red, Plants green, Minerals blue).</summary>
+    <Fact>
+    Public Sub KingdomChart_DrawsEachKingdomInItsChartColour()
+        Dim rep As FrmRepert = Repertorised(AllRemedies)
+        Dim kingdoms As FChart = Opened(Sub() rep.Combo4.SelectedIndex = 2)
+        Assert.Equal({OxyColors.Red, OxyColors.Green, OxyColors.Blue}, CType(kingdoms.Plot1.Model.Series(0), PieSeries).Slices.Select(Function(s) s.ActualFillColor))
     End Sub
 
     <Fact>

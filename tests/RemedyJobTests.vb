@@ -189,11 +189,11 @@ Public Class RemedyJobTests
                              ShowRemedyOf(sRem)
                              Return lngPos.Skip(1).Where(Function(l) l.Y > 0).ToList()
                          End Function
-            Assert.Equal({"Mineral", "Iron series", "Stage 2", "Metals", "Chilly"}, rowsOf("Calx-v").Select(Function(l) l.sLongname))
-            Assert.Equal({"Plant", "Flowering plants", "Monocots", "Lilies", "Warm-blooded"}, rowsOf("Lil-n").Select(Function(l) l.sLongname))
+            Assert.Equal({"Minerals", "Iron series", "Stage 2", "Metals", "Chilly"}, rowsOf("Calx-v").Select(Function(l) l.sLongname))
+            Assert.Equal({"Plants", "Flowering plants", "Monocots", "Lilies", "Warm-blooded"}, rowsOf("Lil-n").Select(Function(l) l.sLongname))
             Dim uc As UCRemedy = fDRAVIRIO.UcRemedy1
             Dim rows = rowsOf("Ros-m")
-            Assert.Equal({"Plant", "Flowering plants", "Dicots", "Roses", "Chilly"}, rows.Select(Function(l) l.sLongname))
+            Assert.Equal({"Plants", "Flowering plants", "Dicots", "Roses", "Chilly"}, rows.Select(Function(l) l.sLongname))
             ' A group without a sheet says there is none.
             ClickRemedyPage(rows(1).Y)
             Assert.Contains(Application.OpenForms.OfType(Of FrmFadeMsg)(), Function(m) m.Label1.Text = GetLocalString("No further information is available for your selection"))

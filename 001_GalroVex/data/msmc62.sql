@@ -233,13 +233,13 @@ INSERT INTO [FamilyThemes] ([FamilyID], [Family Name], [Sensation], [Theme 1], [
   (2, 'Roses', 'Tender and pricked', 'Beauty', 'Thorns', 'Joints', 'Rosen', 'Zart und gestochen'),
   (3, 'Insects', 'Busy and burning', 'Work', 'Stinging', 'Heat', 'Insekten', 'Geschäftig und brennend');
 
--- The kingdoms' codes are the program's (FrmKFilter, the charts' colours): 2 Minerals, 3 Plants,
--- 4 Animals, 5 Other Energies. The minerals' sub classes are the periodic table's series (Sub Class 1)
--- and stages (Sub Class 2), as FrmPT's filter names them.
+-- The kingdoms' codes and names are the program's (FrmKFilter, the charts' colours, Kingdoms\*.rtf):
+-- 2 Minerals, 3 Plants, 4 Animals, 5 Other Energies. The minerals' sub classes are the periodic
+-- table's series (Sub Class 1) and stages (Sub Class 2), as FrmPT's filter names them.
 INSERT INTO [Classifications] VALUES
-  (2, 'Mineral', 'Mineral', 'Minerale'),
-  (3, 'Plant', 'Pflanze', 'Pianta'),
-  (4, 'Animal', 'Tier', 'Animale'),
+  (2, 'Minerals', 'Mineral', 'Minerale'),
+  (3, 'Plants', 'Pflanze', 'Pianta'),
+  (4, 'Animals', 'Tier', 'Animale'),
   (5, 'Other Energies', 'Andere Energien', 'Altre energie');
 
 INSERT INTO [Sub Class 1] VALUES
