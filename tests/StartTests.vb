@@ -40,6 +40,42 @@ Public Class StartTests
         Assert.Contains("not activated", msg)
     End Sub
 
+    ' J36: the licence screen as the program shows it (ShowDialog, before any Application.Run),
+    ' given the keyboard as a window manager gives it, shows the deactivation window (Ctrl+R) from
+    ' its modal loop; Cancel closes it there, and the keys go back to the licence screen.
+    <Fact>
+    Public Sub LicenceScreen_DeactivationWindow_ClosesOnCancel()
+        ta = New wyDay.TurboActivate.TurboActivate("test", Nothing)
+        IsLimeActivated = False
+        Dim d As New frmDeactivate
+        Dim bFocused As Boolean
+        Using t As New FrmTrial
+            AddHandler t.Shown, Sub() t.BeginInvoke(New MethodInvoker(
+                                    Sub()
+                                        Dim x As IntPtr = XOpenDisplay(IntPtr.Zero)
+                                        XSetInputFocus(x, t.Handle, 2, IntPtr.Zero)
+                                        XCloseDisplay(x)
+                                        Dim until As Integer = Environment.TickCount + 5000
+                                        Do Until Form.ActiveForm Is t OrElse Environment.TickCount > until
+                                            Application.DoEvents()
+                                        Loop
+                                        d.Show()
+                                        d.CancelButton.PerformClick()
+                                        bFocused = t.ContainsFocus
+                                        ' Closing the licence screen ends the program but after Continue.
+                                        ProgramCopy.SetField(t, "bValid", True)
+                                        t.Close()
+                                    End Sub))
+            t.ShowDialog()
+        End Using
+        Assert.True(d.IsDisposed)
+        Assert.True(bFocused)
+    End Sub
+
+    Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11" (ByVal display As IntPtr, ByVal w As IntPtr, ByVal revert As Integer, ByVal time As IntPtr) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11" (ByVal display As IntPtr) As Integer
+
     <Fact>
     Public Sub EveryForm_OpensWithItsResources()
         Dim mdi As MDIForm = Nothing

@@ -41,8 +41,13 @@ Public Class frmDeactivate
         End
     End Sub
 
-    ''' <summary>FrmTrial shows this window modelessly, where the button's DialogResult closes nothing.</summary>
+    ''' <summary>
+    ''' FrmTrial shows this window modelessly, where the button's DialogResult closes nothing, from
+    ''' its own modal loop, where Mono's Close refuses a form while the modal one is the active form.
+    ''' The keys go back to the active form, else they went to the disposed window's button.
+    ''' </summary>
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.Click
-        Me.Close()
+        ActiveForm?.Focus()
+        Me.Dispose()
     End Sub
 End Class
