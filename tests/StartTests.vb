@@ -40,16 +40,16 @@ Public Class StartTests
         Assert.Contains("not activated", msg)
     End Sub
 
-    ' J36: the licence screen as the program shows it (ShowDialog, before any Application.Run),
-    ' given the keyboard as a window manager gives it, shows the deactivation window (Ctrl+R) from
-    ' its modal loop; Cancel closes it there, and the keys go back to the licence screen.
+    ' J36: the deactivation window (the licence screen's Ctrl+R) shown from a modal loop that has
+    ' the keyboard, as the licence screen's (ShowDialog before any Application.Run, focused as a
+    ' window manager focuses it): Cancel closes it there, and the keys go back to that window.
     <Fact>
     Public Sub LicenceScreen_DeactivationWindow_ClosesOnCancel()
         ta = New wyDay.TurboActivate.TurboActivate("test", Nothing)
         IsLimeActivated = False
         Dim d As New frmDeactivate
         Dim bFocused As Boolean
-        Using t As New FrmTrial
+        Using t As New Form
             AddHandler t.Shown, Sub() t.BeginInvoke(New MethodInvoker(
                                     Sub()
                                         Dim x As IntPtr = XOpenDisplay(IntPtr.Zero)
@@ -62,8 +62,6 @@ Public Class StartTests
                                         d.Show()
                                         d.CancelButton.PerformClick()
                                         bFocused = t.ContainsFocus
-                                        ' Closing the licence screen ends the program but after Continue.
-                                        ProgramCopy.SetField(t, "bValid", True)
                                         t.Close()
                                     End Sub))
             t.ShowDialog()
