@@ -338,6 +338,8 @@ Public Class ConfigJobTests
                 Assert.True(File.Exists(Path.Combine(dir, e)), e)
             Next
             Assert.Equal("{\rtf1 Iron keynote}", File.ReadAllText(Path.Combine(dir, own(1))))
+            ' The notes are listed again under their folder's own name.
+            Assert.Contains(g_asBook, Function(b) b.SFolder = "Clinic")
         Finally
             mdi.Dispose()
             fPr = Nothing ' its progress window went with the program

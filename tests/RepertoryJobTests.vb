@@ -76,6 +76,8 @@ Public Class RepertoryJobTests
             ShowChapter(1, 1)
             Assert.Equal(1002, nLoadedChapter)
             Assert.Equal({"Pain", "Pain; knee", "Pain; knee; walking agg.", "Coldness; hands", "Cramps; calves; night"}, recSymptom.Select(Function(s) s.strRubric))
+            ' The heading levels drawn: a run shares its first level, a lone rubric (the last too) is one.
+            Assert.Equal({"Pain", "Pain|knee", "Pain|knee|walking agg.", "Coldness, hands", "Cramps, calves, night"}, recSymptom.Select(Function(s) String.Join("|", s.sNode.Where(Function(n) n.Length > 0))))
             Dim drawn = arrRLink.Cast(Of Hyper)().Where(Function(h) h.nMkr = 1).Select(Function(h) h.hypertext & " " & GetGradeValue(h.dRem.iCodeRem))
             Assert.Equal({"Ros-m 3"}, drawn)
             Assert.Equal(10, arrRLink.Count)
@@ -114,6 +116,8 @@ Public Class RepertoryJobTests
             fSrch.Text1.Text = "pain"
             fSrch.Command12.PerformClick()
             Assert.Equal(5, nTabCtlIndex)
+            fDRAVIRIO.TabControl2.SelectedIndex = 0
+            Assert.Equal(2, intFirst)
             fDRAVIRIO.TabControl2.SelectedIndex = 2
             bRememberRep = True
             mdi = TestApp.RestartProgram(mdi)

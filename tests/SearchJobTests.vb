@@ -252,10 +252,30 @@ Public Class SearchJobTests
         Assert.Empty(Search(sSearch))
         Combine("first", "OptCurrent", "")
         fDRAVIRIO.OpenClipboard(0)
+        ' The window's clipboard strip counts the rubrics as they are when it is drawn last.
+        Dim bStripCounted As Boolean = False
+        AddHandler CType(cClipForm("C0"), FrmClip).PicClips.Paint, Sub() bStripCounted = ClipSymp.GetUpperBound(1) > 0 AndAlso ClipSymp(0, 1).strRubric = "second"
         Combine("second", "OptCurrent", "")
         Assert.Equal("second", ClipSymp(0, 1).strRubric)
         Dim drawn As Drawing.RectangleF() = CType(ProgramCopy.GetField(cClipForm("C0"), "arrCRep"), Drawing.RectangleF())
         Assert.True(drawn.Length > 1 AndAlso drawn(1).Width > 0, "the rubric added is drawn")
+        Assert.True(bStripCounted, "the clipboard strip counts the rubric added")
+    End Sub
+
+    ' J8: after a search that found nothing, Combine leaves the clipboards as they are, and the
+    ' next combine of found results lands whole.
+    <Theory>
+    <InlineData(0, "pain")>
+    <InlineData(1, "night")>
+    Public Sub CombineSearchResults_AfterNothingWasFound_AddNothing(ByVal nTab As Integer, ByVal sSearch As String)
+        OpenSearch(nTab)
+        Assert.Equal({"No items found"}, Search("zebra"))
+        Combine("nothing", "OptCurrent", "")
+        Assert.Equal(0, ClipData(0, 0).Counter)
+        Assert.Empty(Search(sSearch))
+        Combine("found", "OptCurrent", "")
+        Assert.Equal("found", ClipSymp(0, 0).strRubric)
+        Assert.True(ClipData(0, 0).Lastrem >= ClipData(0, 0).Firstrem, "the rubric has its remedies")
     End Sub
 
     ''' <summary>

@@ -1054,11 +1054,11 @@ Friend Class FrmBackup
         g_asBook.Clear()
         For i = 0 To lsFiles.Count - 1
             sFileName = IO.Path.GetFileNameWithoutExtension(lsFiles.Item(i))
-            ' The folder name is what remains after the "My Notes" prefix with its backslashes
+            ' The folder name is what remains after the "My Notes" prefix with its separators
             ' removed. "C:\App\My Notes\Sub" gives "\Sub" and then "Sub". Files directly in My
             ' Notes get an empty folder.
             sSubDir = IO.Path.GetDirectoryName(lsFiles.Item(i)).Remove(0, (sAppPath & "My Notes").Length)
-            If sSubDir.Length > 0 Then sSubDir = sSubDir.Replace("\", "")
+            If sSubDir.Length > 0 Then sSubDir = sSubDir.Replace("\", "").Replace("/", "")
 
             ' Notes in a "Readme" subfolder are never listed.
             If sSubDir <> "Readme" And Len(lsFiles.Item(i)) > 0 Then

@@ -135,9 +135,12 @@ Public Class FrmDRAVIRIOMain
     Private Sub TabControl2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl2.SelectedIndexChanged
         If bSwitchingTab Then Exit Sub
         ' Leaving the Repertory view keeps its place for MDIForm_Closed, as that keeps the shown view's.
-        If nTabCtlIndex = 1 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
+        Dim nLeft As Integer = nTabCtlIndex
+        If nLeft = 1 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
         nTabCtlIndex = TabControl2.SelectedIndex + 1
         BuildDisplay(nTabCtlIndex)
+        ' Coming back to it shows the rubric left.
+        If nLeft <> 1 AndAlso nTabCtlIndex = 1 AndAlso VscrValue(1).ScrollPosn <= VScrollBar1.Maximum Then VScrollBar1.Value = VscrValue(1).ScrollPosn
     End Sub
 
     ''' <summary>
@@ -1926,10 +1929,12 @@ Public Class FrmDRAVIRIOMain
     ''' remedies combined into a clipboard: of the repertory or materia medica search results.
     ''' </summary>
     Private Sub MnuCopySearch_Click(sender As Object, e As EventArgs) Handles MnuCopySearch.Click
+        ' With nothing found (no chapter in the results) there is nothing to combine.
+        If Not If(srchIndex = 2, TvwMMSearch, TreeView5).Nodes.Cast(Of TreeNode)().Any(Function(b) b.GetNodeCount(False) > 0) Then Exit Sub
         If srchIndex = 1 Then CopySearchRep(0, True)
         If srchIndex = 2 Then CopySearchMM(0)
-        ' An open clipboard shows the rubric added to it.
-        For Each f As FrmClip In cClipForm : f.PicDisplay.Refresh() : Next
+        ' An open clipboard shows the rubric added to it, and its count in the clipboard strip.
+        For Each f As FrmClip In cClipForm : f.PicDisplay.Refresh() : f.PicClips.Refresh() : Next
     End Sub
 
     ''' <summary>Shows a rubric in its chapter: selects the chapter and scrolls to the rubric.</summary>

@@ -488,14 +488,14 @@ Partial Module modMain
     Friend Sub RationaliseRubricNodes(chCode As Integer, ByRef LoadRecSymptom() As Symptom)
         Dim i, j, starti As Integer
         Dim s As String
-        For i = 0 To LoadRecSymptom.GetUpperBound(0) - 1
+        For i = 0 To LoadRecSymptom.GetUpperBound(0)
             If LoadRecSymptom(i).sNode(0).EndsWith(",") Then
                 LoadRecSymptom(i).sNode(0) = LoadRecSymptom(i).sNode(0).Substring(0, LoadRecSymptom(i).sNode(0).Length - 1)
             End If
             ' starti ends one past the run of rubrics sharing this level-0 heading, compared
             ' without regard to case.
             starti = i + 1
-            Do While String.Compare(LoadRecSymptom(i).sNode(0), LoadRecSymptom(starti).sNode(0), True) = 0
+            Do While starti <= LoadRecSymptom.GetUpperBound(0) AndAlso String.Compare(LoadRecSymptom(i).sNode(0), LoadRecSymptom(starti).sNode(0), True) = 0
                 starti = starti + 1
                 If starti > LoadRecSymptom.GetUpperBound(0) Then Exit Do
             Loop
