@@ -97,7 +97,8 @@ Public Class RepertoryJobTests
     End Sub
 
     ' J1: the rubric the user left on the Repertory view comes back after a restart, when the
-    ' program was closed on another view; also when a search had shown its results meanwhile.
+    ' program was closed on another view; also when a search had shown its results meanwhile, and
+    ' on coming back by the tabs or the Search menu. A chapter loaded meanwhile starts at its top.
     <Fact>
     Public Sub J1_TheRubricLeftOnTheRepertoryComesBack_WhenClosedOnAnotherView()
         Using answers As New DialogAnswers With {.Answer = "Yes"}
@@ -109,6 +110,12 @@ Public Class RepertoryJobTests
             mdi = TestApp.RestartProgram(mdi)
             Assert.Equal("Practical\Mind", fDRAVIRIO.TreeView1.SelectedNode.FullPath)
             Assert.Equal(1, intFirst)
+            fDRAVIRIO.TabControl2.SelectedIndex = 1
+            answers.Answer = "Cancel"
+            fDRAVIRIO.MnuMyRep.PerformClick()
+            answers.Answer = "Yes"
+            fDRAVIRIO.TabControl2.SelectedIndex = 0
+            Assert.Equal({38, 0}, {nLoadedChapter, intFirst})
 
             ShowChapter(0, 2)
             fDRAVIRIO.VScrollBar1.Value = 2
@@ -118,6 +125,12 @@ Public Class RepertoryJobTests
             Assert.Equal(5, nTabCtlIndex)
             fDRAVIRIO.TabControl2.SelectedIndex = 0
             Assert.Equal(2, intFirst)
+            fDRAVIRIO.TabControl2.SelectedIndex = 4
+            fDRAVIRIO.VScrollBar1.Value = 0
+            fStrSrch = New FrmStrSrch
+            fDRAVIRIO.MnuStrSrch.PerformClick()
+            Assert.Equal(2, intFirst)
+            fStrSrch.Close()
             fDRAVIRIO.TabControl2.SelectedIndex = 2
             bRememberRep = True
             mdi = TestApp.RestartProgram(mdi)

@@ -134,13 +134,10 @@ Public Class FrmDRAVIRIOMain
 
     Private Sub TabControl2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl2.SelectedIndexChanged
         If bSwitchingTab Then Exit Sub
-        ' Leaving the Repertory view keeps its place for MDIForm_Closed, as that keeps the shown view's.
-        Dim nLeft As Integer = nTabCtlIndex
-        If nLeft = 1 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
-        nTabCtlIndex = TabControl2.SelectedIndex + 1
-        BuildDisplay(nTabCtlIndex)
-        ' Coming back to it shows the rubric left.
-        If nLeft <> 1 AndAlso nTabCtlIndex = 1 AndAlso VscrValue(1).ScrollPosn <= VScrollBar1.Maximum Then VScrollBar1.Value = VscrValue(1).ScrollPosn
+        ' Leaving the Repertory view keeps its place for MDIForm_Closed, as that keeps the shown view's;
+        ' BuildDisplay sets nTabCtlIndex once it has seen the view left.
+        If nTabCtlIndex = 1 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
+        BuildDisplay(TabControl2.SelectedIndex + 1)
     End Sub
 
     ''' <summary>
@@ -157,6 +154,8 @@ Public Class FrmDRAVIRIOMain
                     If TreeView1.GetNodeCount(False) = 0 Then LoadBooks(1, False)
                     If fntPane(0).A > 0 Then PicDisplay.BackColor = fntPane(0)
                     SetScroll(recSymptom)
+                    ' Coming back to it from another view shows the rubric left.
+                    If nTabCtlIndex <> 1 AndAlso VscrValue(1).ScrollPosn <= VScrollBar1.Maximum Then VScrollBar1.Value = VscrValue(1).ScrollPosn
                 Case 2
                     If TreeView2.GetNodeCount(False) = 0 Then LoadBooks(2, False)
                 Case 3
@@ -538,6 +537,8 @@ Public Class FrmDRAVIRIOMain
             LoadData(nChapterCode)
             intFirst = 0
             VScrollBar1.Value = 0
+            ' Loaded while another view shows, it starts at its top there too when the user comes back.
+            If nTabCtlIndex <> 1 Then VscrValue(1).ScrollPosn = 0
             SetScroll(recSymptom)
             If booCompressRubric Then LoadtvExplorer()
             If nTabCtlIndex = 1 Then SetDisplay(1)
