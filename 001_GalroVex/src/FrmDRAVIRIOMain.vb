@@ -134,9 +134,7 @@ Public Class FrmDRAVIRIOMain
 
     Private Sub TabControl2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl2.SelectedIndexChanged
         If bSwitchingTab Then Exit Sub
-        ' Leaving the Repertory view keeps its place for MDIForm_Closed, as that keeps the shown view's;
         ' BuildDisplay sets nTabCtlIndex once it has seen the view left.
-        If nTabCtlIndex = 1 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
         BuildDisplay(TabControl2.SelectedIndex + 1)
     End Sub
 
@@ -145,9 +143,10 @@ Public Class FrmDRAVIRIOMain
     ''' 5 shows TvwMMSearch for a materia medica search (srchIndex 2) and TreeView5 otherwise.
     ''' </summary>
     Friend Sub BuildDisplay(ByVal nTab As Integer)
-        ' Leaving the Repertory view by code keeps its place too; callers may set nTabCtlIndex first,
-        ' so the tab still selected tells the view being left.
-        If nTab <> 1 AndAlso TabControl2.SelectedIndex = 0 Then VscrValue(1).ScrollPosn = VScrollBar1.Value
+        ' Leaving the Repertory view keeps its place for MDIForm_Closed, as that keeps the shown view's.
+        ' A tab clicked is already selected; callers by code may set nTabCtlIndex first, so the tab
+        ' still selected tells the view being left.
+        If nTab <> 1 AndAlso (nTabCtlIndex = 1 OrElse TabControl2.SelectedIndex = 0) Then VscrValue(1).ScrollPosn = VScrollBar1.Value
         Try
             Select Case nTab
                 Case 1
