@@ -366,8 +366,8 @@ Friend Class URxSorter
     Friend Function Compare(ByVal x As Object, ByVal y As Object) As Integer _
         Implements IComparer.Compare
         Dim rC As New ClsCompare.RLFinder
-        Dim s1 As String = CType(Remedy(Remedy.BinarySearch(CType(x, UserDrug).iCodeRem Mod 10000, rC)), RemedyList).sRem
-        Dim s2 As String = CType(Remedy(Remedy.BinarySearch(CType(y, UserDrug).iCodeRem Mod 10000, rC)), RemedyList).sRem
+        Dim s1 As String = If(Remedy.BinarySearch(CType(x, UserDrug).iCodeRem Mod 10000, rC) > -1, CType(Remedy(Remedy.BinarySearch(CType(x, UserDrug).iCodeRem Mod 10000, rC)), RemedyList).sRem, "")
+        Dim s2 As String = If(Remedy.BinarySearch(CType(y, UserDrug).iCodeRem Mod 10000, rC) > -1, CType(Remedy(Remedy.BinarySearch(CType(y, UserDrug).iCodeRem Mod 10000, rC)), RemedyList).sRem, "")
         Return s1.CompareTo(s2)
     End Function
 End Class
@@ -376,7 +376,7 @@ Friend Class URxFinder
     Friend Function Compare(ByVal x As Object, ByVal y As Object) As Integer _
         Implements IComparer.Compare
         Dim rC As New ClsCompare.RLFinder
-        Dim s1 As String = CType(Remedy(Remedy.BinarySearch(CType(x, UserDrug).iCodeRem Mod 10000, rC)), RemedyList).sRem
+        Dim s1 As String = If(Remedy.BinarySearch(CType(x, UserDrug).iCodeRem Mod 10000, rC) > -1, CType(Remedy(Remedy.BinarySearch(CType(x, UserDrug).iCodeRem Mod 10000, rC)), RemedyList).sRem, "")
         Dim s2 As String = CType(y, String)
         Return s1.CompareTo(s2)
     End Function
@@ -407,8 +407,8 @@ Friend Class PolFinder
     Implements IComparer
     Friend Function Compare(ByVal x As Object, ByVal y As Object) As Integer _
         Implements IComparer.Compare
-        Dim s1 As String = CStr(DirectCast(x, Polarities).nFrom)
-        Dim s2 As String = CStr(y)
+        Dim s1 As Long = DirectCast(x, Polarities).nFrom
+        Dim s2 As Long = CLng(y)
         Return s1.CompareTo(s2)
     End Function
 End Class
