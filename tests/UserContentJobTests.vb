@@ -268,6 +268,39 @@ Public Class UserContentJobTests
     End Sub
 
     <Fact>
+    Public Sub RubricChange_WithTheUsersRemedyBeforeAnyUserAuthor_ListsIt()
+        Using answers As New DialogAnswers With {.Answer = "Yes"}
+            Dim user As New UserInput(answers)
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            ' No user author yet, as in a new installation (a start keeps the lists of an earlier
+            ' start in this process where the folder has none).
+            aUAuth = Nothing
+            user.Screens("FrmUserRemedy") = Sub(f)
+                                                   Dim m As FrmUserRemedy = CType(f, FrmUserRemedy)
+                                                   m.TextBox1.Text = "Mel-r"
+                                                   m.TextBox2.Text = "Mel rosae"
+                                                   m.TextBox3.Text = "Rose honey"
+                                                   m.Button1.PerformClick()
+                                               End Sub
+            user.Screens("FrmEditRemedy") = Sub(f) CType(f.AcceptButton, Button).PerformClick()
+            Dim shown As String = ""
+            user.Screens("FrmUserRubric") = Sub(f)
+                                                   Dim m As FrmUserRubric = CType(f, FrmUserRubric)
+                                                   m.Button3.PerformClick()
+                                                   m.ListBox2.SelectedItem = "Mel-r"
+                                                   m.Button5.PerformClick()
+                                                   shown = String.Join(";", m.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+                                                   m.Button2.PerformClick()
+                                               End Sub
+            MarkMindRubric(4)
+            fDRAVIRIO.MnuUserRubric.PerformClick()
+            Assert.Equal("Apis-c;Lac-v;Mel-r;Ros-m", shown)
+            aURem = Nothing
+            mdi.Dispose()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Connections_NewWordsAndARubricsLinks_AreThereAfterARestart()
         Using answers As New DialogAnswers With {.Answer = "Yes"}
             Dim user As New UserInput(answers)

@@ -306,7 +306,7 @@ Public Class FrmUserRubric
                                         nAuth = GetAuthor(xRem.iAuNum + nAuthIndex)
                                         If xRem.iCodeSrc = -2 Then
                                             nAuth = xRem.iAuNum
-                                            nAuthLoc = Array.BinarySearch(aUAuth, nAuth, afA)
+                                            If Not IsNothing(aUAuth) Then nAuthLoc = Array.BinarySearch(aUAuth, nAuth, afA) Else nAuthLoc = -1
                                             If nAuthLoc > -1 Then
                                                 sAu = aUAuth(nAuthLoc).sName
                                             Else
@@ -353,7 +353,7 @@ Public Class FrmUserRubric
                                     xRem.iAuNum = xRem.iCodeSrc
                                     xRem.iCodeSrc = -2
                                 End If
-                                nAuthLoc = Array.BinarySearch(aUAuth, nAuth, afA)
+                                If Not IsNothing(aUAuth) Then nAuthLoc = Array.BinarySearch(aUAuth, nAuth, afA) Else nAuthLoc = -1
                                 If nAuthLoc > -1 Then
                                     sAu = aUAuth(nAuthLoc).sName
                                 Else
@@ -379,7 +379,7 @@ Public Class FrmUserRubric
                                 If nIndex > -1 Then
                                     nLV1.SubItems.Add(NulltoBlank(dva(nIndex).Item("Author Name")))
                                 Else
-                                    nAuthIndex = Array.BinarySearch(aUAuth, xRem.iCodeSrc, afA)
+                                    If Not IsNothing(aUAuth) Then nAuthIndex = Array.BinarySearch(aUAuth, xRem.iCodeSrc, afA) Else nAuthIndex = -1
                                     If nAuthIndex > -1 Then
                                         nLV1.SubItems.Add(aUAuth(nAuthIndex).sName)
                                     Else
@@ -392,7 +392,7 @@ Public Class FrmUserRubric
                                 If nIndex > -1 Then
                                     nLV1.SubItems.Add(NulltoBlank(dva(nIndex).Item("Author Name")))
                                 Else
-                                    nAuthIndex = Array.BinarySearch(aUAuth, xRem.iAuNum, afA)
+                                    If Not IsNothing(aUAuth) Then nAuthIndex = Array.BinarySearch(aUAuth, xRem.iAuNum, afA) Else nAuthIndex = -1
                                     If nAuthIndex > -1 Then
                                         nLV1.SubItems.Add(aUAuth(nAuthIndex).sName)
                                     Else
@@ -429,7 +429,7 @@ Public Class FrmUserRubric
                                 If nOffset > -1 Then
                                     nLV1.SubItems.Add(NulltoBlank(dva(nOffset).Item("Author Name")))
                                 Else
-                                    nAuthIndex = Array.BinarySearch(aUAuth, xRem.iCodeSrc, afA)
+                                    If Not IsNothing(aUAuth) Then nAuthIndex = Array.BinarySearch(aUAuth, xRem.iCodeSrc, afA) Else nAuthIndex = -1
                                     If nAuthIndex > -1 Then
                                         nLV1.SubItems.Add(aUAuth(nAuthIndex).sName)
                                     Else
@@ -808,7 +808,7 @@ Public Class FrmUserRubric
                         OneRem.iAuNum = CType(dva(nIndex).Item("Author Number"), Integer)
                         OneRem.iAuCt = 1
                     Else
-                        If Not IsNothing(aAuth) Then
+                        If Not IsNothing(aUAuth) Then
                             nAu = Array.BinarySearch(aUAuth, sSelected, aFA)
                             If nAu > -1 Then
                                 OneRem.iAuNum = aUAuth(nAu).nAuthNo
@@ -836,13 +836,15 @@ Public Class FrmUserRubric
         ListBox2.SelectedItem = Nothing
         ListBox3.SelectedItem = Nothing
         'Sort here
-        Array.Sort(alRemedies, New UserDrugSorter)
-        ' aRub.uRem is rebuilt from all of alRemedies, book remedies included; the save filters on
-        ' bUserAdded.
-        aRub.uRem = New List(Of Drug)
-        For Each uD As UserDrug In alRemedies
-            aRub.uRem.Add(uD.ToDrug)
-        Next
+        If Not IsNothing(alRemedies) Then
+            Array.Sort(alRemedies, New UserDrugSorter)
+            ' aRub.uRem is rebuilt from all of alRemedies, book remedies included; the save filters on
+            ' bUserAdded.
+            aRub.uRem = New List(Of Drug)
+            For Each uD As UserDrug In alRemedies
+                aRub.uRem.Add(uD.ToDrug)
+            Next
+        End If
         LoadListview()
         bChanged = True
     End Sub
@@ -1131,8 +1133,8 @@ Public Class FrmUserRubric
     End Sub
 
     ''' <summary>
-    ''' Deletes the rubric from the chapter's user file. Every user entry with the same lOrdRef is
-    ''' dropped, whatever its lOrdRefAdd. The file is rewritten, or deleted when nothing is left.
+    ''' Deletes the rubric from the chapter's user file. Every user entry with the same lOrdRef and
+    ''' lOrdRefAdd is dropped. The file is rewritten, or deleted when nothing is left.
     ''' </summary>
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         If MessageBox.Show(GetLocalString("Are you sure you wish to delete this rubric?"), GetLocalString("Delete rubric"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
@@ -1144,7 +1146,7 @@ Public Class FrmUserRubric
             Dim nCurSym As Integer = -1
             For nj = 0 To lstUser.Count - 1
                 OneSymptom = lstUser(nj)
-                If OneSymptom.lOrdRef <> aRub.lOrdRef Then
+                If OneSymptom.lOrdRef <> aRub.lOrdRef OrElse OneSymptom.lOrdRefAdd <> aRub.lOrdRefAdd Then
                     nCurSym += 1
                     aSym(nCurSym) = OneSymptom
                 End If
@@ -1237,7 +1239,7 @@ Public Class FrmUserRubric
         ' sHiRx holds up to three lines (abbreviation, long name, common name) set by the
         ' selection handlers. An empty string leaves the panel blank.
         If sHiRx.Length > 0 Then
-            e.Graphics.DrawString(sHiRx, Me.Font, New SolidBrush(Color.Black), _
+            e.Graphics.DrawString(sHiRx, Me.Font, Brushes.Black, _
                     New RectangleF(New PointF(0, 0), New SizeF(sender.width, sender.height)))
         End If
     End Sub
