@@ -19,7 +19,9 @@ Public Class FrmAppearance
         e.Graphics.FillEllipse(bsb, GroupBox1.Width, GroupBox1.Top + RadioButton1.Top, 30, 20)
 
         FillRoundRect(e.Graphics, bsb, GroupBox1.Width, GroupBox1.Top + RadioButton2.Top, 30, 20, 6)
-        DrawRoundRect(e.Graphics, New Pen(Color.Brown, 1), GroupBox1.Width, GroupBox1.Top + RadioButton2.Top, 30, 20, 6)
+        Using pn As New Pen(Color.Brown, 1)
+            DrawRoundRect(e.Graphics, pn, GroupBox1.Width, GroupBox1.Top + RadioButton2.Top, 30, 20, 6)
+        End Using
 
         bsb.Color = Color.Black
         e.Graphics.DrawString(GetLocalString("Rubric font"), Me.Font, bsb, ComboBox1.Left, ComboBox1.Top - Me.FontHeight)
@@ -43,10 +45,14 @@ Public Class FrmAppearance
                 ' The ellipse preview uses the stored font size as it is, without fitting it to
                 ' the cell.
                 e.Graphics.FillEllipse(bsb, (sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, szRxCaraBlock.Height)
-                e.Graphics.DrawString("999", New Font(fntStd(20).Name, fntStd(20).Size), New SolidBrush(fntStd(20).Colour), New RectangleF((sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, szRxCaraBlock.Height), sf)
+                Using fnt As New Font(fntStd(20).Name, fntStd(20).Size), tb As New SolidBrush(fntStd(20).Colour)
+                    e.Graphics.DrawString("999", fnt, tb, New RectangleF((sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, szRxCaraBlock.Height), sf)
+                End Using
             Else
                 e.Graphics.FillEllipse(bsb, (sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, szCaraBlock.Height)
-                e.Graphics.DrawString("999", New Font(fntStd(20).Name, fntStd(20).Size), New SolidBrush(fntStd(20).Colour), New RectangleF((sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, szCaraBlock.Height), sf)
+                Using fnt As New Font(fntStd(20).Name, fntStd(20).Size), tb As New SolidBrush(fntStd(20).Colour)
+                    e.Graphics.DrawString("999", fnt, tb, New RectangleF((sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, szCaraBlock.Height), sf)
+                End Using
             End If
         Else
             If bRX Then
@@ -54,7 +60,9 @@ Public Class FrmAppearance
                 ' 15. The height comes from TrackBar2, which Scroll keeps equal to the stored
                 ' height.
                 FillRoundRect(e.Graphics, bsb, (sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, TrackBar2.Value, (szRxCaraBlock.Width + szRxCaraBlock.Height) / 8)
-                DrawRoundRect(e.Graphics, New Pen(Color.DarkOrange, 1), (sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, TrackBar2.Value, (szRxCaraBlock.Width + szRxCaraBlock.Height) / 8)
+                Using pn As New Pen(Color.DarkOrange, 1)
+                    DrawRoundRect(e.Graphics, pn, (sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, TrackBar2.Value, (szRxCaraBlock.Width + szRxCaraBlock.Height) / 8)
+                End Using
 
                 Dim lcfnt As Font = New Font(fntStd(20).Name, fntStd(20).Size)
 
@@ -63,24 +71,37 @@ Public Class FrmAppearance
                 If fntStd(20).Bold Then nStyle += 1
                 If fntStd(20).Italic Then nStyle += 2
                 If fntStd(20).Underline Then nStyle += 4
-                lcfnt = New Font(lcfnt, nStyle)
+                Dim lcOld As Font = lcfnt
+                lcfnt = New Font(lcOld, nStyle)
+                lcOld.Dispose()
                 Dim lnLastSize As Single = lcfnt.Size
 
                 ' Grow the font one point at a time until its line height reaches 90% of the cell
                 ' height. A 40-pixel cell targets 36 pixels. The loop exits if the size stops
                 ' changing, so it cannot run forever.
                 Do Until lcfnt.Height >= szRxCaraBlock.Height * 0.9
-                    lcfnt = New Font(lcfnt.Name, lcfnt.Size + 1, nStyle)
+                    lcOld = lcfnt
+                    lcfnt = New Font(lcOld.Name, lcOld.Size + 1, nStyle)
+                    lcOld.Dispose()
                     If lnLastSize = lcfnt.Size Then Exit Do
                     lnLastSize = lcfnt.Size
                 Loop
                 ' Step back one point if the last step overshot, so the "999" sample fits inside
                 ' the cell.
-                If lcfnt.Height > szRxCaraBlock.Height * 0.9 Then lcfnt = New Font(lcfnt.Name, lcfnt.Size - 1, nStyle)
-                e.Graphics.DrawString("999", lcfnt, New SolidBrush(fntStd(20).Colour), New RectangleF((sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, szRxCaraBlock.Height), sf)
+                If lcfnt.Height > szRxCaraBlock.Height * 0.9 Then
+                    lcOld = lcfnt
+                    lcfnt = New Font(lcOld.Name, lcOld.Size - 1, nStyle)
+                    lcOld.Dispose()
+                End If
+                Using tb As New SolidBrush(fntStd(20).Colour)
+                    e.Graphics.DrawString("999", lcfnt, tb, New RectangleF((sender.width - szRxCaraBlock.Width) / 2, (sender.height - szRxCaraBlock.Height) / 2, szRxCaraBlock.Width, szRxCaraBlock.Height), sf)
+                End Using
+                lcfnt.Dispose()
             Else
                 FillRoundRect(e.Graphics, bsb, (sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, TrackBar2.Value, (szCaraBlock.Width + szCaraBlock.Height) / 8)
-                DrawRoundRect(e.Graphics, New Pen(Color.DarkOrange, 1), (sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, TrackBar2.Value, (szCaraBlock.Width + szCaraBlock.Height) / 8)
+                Using pn As New Pen(Color.DarkOrange, 1)
+                    DrawRoundRect(e.Graphics, pn, (sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, TrackBar2.Value, (szCaraBlock.Width + szCaraBlock.Height) / 8)
+                End Using
 
                 Dim lcfnt As Font = New Font(fntStd(20).Name, fntStd(20).Size)
 
@@ -88,18 +109,32 @@ Public Class FrmAppearance
                 If fntStd(20).Bold Then nStyle += 1
                 If fntStd(20).Italic Then nStyle += 2
                 If fntStd(20).Underline Then nStyle += 4
-                lcfnt = New Font(lcfnt, nStyle)
+                Dim lcOld As Font = lcfnt
+                lcfnt = New Font(lcOld, nStyle)
+                lcOld.Dispose()
                 Dim lnLastSize As Single = lcfnt.Size
 
                 Do Until lcfnt.Height >= szCaraBlock.Height * 0.9
-                    lcfnt = New Font(lcfnt.Name, lcfnt.Size + 1, nStyle)
+                    lcOld = lcfnt
+                    lcfnt = New Font(lcOld.Name, lcOld.Size + 1, nStyle)
+                    lcOld.Dispose()
                     If lnLastSize = lcfnt.Size Then Exit Do
                     lnLastSize = lcfnt.Size
                 Loop
-                If lcfnt.Height > szCaraBlock.Height * 0.9 Then lcfnt = New Font(lcfnt.Name, lcfnt.Size - 1, nStyle)
-                e.Graphics.DrawString("999", lcfnt, New SolidBrush(fntStd(20).Colour), New RectangleF((sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, szCaraBlock.Height), sf)
+                If lcfnt.Height > szCaraBlock.Height * 0.9 Then
+                    lcOld = lcfnt
+                    lcfnt = New Font(lcOld.Name, lcOld.Size - 1, nStyle)
+                    lcOld.Dispose()
+                End If
+                Using tb As New SolidBrush(fntStd(20).Colour)
+                    e.Graphics.DrawString("999", lcfnt, tb, New RectangleF((sender.width - szCaraBlock.Width) / 2, (sender.height - szCaraBlock.Height) / 2, szCaraBlock.Width, szCaraBlock.Height), sf)
+                End Using
+                lcfnt.Dispose()
             End If
         End If
+
+        sf.Dispose()
+        bsb.Dispose()
     End Sub
 
     ''' <summary>
