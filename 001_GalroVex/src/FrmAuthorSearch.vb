@@ -99,8 +99,10 @@ Public Class FrmAuthorSearch
                 For m1 = 0 To BookRec.GetUpperBound(0)
                     RepReader(BookRec(m1), aRubric, True)
                     ' The chapter number is padded to five digits, so 12 looks for SDL00012. When
-                    ' neither file exists, aRemedies keeps whatever it held before.
+                    ' neither file exists, the chapter is skipped.
+                    aRemedies = Nothing
                     If System.IO.File.Exists(sAppPath & "Data\SDL" & Format(BookRec(m1), "00000") & ".bin") Or System.IO.File.Exists(sAppPath & "Data\SDL" & Format(BookRec(m1), "00000") & ".bnu") Then RemReader(BookRec(m1), aRemedies, True, True)
+                    If IsNothing(aRemedies) Then Continue For
 
 
                     Dim AuthNo As Integer
@@ -218,6 +220,7 @@ Public Class FrmAuthorSearch
                         End If
                     Else
                         MessageBox.Show(GetLocalString("Author not found"))
+                        Exit For
                     End If
 
                 Next
@@ -307,6 +310,7 @@ Public Class FrmAuthorSearch
                                                             If sRemedies.Length > 0 Then sRemedies.Append(", ")
                                                             l2 = Remedy.BinarySearch(aRemedies(iNumRem \ RemedyFileSize + j).iCodeRem Mod 10000, RemFinder)
                                                             If l2 > -1 Then sRemedies.Append(DirectCast(Remedy.Item(l2), RemedyList).sRem)
+                                                            Exit For
                                                         End If
                                                     End If
                                                 Next
