@@ -116,6 +116,7 @@ Public Class FrmBCFind
             Dim resImage As IO.Stream = Me.GetType().Assembly.GetManifestResourceStream("GalroVex.16millbody.bmp")
             Dim imageBytes(resImage.Length) As Byte
             resImage.Read(imageBytes, 0, resImage.Length)
+            resImage.Position = 0
             Return Image.FromStream(resImage)
         Catch
             Return Nothing
