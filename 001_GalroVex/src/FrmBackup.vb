@@ -481,6 +481,7 @@ Friend Class FrmBackup
                 End If
             Catch ex As Exception
                 Dim sTemp As String = ex.Message
+                MsgBox(sFilelist(iLoop) & vbCrLf & sTemp)
             End Try
         Next iLoop
 
@@ -690,8 +691,8 @@ Friend Class FrmBackup
                         If bSucc Then sSourceDirName = sAppPath
                     End If
 
-                    ' In this layout a failing entry is skipped silently. The older layout below
-                    ' shows a warning per file instead.
+                    ' In this layout, as in the older layout below, a failing entry shows a
+                    ' warning per file.
                     Try
                         If bSucc Then
 
@@ -730,13 +731,15 @@ Friend Class FrmBackup
                                     Dim sConnStr As String = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};", sDest)
                                     Dim sourceConn As OleDbConnection = New OleDbConnection(sConnStr)
 
-                                    sourceConn.Open()
+                                    Try
+                                        sourceConn.Open()
 
-                                    ' Import the table
-                                    TransferAndUpdateJetTable(sourceConn, oledbSettings, "Vision")
-
-                                    sourceConn.Close()
-                                    sourceConn.Dispose()
+                                        ' Import the table
+                                        TransferAndUpdateJetTable(sourceConn, oledbSettings, "Vision")
+                                    Finally
+                                        sourceConn.Close()
+                                        sourceConn.Dispose()
+                                    End Try
 
                                 ElseIf IO.Path.GetDirectoryName(sSourceDirName & sFile).Contains("Cases\Patients") Then
                                     Dim sDest As String = GetExtractPath(sSourceDirName, sFile)
@@ -789,7 +792,9 @@ Friend Class FrmBackup
                         End If
 
                     Catch ex As Exception
-
+                        sShortFile = ex.Message
+                        If IsNothing(ex.InnerException) = False Then sShortFile = sShortFile & vbCrLf & ex.InnerException.Message
+                        MsgBox(GetLocalString("Warning - unable to restore") & " " & IO.Path.GetFileName(sFile) & vbCrLf & sShortFile)
                     End Try
                 Next i
             Else
@@ -1008,12 +1013,11 @@ Friend Class FrmBackup
                             If file.Contains("Cases\Tmp\CaseImage") Then
                                 ' Case images must be moved to the folder specified during Set up
                                 If IO.File.Exists(file.Replace("Cases\Tmp\CaseImage", "Cases\")) Then IO.File.Delete(file.Replace("Cases\Tmp\CaseImage", "Cases\"))
+                                IO.File.Copy(file, file.Replace("Cases\Tmp\CaseImage", "Cases\"))
                             End If
-
-                            IO.File.Copy(file, file.Replace("Cases\Tmp\CaseImage", "Cases\"))
                         Next
 
-                        ' Every file is copied before any is deleted. An exception jumps to the
+                        ' Every case image is copied before any file is deleted. An exception jumps to the
                         ' empty Catch and leaves Cases\Tmp in place.
                         For Each file As String In entries
                             IO.File.Delete(file)
@@ -1035,7 +1039,7 @@ Friend Class FrmBackup
         Dim asFiles() As String = IO.Directory.GetFiles(sAppPath & "My Notes\", "*.rtf")
         Dim lsFiles As List(Of String) = New List(Of String)
         For Each sNote As String In asFiles
-            If sNote.StartsWith("~") Then Continue For
+            If IO.Path.GetFileName(sNote).StartsWith("~") Then Continue For
             If IO.Path.GetFileNameWithoutExtension(sAppPath & "My Notes\" & sNote).Length = 0 Then Continue For
             lsFiles.Add(sNote)
         Next
@@ -1043,7 +1047,7 @@ Friend Class FrmBackup
         For Each sfolder As String In IO.Directory.GetDirectories(sAppPath & "My Notes\")
             asFiles = IO.Directory.GetFiles(sfolder & "\", "*.rtf")
             For Each sNote As String In asFiles
-                If sNote.StartsWith("~") Then Continue For
+                If IO.Path.GetFileName(sNote).StartsWith("~") Then Continue For
                 If IO.Path.GetFileNameWithoutExtension(sfolder & "\" & sNote).Length = 0 Then Continue For
                 lsFiles.Add(sNote)
             Next
@@ -1330,7 +1334,7 @@ Friend Class FrmBackup
     End Sub
 
     Private Sub FrmBackup_Paint(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        eventArgs.Graphics.DrawLine(New Pen(Color.Black), 0, Me.ClientRectangle.Height \ 2, Me.ClientRectangle.Width, Me.ClientRectangle.Height \ 2)
+        eventArgs.Graphics.DrawLine(Pens.Black, 0, Me.ClientRectangle.Height \ 2, Me.ClientRectangle.Width, Me.ClientRectangle.Height \ 2)
     End Sub
 
     ''' <summary>
@@ -1455,6 +1459,7 @@ Friend Class FrmBackup
             End If
 
             If IO.Directory.Exists(sto & "Cases") = False Then IO.Directory.CreateDirectory(sto & "Cases")
+            Dim bToEmpty As Boolean = IO.Directory.GetFiles(sto & "Cases").GetLength(0) = 0
 
             If IO.Directory.Exists(sto & "Cases") And IO.Directory.Exists(sfrom & "Cases") Then
                 Dim asFiles() As String
@@ -1462,20 +1467,20 @@ Friend Class FrmBackup
 
                 asFiles = IO.Directory.GetFiles(sfrom & "Cases", "*.jpg")
                 For i = 0 To asFiles.GetUpperBound(0)
-                    If IO.File.Exists(sto & "Cases" & IO.Path.GetFileName(asFiles(i))) Then IO.File.Delete(sto & "Cases" & IO.Path.GetFileName(asFiles(i)))
-                    IO.File.Copy(asFiles(i), sto & "Cases" & IO.Path.GetFileName(asFiles(i)))
+                    If IO.File.Exists(sto & "Cases\" & IO.Path.GetFileName(asFiles(i))) Then IO.File.Delete(sto & "Cases\" & IO.Path.GetFileName(asFiles(i)))
+                    IO.File.Copy(asFiles(i), sto & "Cases\" & IO.Path.GetFileName(asFiles(i)))
                 Next i
 
                 asFiles = IO.Directory.GetFiles(sfrom & "Cases", "*.dib")
                 For i = 0 To asFiles.GetUpperBound(0)
-                    If IO.File.Exists(sto & "Cases" & IO.Path.GetFileName(asFiles(i))) Then IO.File.Delete(sto & "Cases" & IO.Path.GetFileName(asFiles(i)))
-                    IO.File.Copy(asFiles(i), sto & "Cases" & IO.Path.GetFileName(asFiles(i)))
+                    If IO.File.Exists(sto & "Cases\" & IO.Path.GetFileName(asFiles(i))) Then IO.File.Delete(sto & "Cases\" & IO.Path.GetFileName(asFiles(i)))
+                    IO.File.Copy(asFiles(i), sto & "Cases\" & IO.Path.GetFileName(asFiles(i)))
                 Next i
 
                 asFiles = IO.Directory.GetFiles(sfrom & "Cases", "*.bmp")
                 For i = 0 To asFiles.GetUpperBound(0)
-                    If IO.File.Exists(sto & "Cases" & IO.Path.GetFileName(asFiles(i))) Then IO.File.Delete(sto & "Cases" & IO.Path.GetFileName(asFiles(i)))
-                    IO.File.Copy(asFiles(i), sto & "Cases" & IO.Path.GetFileName(asFiles(i)))
+                    If IO.File.Exists(sto & "Cases\" & IO.Path.GetFileName(asFiles(i))) Then IO.File.Delete(sto & "Cases\" & IO.Path.GetFileName(asFiles(i)))
+                    IO.File.Copy(asFiles(i), sto & "Cases\" & IO.Path.GetFileName(asFiles(i)))
                 Next i
             End If
 
@@ -1506,7 +1511,7 @@ Friend Class FrmBackup
             End Try
 
             ' Transfer any cases here too 
-            If IO.Directory.GetFiles(sto & "Cases\").GetLength(0) = 0 Then
+            If bToEmpty Then
                 If IO.Directory.Exists(sfrom & "Cases\") Then
                     If IO.Directory.GetFiles(sfrom & "Cases\").GetLength(0) > 0 Then
 
@@ -1516,6 +1521,7 @@ Friend Class FrmBackup
                             ' Files
                             Dim entries As String() = IO.Directory.GetFiles(sfrom & "Cases\")
                             For Each file As String In entries
+                                If IO.File.Exists(sto & "Cases\" & IO.Path.GetFileName(file)) Then IO.File.Delete(sto & "Cases\" & IO.Path.GetFileName(file))
                                 IO.File.Move(file, sto & "Cases\" & IO.Path.GetFileName(file))
                             Next
                         Catch ex As Exception
