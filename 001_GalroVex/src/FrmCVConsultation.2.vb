@@ -127,7 +127,8 @@ Partial Public Class FrmCVConsultation
             Display(dv.Item(i + 1).Item("ID"))
             BtnPrevious.Enabled = True ' <- prev is obviously always true
         Else
-            ' The fields were already cleared above, so there is nothing left to save.
+            ' The fields were cleared above, so the current visit is shown again as stored.
+            If i < dv.Count Then Display(CurrentID)
             RecordChanged = False
             MsgBox(GetLocalString("No Next Visit found."))
         End If
@@ -194,6 +195,7 @@ LocalError:
             Display(dv.Item(i - 1).Item("ID"))
             BtnNextVisit.Enabled = True 'Next by definition
         Else
+            Display(CurrentID)
             RecordChanged = False
             MsgBox(GetLocalString("No Previous Visit found."))
         End If
