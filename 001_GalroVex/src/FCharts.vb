@@ -25,7 +25,7 @@ Partial Public Class FChart
                 Me.Close()
             Case System.Windows.Forms.Keys.F1
                 Dim ret As Double
-                ret = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+                ret = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
         End Select
     End Sub
 

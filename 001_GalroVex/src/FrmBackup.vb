@@ -1312,7 +1312,7 @@ Friend Class FrmBackup
             ' focus.
             Case System.Windows.Forms.Keys.F1
                 ' Show help
-                Dim X1 As Double = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+                Dim X1 As Double = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
         End Select
     End Sub
 

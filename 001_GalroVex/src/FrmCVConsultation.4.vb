@@ -139,7 +139,7 @@ Partial Public Class FrmCVConsultation
                 dvh.Sort = "ID"
                 i = dvh.Find(CmbHering.Text.Split(New Char() {" "c})(0))
                 Track = Track + 1
-                If i > -1 Then SB.Append(", " & dvh(i)("ID"))
+                If i > -1 Then SB.Append(", " & dvh(i)("ID")) Else SB.Append(", Null")
                 Track = Track + 1
             End If
             If Len(TxtCaseFile.Text) > 0 Then SB.Append(", """ & SqlEscape(TxtCaseFile.Text, """") & """")
@@ -449,7 +449,7 @@ err_GetFirstandLastRecord:
 
             ' With Wait set to True, Shell blocks until Families exits, so the temp file is
             ' deleted only after Families has read it.
-            Dim iFAMResult As Integer = Shell(sFamiliesFolder & "Families.exe /f:" & sTempFileName, AppWinStyle.MaximizedFocus, True)
+            Dim iFAMResult As Integer = Shell(Chr(34) & sFamiliesFolder & "Families.exe" & Chr(34) & " /f:" & Chr(34) & sTempFileName & Chr(34), AppWinStyle.MaximizedFocus, True)
             Try
                 File.Delete(sTempFileName)
             Catch
@@ -528,6 +528,7 @@ err_GetFirstandLastRecord:
         FrmVRC.WindowState = FormWindowState.Maximized
         FrmVRC.Text = GetLocalString("View only of Repertorisation chart")
         FrmVRC.ShowDialog()
+        FrmVRC.Dispose()
     End Sub
 #End Region
 

@@ -110,7 +110,7 @@ Friend Class FrmClass
         Dim tmp As Double
         ' 112 is the F1 key code.
         If KeyCode = 112 Then 'F1 for help 
-            tmp = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            tmp = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
             KeyCode = 0
         End If
     End Sub

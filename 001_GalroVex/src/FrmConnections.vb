@@ -188,7 +188,7 @@ Friend Class FrmConnections
 		
 		Select Case KeyCode
 			Case System.Windows.Forms.Keys.F1
-				nRet = VB.Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+				nRet = VB.Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
 				KeyCode = 0
 		End Select
 		

@@ -2136,7 +2136,7 @@ Public Class FrmDRAVIRIOMain
 
     Private Sub MnuHelpContents_Click(sender As Object, e As EventArgs) Handles MnuHelpContents.Click
         Try
-            Shell("hh.exe " & sAppHelpFile, AppWinStyle.NormalFocus)
+            Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.NormalFocus)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Text)
         End Try

@@ -240,7 +240,7 @@ Friend Class FrmFind
 			Case System.Windows.Forms.Keys.F1
 				' KeyPreview lets the form see F1 even while Text1 has focus; Shell does not wait
 				' for the help window.
-				retVal = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus, False, -1)
+				retVal = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus, False, -1)
 				KeyCode = 0
 		End Select
 		

@@ -18,7 +18,7 @@ Friend Class FrmImage
         Dim KeyCode As Short = eventArgs.KeyCode
         If KeyCode = System.Windows.Forms.Keys.F1 Then
             Dim dummy As Double
-            dummy = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            dummy = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
             KeyCode = 0
         ElseIf KeyCode = System.Windows.Forms.Keys.Escape Then
             Me.Close()

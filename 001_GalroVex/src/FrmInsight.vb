@@ -23,7 +23,7 @@ Friend Class FrmInsight
         If eventArgs.KeyCode = System.Windows.Forms.Keys.F1 Then
             ' KeyPreview is set on the form, so F1 and Escape reach this handler while a list has
             ' focus.
-            Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
             eventArgs.Handled = True
             'ESC - Cancel
         ElseIf eventArgs.KeyCode = System.Windows.Forms.Keys.Escape Then

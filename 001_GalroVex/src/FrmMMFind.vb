@@ -317,7 +317,7 @@ Partial Public Class FrmMMFind
 
 		Select Case KeyCode
 			Case System.Windows.Forms.Keys.F1
-				Dim dummy As Double = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+				Dim dummy As Double = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
 				KeyCode = 0
 		End Select
 

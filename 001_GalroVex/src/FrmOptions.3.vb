@@ -567,7 +567,7 @@ Again:
             Me.Close()
         ElseIf eventArgs.KeyCode = System.Windows.Forms.Keys.F1 Then
             ' Shell returns the task ID of the started help viewer. It is not a window handle.
-            hWndHelp = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            hWndHelp = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
         End If
 
     End Sub

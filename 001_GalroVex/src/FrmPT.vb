@@ -102,7 +102,7 @@ Friend Class FrmPT
 			Dim X As Double
 			' hh.exe opens the compiled help file named by sAppHelpFile in a maximized, focused
 			' window.
-			X = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+			X = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
 			KeyCode = 0
 		End If
 	End Sub

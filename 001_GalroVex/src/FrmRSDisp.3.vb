@@ -22,7 +22,7 @@ Partial Friend Class FrmRSDisp
 				End If
 			End If
 		ElseIf keyCode = System.Windows.Forms.Keys.F1 Then
-			Dim Dummy As Double = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus, False)
+			Dim Dummy As Double = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus, False)
 			keyCode = 0
 		ElseIf keyCode = System.Windows.Forms.Keys.Escape Then
 			' The first Escape folds the preference panel below PicData, and a second one closes

@@ -146,7 +146,7 @@ Friend Class FrmRemSrch
         Select Case KeyAscii
             Case System.Windows.Forms.Keys.F1 ' F1
                 '
-                Dim nTaskID As Double = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+                Dim nTaskID As Double = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
                 KeyAscii = 0
                 '
         End Select

@@ -24,7 +24,7 @@ Friend Class FrmRemedy
         Dim dummy As Double
 
         Select Case KeyCode
-            Case System.Windows.Forms.Keys.F1 : dummy = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus, False) : eventArgs.Handled = True
+            Case System.Windows.Forms.Keys.F1 : dummy = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus, False) : eventArgs.Handled = True
             Case System.Windows.Forms.Keys.Escape : Me.Close()
             Case System.Windows.Forms.Keys.PageUp
                 ' PageUp moves only when a full step stays at or above Minimum. It does not clamp

@@ -247,7 +247,7 @@ Friend Class FrmStrSrch
         If KeyCode = System.Windows.Forms.Keys.Escape Then
             Me.Close()
         ElseIf KeyCode = System.Windows.Forms.Keys.F1 Then
-            nResult = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            nResult = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
             KeyCode = 0
         ElseIf KeyCode = System.Windows.Forms.Keys.F10 Then
             CmdClear_Click(CmdClear, New EventArgs())

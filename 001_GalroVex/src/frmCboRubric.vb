@@ -53,7 +53,7 @@ Partial Friend Class FrmCboRubric
 		
 		' 112 is the F1 key. Window style 3 opens the help maximized and focused.
 		If KeyCode = 112 Then
-			r = Shell("hh.exe " & sAppHelpFile, 3)
+			r = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), 3)
 			KeyCode = 0
 		End If
 	End Sub

@@ -42,7 +42,7 @@ Friend Class FrmFamily
         Dim KeyCode As Short = eventArgs.KeyCode
 
         If eventArgs.KeyCode = System.Windows.Forms.Keys.Escape Then Me.Close()
-        If KeyCode = System.Windows.Forms.Keys.F1 Then Dim lngRet As Double = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+        If KeyCode = System.Windows.Forms.Keys.F1 Then Dim lngRet As Double = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
     End Sub
 
 	Private Sub FrmFamily_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

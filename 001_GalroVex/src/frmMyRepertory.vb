@@ -211,7 +211,7 @@ Friend Class FrmMyRepertory
     Private Sub FrmMyRepertory_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
         If KeyCode = System.Windows.Forms.Keys.F1 Then
-            Dim i As Double = VB.Interaction.Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            Dim i As Double = VB.Interaction.Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
             KeyCode = 0
         End If
     End Sub

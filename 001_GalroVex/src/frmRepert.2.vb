@@ -442,7 +442,7 @@ Partial Friend Class FrmRepert
             End If
         ElseIf KeyC = System.Windows.Forms.Keys.F1 Then
             'Show the Help Topics dialog.
-            nReturnValue = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus)
+            nReturnValue = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus)
             KeyC = 0
         ElseIf KeyC = System.Windows.Forms.Keys.Escape Then
             ' Escape closes the innermost open element first: the kingdom key, then the

@@ -169,7 +169,7 @@ Friend Class FrmFrequency
 
 		If KeyCode = System.Windows.Forms.Keys.F1 Then
 			'Help
-			dblRet = Shell("hh.exe " & sAppHelpFile, AppWinStyle.MaximizedFocus, False, -1)
+			dblRet = Shell("hh.exe " & Chr(34) & sAppHelpFile & Chr(34), AppWinStyle.MaximizedFocus, False, -1)
 			KeyCode = 0
 		End If
 	End Sub
