@@ -22,6 +22,7 @@ Partial Public Class FrmCVConsultation
 
         nPrintFrom = 0
 
+        rtbcopy.Clear()
         Try
             ' Any failure loading the notes is ignored, and the summary then prints without them.
             rtbcopy.LoadFile(dv(0)("Case notes").ToString)
@@ -116,6 +117,7 @@ Partial Public Class FrmCVConsultation
                 ' The logo is right-aligned and drawn inside the top margin, just above the margin
                 ' bounds.
                 e.Graphics.DrawImage(bmp, New Rectangle(nMarginLeft + nMarginWidth - bmp.Width, nMarginTop - bmp.Height, bmp.Width, bmp.Height))
+                bmp.Dispose()
             End If
 
             If nPage = 0 And Not IsDBNull(dv(0)("RepCImage")) Then
@@ -129,10 +131,11 @@ Partial Public Class FrmCVConsultation
                     OurLabelRect = New RectangleF(nMarginLeft, nMarginTop - nLineHeight, nMarginWidth, nMarginHeight)
                     e.Graphics.DrawString(GetLocalString("Repertorisation Chart"), _Times08B, oBrush, OurLabelRect)
 
-                    Dim img As Image = Bitmap.FromFile(imageFile)
-                    ' The chart is stretched to the full margin bounds, so its aspect ratio is not
-                    ' kept.
-                    e.Graphics.DrawImage(img, New RectangleF(nMarginLeft, nMarginTop, nMarginWidth, nMarginHeight))
+                    Using img As Image = Bitmap.FromFile(imageFile)
+                        ' The chart is stretched to the full margin bounds, so its aspect ratio is not
+                        ' kept.
+                        e.Graphics.DrawImage(img, New RectangleF(nMarginLeft, nMarginTop, nMarginWidth, nMarginHeight))
+                    End Using
                 End If
                 nPage += 1
                 e.PageSettings.Landscape = False
@@ -155,13 +158,17 @@ Partial Public Class FrmCVConsultation
                         ' margin width gives a box 195 wide, and a 400x300 Image1 gives a height
                         ' of 146.25.
                         OurLabelRect = New RectangleF(nMarginLeft + nMarginWidth * 0.7, nMarginTop + nLineHeight, nMarginWidth * 0.3, Image1.Height * nMarginWidth * 0.3 / Image1.Width)
-                        e.Graphics.DrawImage(Bitmap.FromFile(TxtImageFileName.Text), OurLabelRect)
+                        Using oPhoto As Image = Bitmap.FromFile(TxtImageFileName.Text)
+                            e.Graphics.DrawImage(oPhoto, OurLabelRect)
+                        End Using
                     Else
                         ' A file name that is not found as given is looked up under the Cases
                         ' folder of the database folder.
                         If System.IO.File.Exists(sDataBaseFolder & "Cases\" & TxtImageFileName.Text) Then
                             OurLabelRect = New RectangleF(nMarginLeft + nMarginWidth * 0.7, nMarginTop + nLineHeight, nMarginWidth * 0.3, Image1.Height * nMarginWidth * 0.3 / Image1.Width)
-                            e.Graphics.DrawImage(Bitmap.FromFile(sDataBaseFolder & "Cases\" & TxtImageFileName.Text), OurLabelRect)
+                            Using oPhoto As Image = Bitmap.FromFile(sDataBaseFolder & "Cases\" & TxtImageFileName.Text)
+                                e.Graphics.DrawImage(oPhoto, OurLabelRect)
+                            End Using
                         End If
                     End If
                 End If
@@ -178,10 +185,12 @@ Partial Public Class FrmCVConsultation
                 e.PageSettings.Landscape = False
             End If
         Catch ex As Exception
-
+            e.HasMorePages = False
+            MessageBox.Show(ex.Message, "Vision", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             oBrush.Dispose()
             _Times08.Dispose()
+            _Times08B.Dispose()
 
         End Try
 
@@ -201,9 +210,11 @@ Partial Public Class FrmCVConsultation
             ' The Read above leaves the stream at its end, so it is rewound before the image is
             ' decoded from it.
             mystream.Position = 0
-            ' The stream is left open because an image made by FromStream needs its stream for as
-            ' long as the image lives.
-            bmp = Bitmap.FromStream(mystream)
+            ' The decoded image is copied so that the stream can be closed once it is read.
+            Using oImg As Image = Bitmap.FromStream(mystream)
+                bmp = New Bitmap(oImg)
+            End Using
+            mystream.Close()
 
             LoadResource = bmp
         Catch ex As Exception
@@ -314,6 +325,7 @@ Partial Public Class FrmCVConsultation
                     ' Cancel keeps the typed text and adds nothing to the database.
                     If _Result = DialogResult.Cancel Then
                     ElseIf _Result = DialogResult.No Then
+                        CheckTable("Remedy")
                         ' Doubling the quotes keeps a typed quote inside the SQL string literal.
                         AddRecordtoDB("INSERT INTO Remedy (Remedy) Values (""" & CStr(sender.text).Replace("""", """""") & """)", "Adding to Remedy table")
                     Else
@@ -464,18 +476,20 @@ Partial Public Class FrmCVConsultation
             If oleConn.State <> ConnectionState.Open Then
                 oleConn.Open()
             End If
-            sSQL = "CREATE TABLE [" & sTable & "] ([" & sTable & "] varchar(20) NULL)"
+            If oleConn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, sTable, "TABLE"}).Rows.Count = 0 Then
+                sSQL = "CREATE TABLE [" & sTable & "] ([" & sTable & "] varchar(20) NULL)"
 
-            OledbCommand1 = New OleDbCommand(sSQL, oleConn)
+                OledbCommand1 = New OleDbCommand(sSQL, oleConn)
 
-            OledbCommand1.ExecuteNonQuery()
-            oleConn.Close()
-            ' The flag is set only after a successful CREATE. If creation fails, for example
-            ' because the table exists, the error is ignored and the attempt repeats on the next
-            ' call.
+                OledbCommand1.ExecuteNonQuery()
+            End If
+            ' The flag is set once the table is known to exist. If this fails, the error is
+            ' ignored and the attempt repeats on the next call.
             bHasRemedyTable = True
         Catch ex As Exception
 
+        Finally
+            oleConn.Close()
         End Try
 
     End Sub
