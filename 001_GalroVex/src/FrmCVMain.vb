@@ -964,10 +964,14 @@ L0:
 
             If IO.File.Exists(Image1.Tag) Then
                 r = New RectangleF(mLeft + (mWidth * 0.7), mTop + iFontHeight, mWidth * 0.3, (Image1.Height * mWidth * 0.3) / Image1.Width)
-                e.Graphics.DrawImage(Image.FromFile(CStr(Image1.Tag)), r)
+                Using img As Image = Image.FromFile(CStr(Image1.Tag))
+                    e.Graphics.DrawImage(img, r)
+                End Using
             ElseIf IO.File.Exists(ApplicationFolder & "Cases\" & Image1.Tag) Then
                 r = New RectangleF(mLeft + (mWidth * 0.7), mTop + iFontHeight, mWidth * 0.3, (Image1.Height * mWidth * 0.3) / Image1.Width)
-                e.Graphics.DrawImage(Image.FromFile(ApplicationFolder & "Cases\" & Image1.Tag), r)
+                Using img As Image = Image.FromFile(ApplicationFolder & "Cases\" & Image1.Tag)
+                    e.Graphics.DrawImage(img, r)
+                End Using
             End If
 
             For ndx = 0 To 14
@@ -1072,10 +1076,11 @@ L0:
             e.Graphics.DrawString(TxtNotes.Text, fBold, fBrush, r)
 
         Catch err As Exception
-
+            MsgBox(err.Message, MsgBoxStyle.OkOnly, err.Source)
         Finally
             fBrush.Dispose()
             fRegular.Dispose()
+            fBold.Dispose()
         End Try
     End Sub
 
@@ -1136,7 +1141,7 @@ L0:
         Dim toolHistory As Toolbar.VisitsToolBar
         Dim s As String = "SELECT Patient.*, Consultation.* FROM Consultation INNER JOIN (Patient INNER JOIN [athena active patient] ON Patient.[unique id] = [athena active patient].[patient id]) ON Consultation.[Unique Id] = [athena active patient].[consultation id];"
         dvSymenex = FillDataView(s, oleConn)
-        dvSymenex.RowFilter = "[Patient.Unique ID] = " & CShort(LvPatient.SelectedItems(0).SubItems(2).Text)
+        dvSymenex.RowFilter = "[Patient.Unique ID] = " & CInt(LvPatient.SelectedItems(0).SubItems(2).Text)
         dvSymenex.Sort = "[Date], [Time]"
         Try
             str1 = ""
@@ -1241,15 +1246,15 @@ L0:
                 rtbHistory.AppendText(s & Environment.NewLine)
                 str1 = dvSymenex(i)("Rx prescribed").ToString & ": " & GetLocalString(dvSymenex(i)("Potency").ToString)
                 str1 = str1 & ": " & GetLocalString(dvSymenex(i)("Frequency").ToString)
-                If str1.Length > 2 Then rtbHistory.AppendText(str1 & Environment.NewLine)
+                If str1.Length > 4 Then rtbHistory.AppendText(str1 & Environment.NewLine)
 
                 str1 = dvSymenex(i)("Rx prescribed 2").ToString & ": " & GetLocalString(dvSymenex(i)("Potency 2").ToString)
                 str1 = str1 & ": " & GetLocalString(dvSymenex(i)("Frequency 2").ToString)
-                If str1.Length > 2 Then rtbHistory.AppendText(str1 & Environment.NewLine)
+                If str1.Length > 4 Then rtbHistory.AppendText(str1 & Environment.NewLine)
 
                 str1 = dvSymenex(i)("Rx prescribed 3").ToString & ": " & GetLocalString(dvSymenex(i)("Potency 3").ToString)
                 str1 = str1 & ": " & GetLocalString(dvSymenex(i)("Frequency 3").ToString)
-                If str1.Length > 2 Then rtbHistory.AppendText(str1 & Environment.NewLine)
+                If str1.Length > 4 Then rtbHistory.AppendText(str1 & Environment.NewLine)
 
                 s = GetLocalString("Case Notes")
                 rtbHistory.AppendText(s & Environment.NewLine)
@@ -1277,8 +1282,13 @@ L0:
             File.Delete(sAppPath & "Patient history.rtf")
         Catch ex As Exception
             s = ex.Message
+            MsgBox(s, MsgBoxStyle.OkOnly, ex.Source)
         Finally
             nPrintFrom = 0
+            If f IsNot Nothing Then f.Dispose()
+            If toolHistory IsNot Nothing Then toolHistory.Dispose()
+            If txtCaseNotes IsNot Nothing Then txtCaseNotes.Dispose()
+            If rtbHistory IsNot Nothing Then rtbHistory.Dispose()
         End Try
     End Sub
 
@@ -1289,7 +1299,7 @@ L0:
 
         Dim s As String = "SELECT Patient.*, Consultation.* FROM Consultation INNER JOIN (Patient INNER JOIN [athena active patient] ON Patient.[unique id] = [athena active patient].[patient id]) ON Consultation.[Unique Id] = [athena active patient].[consultation id];"
         dvSymenex = FillDataView(s, oleConn)
-        dvSymenex.RowFilter = "[Patient.Unique ID] = " & CShort(LvPatient.SelectedItems(0).SubItems(2).Text)
+        dvSymenex.RowFilter = "[Patient.Unique ID] = " & CInt(LvPatient.SelectedItems(0).SubItems(2).Text)
         dvSymenex.Sort = "[Date], [Time]"
         rtbCopy = New RichTextBoxEx()
 
