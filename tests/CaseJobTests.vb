@@ -64,6 +64,7 @@ Public Class CaseJobTests
                                                  p.BtnOK.PerformClick()
                                                  p.TxtLastName.Text = "Brown"
                                                  p.TxtFirstName.Text = "Ben"
+                                                 p.TxtID.Text = "40000"
                                                  p.BtnOK.PerformClick()
                                              End Sub)
             fCase.BtnCreateNewPatient.PerformClick()

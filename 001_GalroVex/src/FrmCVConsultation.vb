@@ -35,7 +35,7 @@ Partial Public Class FrmCVConsultation
     ''' <summary>
     ''' Short limits these IDs to -32768 through 32767; a larger value overflows on assignment.
     ''' </summary>
-    Friend PatientID As Short
+    Friend PatientID As Integer
     Friend CurrentID As Short
 #End Region
 

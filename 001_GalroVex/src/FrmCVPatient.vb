@@ -6,7 +6,7 @@ Imports System.ComponentModel
 Public Class FrmCVPatient
     Inherits System.Windows.Forms.Form
     Public IsAdded As Boolean
-    Public NewPatientID As Short
+    Public NewPatientID As Integer
     Private Sub BtnCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BtnCancel.Click
         Me.Close()
     End Sub
