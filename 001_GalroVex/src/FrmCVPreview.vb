@@ -5,6 +5,7 @@ Public Class FrmCVPreview
     Inherits System.Windows.Forms.Form
     Private Const SRCCOPY As Integer = &HCC0020
     Private formImage As System.Drawing.Bitmap
+    Private initialColumnsSet As Boolean
     Friend Fpar As FrmCVConsultation
 
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
@@ -154,11 +155,12 @@ Public Class FrmCVPreview
     Private Sub PrintOutput()
         ' The dialog is given the preview's own document, so the printer chosen in the dialog is
         ' the one that Print() uses.
-        Dim PrintDialog1 As New PrintDialog With {.AllowPrintToFile = False, .PrintToFile = False,
-                                                  .Document = PrintPreviewControl1.Document}
-        If PrintDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            PrintPreviewControl1.Document.Print()
-        End If
+        Using PrintDialog1 As New PrintDialog With {.AllowPrintToFile = False, .PrintToFile = False,
+                                                    .Document = PrintPreviewControl1.Document}
+            If PrintDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                PrintPreviewControl1.Document.Print()
+            End If
+        End Using
 
     End Sub
 
@@ -168,7 +170,10 @@ Public Class FrmCVPreview
         ' activated.
         NumericUpDown1.Maximum = Fpar.nPage
         ' Activated fires every time the form regains focus, so with more than one page the
-        ' two-column layout is set again each time, replacing a one-page choice.
-        If Fpar.nPage > 1 Then ToolBar1_ButtonClick(ToolBarButton3, New ToolBarButtonClickEventArgs(ToolBarButton3))
+        ' two-column layout is set only the first time, keeping a later one-page choice.
+        If Fpar.nPage > 1 AndAlso Not initialColumnsSet Then
+            initialColumnsSet = True
+            ToolBar1_ButtonClick(ToolBarButton3, New ToolBarButtonClickEventArgs(ToolBarButton3))
+        End If
     End Sub
 End Class
