@@ -202,7 +202,8 @@ Friend Class FrmClass
                     For ii = 0 To theView.Count - 1
                         ' "Not assigned" and "None" rows are left out; ToUpper makes the test
                         ' ignore case.
-                        If CStr(theView.Item(ii)("Class Text")).ToUpper <> "NOT ASSIGNED" And _
+                        If Not IsDBNull(theView.Item(ii)("Class Text")) AndAlso _
+                            CStr(theView.Item(ii)("Class Text")).ToUpper <> "NOT ASSIGNED" AndAlso _
                             CStr(theView.Item(ii)("Class Text")).ToUpper <> "NONE" Then
 
                             tvcn = tvN.Nodes.Add(theView.Item(ii)(sClassText))
@@ -273,8 +274,9 @@ Friend Class FrmClass
                 End If
             End With
         Catch ex As Exception
-            ' On any error loading stops silently, and the tree keeps whatever nodes were already
-            ' added.
+            ' On any error loading stops with a message, and the tree keeps whatever nodes were
+            ' already added.
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "FrmClass")
             Exit Sub
         Finally
             If Not IsNothing(theView) Then theView.Dispose()
