@@ -26,7 +26,9 @@ Partial Public Class FrmClip
             rClip.Width = (sender.Width - 1)
             rClip.Y = 0
             rClip.Height = (sender.Height - 1)
-            e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 1), rClip)
+            Using pBorder As New Pen(Color.DarkSlateGray, 1)
+                e.Graphics.DrawRectangle(pBorder, rClip)
+            End Using
 
             'Set the remedy text
             If nPopupValue = 1 Then
@@ -56,7 +58,9 @@ Partial Public Class FrmClip
                 rClip.Width = PicRemPopup.Width - VscRemPopup.Width
                 rClip.Y = 0
                 rClip.Height = PicRemPopup.Height
-                e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 2), rClip)
+                Using pFrame As New Pen(Color.DarkSlateGray, 2)
+                    e.Graphics.DrawRectangle(pFrame, rClip)
+                End Using
                 rClip.Height = fFont.Height
                 Dim trsize As SizeF
                 trsize = e.Graphics.MeasureString(sender.tag, fFont)
@@ -308,13 +312,16 @@ Partial Public Class FrmClip
 
                 sTxt = sEnglish
                 If sTxt.Length > 0 Then pLimit = GetPrintLimit(sTxt, fFont, rF, e.Graphics)
-                If sTxt.Length > 0 Then rF.Y = (rF.Y + pLimit.Y)
 
                 If rF.Height = 0 Then rF.Height = fFont.Height
                 e.Graphics.DrawString(sTxt, fFont, bBr, rF)
                 If sTxt.Length > 0 Then rF.Y = (rF.Y + pLimit.Y)
             End If
         Catch ex As Exception
+        Finally
+            For Each fDone As Font In fStyle
+                If fDone IsNot Nothing Then fDone.Dispose()
+            Next
         End Try
     End Sub
 
@@ -343,7 +350,9 @@ Partial Public Class FrmClip
         rClick.Width = (sender.Width - 2)
         rClick.Y = 0
         rClick.Height = (sender.Height - 2)
-        e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 2), rClick)
+        Using pTitle As New Pen(Color.DarkSlateGray, 2)
+            e.Graphics.DrawRectangle(pTitle, rClick)
+        End Using
         rF.X = 0
         rF.Width = (sender.Width - 2)
         rF.Y = 0
@@ -351,7 +360,9 @@ Partial Public Class FrmClip
         If nPopupValue = 1 Then
             e.Graphics.DrawString(PicRemPopup.Tag.split("|")(0), fFont, bBr, rF)
         ElseIf nPopupValue = -1 Then
-            e.Graphics.DrawString(GetLocalString("Translation"), New Font(fFont.Name, fFont.Size, FontStyle.Bold), bBr, rF)
+            Using fBold As New Font(fFont.Name, fFont.Size, FontStyle.Bold)
+                e.Graphics.DrawString(GetLocalString("Translation"), fBold, bBr, rF)
+            End Using
         End If
     End Sub
 
@@ -564,7 +575,7 @@ Partial Public Class FrmClip
             FileClose(nFF)
             ' Shell doesn't wait here, so Families reads the file after this method returns and
             ' the file is left in place.
-            RetVal = Shell(sFamFile & "Families.exe /f:" & sFFile, AppWinStyle.MaximizedFocus, False)
+            RetVal = Shell(Chr(34) & sFamFile & "Families.exe" & Chr(34) & " /f:" & Chr(34) & sFFile & Chr(34), AppWinStyle.MaximizedFocus, False)
         Else
             ' When the executable isn't found, the link dialog is shown; ShowDialog doesn't
             ' dispose the form, so it is disposed here.
