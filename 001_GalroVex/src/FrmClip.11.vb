@@ -49,7 +49,9 @@ Partial Public Class FrmClip
                                 PicRemPopup.Tag = ClipSymp(clipindex, tmpHyper.nMkr).strRubric     ' the rubric
                                 ' The title is measured wrapped at half the display width, plus 2.
                                 ' It is never less than one font line plus 2.
-                                PnlRPUTitle.Height = PnlRPUTitle.CreateGraphics.MeasureString(PicRemPopup.Tag, fFont, CType(PicDisplay.Width / 2, Integer)).Height + 2
+                                Using gMeasure As Graphics = PnlRPUTitle.CreateGraphics
+                                    PnlRPUTitle.Height = gMeasure.MeasureString(PicRemPopup.Tag, fFont, CType(PicDisplay.Width / 2, Integer)).Height + 2
+                                End Using
                                 If PnlRPUTitle.Height < fFont.Height Then PnlRPUTitle.Height = fFont.Height + 2
 
                                 Dim rs As DataView
@@ -168,6 +170,7 @@ Partial Public Class FrmClip
            New System.Drawing.Drawing2D.LinearGradientBrush(rectGradientArea, cBackColorLeft, cBackColorRight, _
            System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(brushLinearGradient, rectGradientArea)
+        brushLinearGradient.Dispose()
 
     End Sub
 
@@ -211,7 +214,7 @@ Partial Public Class FrmClip
                     ' This FileExists overload also returns the found path in sEng, which is then
                     ' opened to read its length.
                     If FileExists(sAppPath & "Data\sye" & Format(CType(ClipSymp(clipindex, nNum).lOrdRef \ 1000000, Long), "00000"), sEng) Then
-                        Dim fs As FileStream = New FileStream(sEng, FileMode.Open)
+                        Dim fs As FileStream = New FileStream(sEng, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                         MnuTranslate.Enabled = fs.Length > 0
                         fs.Close()
                         fs.Dispose()
