@@ -265,6 +265,7 @@ Partial Public Class FrmClip
         Dim vCurrRow As Single
         Dim nGrade As Integer
         Dim fAuth As New Font(fntClipStd(clipindex, 2).Name, CSng(fntClipStd(clipindex, 2).Size * 0.75))
+        Dim fSep As Font = Nothing
 
 
         Dim objR As New ClsCompare.RLFinder()
@@ -393,6 +394,7 @@ Partial Public Class FrmClip
                                     rowctr += 1
                                 End If
                                 SetClipColorFont(0)
+                                If fSep IsNot Nothing AndAlso fSep IsNot fFont Then fSep.Dispose()
                                 nfntOffset = fFont.Height
                                 nGrade = GetGradeValue(aRemList(ctr2).iCodeRem)
                                 Select Case nGrade
@@ -438,6 +440,7 @@ Partial Public Class FrmClip
                                     End If
                                     rowctr += 1
                                 End If
+                                fFont.Dispose()
                                 fFont = New Font(fntClipStd(clipindex, 2).Name, fntClipStd(clipindex, 2).Size, nStyle)
                                 nRetSx = e.Graphics.MeasureString(strRemedy, fFont)
                                 ' The link rectangle is recorded before drawing, using the size of
@@ -452,6 +455,7 @@ Partial Public Class FrmClip
                                     x = x + (nRetSx.Width - 3)
                                 End If
                                 nStyle = FontStyle.Regular
+                                fAuth.Dispose()
                                 fAuth = New Font(fntClipStd(clipindex, 2).Name, CSng(fntClipStd(clipindex, 2).Size * 0.75), nStyle)
                                 If booExist Then
                                     ' Author marks are drawn 3 pixels higher in a font three
@@ -474,7 +478,9 @@ Partial Public Class FrmClip
                                     If strAuth.Length > 0 Then x = x + (nRetSx.Width - 3)
                                     y += 3
                                 End If
+                                fFont.Dispose()
                                 fFont = New Font(fntClipStd(clipindex, 2).Name, fntClipStd(clipindex, 2).Size, nStyle)
+                                fSep = fFont
                                 nRetSx = e.Graphics.MeasureString(strSep, fFont)
                                 e.Graphics.DrawString(strSep, fFont, bBr, x, y)
                                 x += nRetSx.Width
@@ -492,6 +498,8 @@ Partial Public Class FrmClip
 
         Finally
             If Not IsNothing(bBrush) Then bBrush.Dispose()
+            fAuth.Dispose()
+            If fSep IsNot Nothing AndAlso fSep IsNot fFont Then fSep.Dispose()
         End Try
     End Sub
 #End Region
