@@ -157,6 +157,7 @@ Partial Public Class FrmClip
                                     x = xpos1
                                     rowctr = rowctr + 1
                                 End If
+                                fFont.Dispose()
                                 fFont = New System.Drawing.Font(fntClipStd(clipindex, 2).Name, fntClipStd(clipindex, 2).Size, nStyle)
                                 nRetSx = e.Graphics.MeasureString(srChk, fFont)
                                 ' The clickable region uses the same position and measured size as
@@ -175,6 +176,7 @@ Partial Public Class FrmClip
                                 ' Reset so the author mark and separator are drawn in regular
                                 ' style whatever the grade.
                                 nStyle = FontStyle.Regular
+                                fntRelSuper.Dispose()
                                 fntRelSuper = New Font(fntClipStd(clipindex, 2).Name, CSng(fntClipStd(clipindex, 2).Size * 0.75), nStyle)
 
                                 '3.35.3.2.2 Add to Multiple Authors
@@ -206,6 +208,7 @@ Partial Public Class FrmClip
                                     y = y + 3
                                 End If
 
+                                fFont.Dispose()
                                 fFont = New System.Drawing.Font(fntClipStd(clipindex, 2).Name, fntClipStd(clipindex, 2).Size, nStyle)
                                 nRetSx = e.Graphics.MeasureString(strspace, fFont)
                                 e.Graphics.DrawString(strspace, fFont, bBr, x, y)
@@ -223,6 +226,7 @@ Partial Public Class FrmClip
             aq = txtSymp(0)
         Catch
         Finally
+            fntRelSuper.Dispose()
         End Try
     End Sub
 #End Region
