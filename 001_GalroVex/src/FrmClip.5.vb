@@ -48,7 +48,7 @@ Partial Public Class FrmClip
                 ' loop.
                 ReDim arrCRep(ClipSymp.GetUpperBound(1))
                 SetClipColorFont(0)
-                bBr = New SolidBrush(Color.Black)
+                bBr.Color = Color.Black
                 ' Line scale is 1.4 times the font height, with a floor of 20. For example height
                 ' 12 gives 16.8, raised to 20, and height 18 gives 25.2.
                 vClipScale = fFont.Height * 1.4
@@ -112,7 +112,7 @@ Partial Public Class FrmClip
                             If bShowChapCb = True Then wText.Append(ClipData(clipindex, y).Chapter & "; ")
                             If bShowRemCountClip = True Then wText.Append(" (" & ClipSymp(clipindex, y).lCrossRef & "); ")
                             If InStr(ClipSymp(clipindex, y).strRubric, Chr(0), CompareMethod.Text) > 0 Then
-                                wText.Append(ClipSymp(clipindex, y).strRubric.Substring(0, ClipSymp(clipindex, y).strRubric.IndexOf(Chr(0)) - 1))
+                                wText.Append(ClipSymp(clipindex, y).strRubric.Substring(0, ClipSymp(clipindex, y).strRubric.IndexOf(Chr(0))))
                             Else
                                 wText.Append(ClipSymp(clipindex, y).strRubric.TrimEnd)
                             End If
@@ -185,7 +185,7 @@ Partial Public Class FrmClip
                                     ' Highlighting fills the measured box black and redraws the
                                     ' text in white. The brush is then reset to fntStd(0).Colour,
                                     ' not the clip font colour.
-                                    e.Graphics.FillRectangle(New SolidBrush(Color.Black), PRect)
+                                    e.Graphics.FillRectangle(Brushes.Black, PRect)
                                     bBr.Color = Color.White
                                     e.Graphics.DrawString(wText.ToString, fFont, bBr, PRect)
                                     bBr.Color = fntStd(0).Colour
@@ -250,7 +250,7 @@ Partial Public Class FrmClip
                                 ClipSymp(clipindex, y).lPosn(3) = xpos
                                 'check the highlight parameter for each concept in clipdata
                                 If ClipSymp(clipindex, y).bHighlight Then
-                                    e.Graphics.FillRectangle(New SolidBrush(Color.Black), PRect)
+                                    e.Graphics.FillRectangle(Brushes.Black, PRect)
                                     bBr.Color = Color.White
                                     e.Graphics.DrawString(wText.ToString, fFont, bBr, DRect)
                                     bBr.Color = fntStd(0).Colour
@@ -299,7 +299,7 @@ Partial Public Class FrmClip
                                         .Height = nRetSx.Height
                                     End With
                                     If ClipSymp(clipindex, y).bHighlight Then
-                                        e.Graphics.FillRectangle(New SolidBrush(Color.Black), PRect)
+                                        e.Graphics.FillRectangle(Brushes.Black, PRect)
                                         bBr.Color = Color.White
                                         e.Graphics.DrawString(wText.ToString, fFont, bBr, PRect)
                                         bBr.Color = fntStd(0).Colour
@@ -365,7 +365,7 @@ Partial Public Class FrmClip
                                     If PRect.Height < yAscent Then PRect.Height = yAscent
 
                                     If ClipSymp(clipindex, y).bHighlight Then
-                                        e.Graphics.FillRectangle(New SolidBrush(Color.Black), PRect)
+                                        e.Graphics.FillRectangle(Brushes.Black, PRect)
                                         bBr.Color = Color.White
                                         e.Graphics.DrawString(wText.ToString, fFont, bBr, DRect)
                                         bBr.Color = fntStd(0).Colour
@@ -425,7 +425,9 @@ Partial Public Class FrmClip
             If .Bold Then nStyle += FontStyle.Bold
             If .Italic Then nStyle += FontStyle.Italic
             If .Underline Then nStyle += FontStyle.Underline
+            If Not IsNothing(fFont) Then fFont.Dispose()
             fFont = New Font(.Name, .Size, nStyle)
+            If Not IsNothing(bBr) Then bBr.Dispose()
             bBr = New SolidBrush(.Colour)
         End With
     End Sub

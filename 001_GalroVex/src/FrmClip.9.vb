@@ -617,6 +617,7 @@ Partial Public Class FrmClip
     Public Sub SetLocalColorFont(ByRef sFont As Font, ByVal index As Integer, Optional ByVal bBold As Boolean = False, Optional ByVal bItal As Boolean = False, Optional ByVal bUnderLine As Boolean = False)
 
         Try
+            If Not IsNothing(bBr) Then bBr.Dispose()
             With fntClipStd(clipindex, index)
                 nStyle = FontStyle.Regular
                 If bBold Then nStyle += 1 Else If .Bold Then nStyle += 1
