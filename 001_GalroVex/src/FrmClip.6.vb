@@ -178,9 +178,11 @@ Partial Public Class FrmClip
         e.Graphics.DrawString(GetLocalString("Show remedy count on clipboards/repertorisation charts"), f, Br, CheckBox4.Left + CheckBox4.Width + 2, CheckBox4.Top + 2)
         e.Graphics.DrawString(GetLocalString("Make this clipboard the default"), f, Br, ChkDefault.Left + ChkDefault.Width + 2, ChkDefault.Top + 2)
 
-        e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.Red), sender.width - 11, 0, 10, 11)
-        e.Graphics.DrawLine(New Pen(Color.White, 2), sender.width - 10, 1, sender.width - 2, 8)
-        e.Graphics.DrawLine(New Pen(Color.White, 2), sender.width - 10, 8, sender.width - 2, 1)
+        Using RedBr As New SolidBrush(System.Drawing.Color.Red), WhitePen As New Pen(Color.White, 2)
+            e.Graphics.FillRectangle(RedBr, sender.width - 11, 0, 10, 11)
+            e.Graphics.DrawLine(WhitePen, sender.width - 10, 1, sender.width - 2, 8)
+            e.Graphics.DrawLine(WhitePen, sender.width - 10, 8, sender.width - 2, 1)
+        End Using
         f.Dispose()
         Br.Dispose()
     End Sub
@@ -212,7 +214,9 @@ Partial Public Class FrmClip
         If Me.WindowState <> FormWindowState.Maximized Then
             ' The window height is fitted to the painted content height plus the form's chrome and
             ' a 20 px margin, then clipped to the desktop.
-            Me.Height = PaintPage(PicDisplay, New PaintEventArgs(PicDisplay.CreateGraphics, New System.Drawing.Rectangle(0, 0, PicDisplay.Width, PicDisplay.Height))) + Me.Height - PicDisplay.Height + 20
+            Using g As Graphics = PicDisplay.CreateGraphics
+                Me.Height = PaintPage(PicDisplay, New PaintEventArgs(g, New System.Drawing.Rectangle(0, 0, PicDisplay.Width, PicDisplay.Height))) + Me.Height - PicDisplay.Height + 20
+            End Using
 
             If Me.Bottom > DeskTopRct.Bottom Then Me.Height = DeskTopRct.Height - Me.Top
         End If

@@ -510,7 +510,9 @@ Partial Module modMain
             If CClipform.WindowState <> System.Windows.Forms.FormWindowState.Maximized Then
                 ' The clipboard form grows to its painted content height plus window borders and
                 ' 10 pixels, then is clamped so it does not pass the desktop bottom.
-                CClipform.Height = CClipform.PaintPage(CClipform.PicDisplay, New PaintEventArgs(CClipform.PicDisplay.CreateGraphics, New System.Drawing.Rectangle(0, 0, CClipform.PicDisplay.Width, CClipform.PicDisplay.Height))) + CClipform.Height - CClipform.PicDisplay.Height + 10
+                Using gPaint As Graphics = CClipform.PicDisplay.CreateGraphics
+                    CClipform.Height = CClipform.PaintPage(CClipform.PicDisplay, New PaintEventArgs(gPaint, New System.Drawing.Rectangle(0, 0, CClipform.PicDisplay.Width, CClipform.PicDisplay.Height))) + CClipform.Height - CClipform.PicDisplay.Height + 10
+                End Using
                 If CClipform.Bottom > DeskTopRct.Bottom Then
                     CClipform.Height = DeskTopRct.Height - CClipform.Top
                 End If

@@ -293,7 +293,10 @@ Partial Module modMain
                 ' PaintPage returns the height of the painted content. The window is sized to that
                 ' plus its non-picture area plus 10. With Height 400, picture 300 and nTot 500,
                 ' the result is 610.
-                Dim nTot As Integer = fc.PaintPage(fc.PicDisplay, New PaintEventArgs(fc.PicDisplay.CreateGraphics, New Rectangle(0, 0, fc.PicDisplay.Width, fc.PicDisplay.Height)))
+                Dim nTot As Integer
+                Using gPaint As Graphics = fc.PicDisplay.CreateGraphics
+                    nTot = fc.PaintPage(fc.PicDisplay, New PaintEventArgs(gPaint, New Rectangle(0, 0, fc.PicDisplay.Width, fc.PicDisplay.Height)))
+                End Using
                 fc.Height = nTot + fc.Height - fc.PicDisplay.Height + 10
                 ' This keeps the window's bottom edge inside the desktop.
                 If fc.Bottom > DeskTopRct.Bottom Then fc.Height = DeskTopRct.Height - fc.Top

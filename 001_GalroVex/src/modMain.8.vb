@@ -253,7 +253,9 @@ Partial Module modMain
                 ' The new height is the painted content height plus the form's non-picture border
                 ' plus 10. For example, content 300, form 400 and picture 350 give 300 + 50 + 10 =
                 ' 360.
-                frmC.Height = frmC.PaintPage(frmC.PicDisplay, New System.Windows.Forms.PaintEventArgs(frmC.PicDisplay.CreateGraphics, New Rectangle(0, 0, frmC.PicDisplay.Width, frmC.PicDisplay.Height))) + frmC.Height - frmC.PicDisplay.Height + 10
+                Using gPaint As Graphics = frmC.PicDisplay.CreateGraphics
+                    frmC.Height = frmC.PaintPage(frmC.PicDisplay, New System.Windows.Forms.PaintEventArgs(gPaint, New Rectangle(0, 0, frmC.PicDisplay.Width, frmC.PicDisplay.Height))) + frmC.Height - frmC.PicDisplay.Height + 10
+                End Using
                 ' This clamps the height so the clipboard's bottom edge stays on the desktop.
                 If frmC.Bottom > DeskTopRct.Bottom Then frmC.Height = DeskTopRct.Height - frmC.Top '27/06/06 sort out clipboard bottom margin on large screens
             End If
@@ -495,7 +497,9 @@ Partial Module modMain
             bChangedClipboards = True
             '26/08/05 changed the clipboard resize so it fits on the screen
             If frmC.WindowState <> FormWindowState.Maximized Then
-                frmC.Height = frmC.PaintPage(frmC.PicDisplay, New System.Windows.Forms.PaintEventArgs(frmC.PicDisplay.CreateGraphics, New Rectangle(0, 0, frmC.PicDisplay.Width, frmC.PicDisplay.Height))) + frmC.Height - frmC.PicDisplay.Height + 10
+                Using gPaint As Graphics = frmC.PicDisplay.CreateGraphics
+                    frmC.Height = frmC.PaintPage(frmC.PicDisplay, New System.Windows.Forms.PaintEventArgs(gPaint, New Rectangle(0, 0, frmC.PicDisplay.Width, frmC.PicDisplay.Height))) + frmC.Height - frmC.PicDisplay.Height + 10
+                End Using
                 If frmC.Bottom > DeskTopRct.Bottom Then frmC.Height = DeskTopRct.Height - frmC.Top '27/06/06 sort out clipboard bottom margin on large screens
             End If
             frmC.Visible = False

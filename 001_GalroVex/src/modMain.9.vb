@@ -152,7 +152,9 @@ Partial Module modMain
             ' The form is sized to the height PaintPage returns, plus the space outside
             ' PicDisplay, plus 10. It is then cut back so it does not run past the desktop bottom.
             If f.WindowState <> FormWindowState.Maximized Then
-                f.Height = f.PaintPage(f.PicDisplay, New System.Windows.Forms.PaintEventArgs(f.PicDisplay.CreateGraphics(), New Rectangle(0, 0, f.PicDisplay.Width, f.PicDisplay.Height))) + f.Height - f.PicDisplay.Height + 10
+                Using gPaint As Graphics = f.PicDisplay.CreateGraphics
+                    f.Height = f.PaintPage(f.PicDisplay, New System.Windows.Forms.PaintEventArgs(gPaint, New Rectangle(0, 0, f.PicDisplay.Width, f.PicDisplay.Height))) + f.Height - f.PicDisplay.Height + 10
+                End Using
                 If f.Bottom > DeskTopRct.Bottom Then f.Height = DeskTopRct.Height - f.Top
             End If
             ' Shown only when the clipboard holds at least one rubric, including any it held
