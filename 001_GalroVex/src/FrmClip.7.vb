@@ -35,6 +35,7 @@ Partial Public Class FrmClip
             ColourBackground(sender, e)
 
 
+            If Not IsNothing(fFont) Then fFont.Dispose()
             fFont = New Font("Tahoma", 8)
             If IsNothing(bBr) Then bBr = New SolidBrush(Color.DarkBlue)
 
@@ -65,7 +66,7 @@ Partial Public Class FrmClip
                         Dim bigWidth As Integer = e.Graphics.MeasureString(y.ToString(), fontbig).Width * 0.96
                         Dim bigHeight As Integer = e.Graphics.MeasureString(y.ToString(), fontbig).Height * 0.8
                         Dim targetRect As RectangleF = New RectangleF(rec.Left + ((rec.Width - bigWidth) / 2), rec.Top + 2, bigWidth, bigHeight)
-                        e.Graphics.FillRectangle(New SolidBrush(Color.White), targetRect)
+                        e.Graphics.FillRectangle(Brushes.White, targetRect)
                         e.Graphics.DrawString(y, fontbig, BlackBrush, New RectangleF(rec.Left, rec.Top, rec.Width, rec.Height), Format1)
                     End If
                 Catch
@@ -82,11 +83,15 @@ Partial Public Class FrmClip
                     strPoints(0) = New Point(rec.Left, rec.Bottom)
                     strPoints(1) = New Point(rec.Left, rec.Top)
                     strPoints(2) = New Point(rec.Right, rec.Top)
-                    e.Graphics.DrawLines(New Pen(cBackColorRight), strPoints)
+                    Using penRight As New Pen(cBackColorRight)
+                        e.Graphics.DrawLines(penRight, strPoints)
+                    End Using
                     strPoints(0) = New Point(rec.Left, rec.Bottom)
                     strPoints(1) = New Point(rec.Right, rec.Bottom)
                     strPoints(2) = New Point(rec.Right, rec.Top)
-                    e.Graphics.DrawLines(New Pen(cForeColorLeft), strPoints)
+                    Using penLeft As New Pen(cForeColorLeft)
+                        e.Graphics.DrawLines(penLeft, strPoints)
+                    End Using
                 End If
                 '--------------put image
                 e.Graphics.DrawImage(Loadresource(Me, "GalroVex.MainClipboardBlue32.png"), New Point(rec.Left + 9, rec.Top + 2))
@@ -106,7 +111,7 @@ Partial Public Class FrmClip
                         Dim bigWidth As Integer = e.Graphics.MeasureString(y.ToString(), fontbig).Width * 0.96
                         Dim bigHeight As Integer = e.Graphics.MeasureString(y.ToString(), fontbig).Height * 0.8
                         Dim targetRect As RectangleF = New RectangleF(rec.Left + ((rec.Width - bigWidth) / 2), rec.Top + 2, bigWidth, bigHeight)
-                        e.Graphics.FillRectangle(New SolidBrush(Color.White), targetRect)
+                        e.Graphics.FillRectangle(Brushes.White, targetRect)
                         e.Graphics.DrawString(y, fontbig, BlackBrush, New RectangleF(rec.Left, rec.Top, rec.Width, rec.Height), Format1)
                     End If
                 Catch
@@ -116,6 +121,8 @@ Partial Public Class FrmClip
         Finally
             If Not IsNothing(myGradientBrush) Then myGradientBrush.Dispose()
             If Not IsNothing(Format1) Then Format1.Dispose()
+            If Not IsNothing(fontbig) Then fontbig.Dispose()
+            BlackBrush.Dispose()
         End Try
     End Sub
 
@@ -138,7 +145,9 @@ Partial Public Class FrmClip
             Hyp.Rect.Y = Y
             ' Cross-references get a fixed box 150 wide, offset 50 from X.
             Hyp.Rect.X = X + 50
-            Hyp.Rect.Height = fDRAVIRIO.PnlExplorer.CreateGraphics.MeasureString(strText, fFont).Height
+            Using gx As Graphics = fDRAVIRIO.PnlExplorer.CreateGraphics
+                Hyp.Rect.Height = gx.MeasureString(strText, fFont).Height
+            End Using
             Hyp.Rect.Width = 150
 
             Hyp.hypertext = strText
@@ -160,9 +169,11 @@ Partial Public Class FrmClip
                     Hyp.Rect.Y = Y
                     ' InStr is 1-based, so Substring(0, i - 1) is the text before "see". The box
                     ' runs from there to the trimmed end of the text.
-                    Hyp.Rect.X = X + picDisplay.CreateGraphics.MeasureString(strText.Substring(0, i - 1), fFont).Width
-                    Hyp.Rect.Height = PicDisplay.CreateGraphics.MeasureString(strText, fFont).Height
-                    Hyp.Rect.Width = picDisplay.CreateGraphics.MeasureString(strText.Substring(i - 1).TrimEnd, fFont).Width
+                    Using gd As Graphics = picDisplay.CreateGraphics
+                        Hyp.Rect.X = X + gd.MeasureString(strText.Substring(0, i - 1), fFont).Width
+                        Hyp.Rect.Height = gd.MeasureString(strText, fFont).Height
+                        Hyp.Rect.Width = gd.MeasureString(strText.Substring(i - 1).TrimEnd, fFont).Width
+                    End Using
 
                     Hyp.hypertext = strText
                     Hyp.bXRef = False
@@ -358,13 +369,6 @@ MouseDownError:
                 Next
             Next n
 
-            ' Full copies of both arrays are pushed before anything changes, so Undo can restore
-            ' every clipboard, not just the current one.
-            aDelSympList.Add(arrSymp)
-            aDelDataList.Add(arrClip)
-
-            TsbUndo.Enabled = (aDelSympList.Count > 0)
-
             ReDim strRubric(0)
             intRubric = -1
             boolFound = False
@@ -382,6 +386,13 @@ MouseDownError:
             Next
 
             If Not boolFound Then Exit Sub
+
+            ' Full copies of both arrays are pushed before anything changes, so Undo can restore
+            ' every clipboard, not just the current one.
+            aDelSympList.Add(arrSymp)
+            aDelDataList.Add(arrClip)
+
+            TsbUndo.Enabled = (aDelSympList.Count > 0)
 
             ' Each selected text is removed from every clipboard, including this one, but only its
             ' first matching row in each.
@@ -482,6 +493,10 @@ MouseDownError:
         Dim delSym As Symptom, boolfound As Boolean, arrClip(,) As ClipItem
         Dim delClip As New ClipItem
 
+        For ind2 = 0 To UBound(ClipSymp, 2)
+            If ClipSymp(clipindex, ind2).bHighlight Then Exit For
+        Next
+        If ind2 > UBound(ClipSymp, 2) Then Exit Sub
         ReDim arrSymp(UBound(ClipSymp, 1), UBound(ClipSymp, 2))
         ReDim arrClip(UBound(ClipData, 1), UBound(ClipData, 2))
 
