@@ -179,14 +179,14 @@ Partial Public Class FrmClip
             e.Graphics.DrawString(stng, recordFont, scolor, rectString, stringFormat)
 
 
-            recordFont = New Font(recordFont.Name, nfontsize * 1.2)
+            recordFont = ReplaceFont(recordFont, New Font(recordFont.Name, nfontsize * 1.2))
 
             If bReversebrush Then Scolor = New SolidBrush(Color.Black)
 
 
             stng = ""
             If bShowDetail Then
-                recordFont = New Font(recordFont.Name, nfontsize * 1.2 + 2)
+                recordFont = ReplaceFont(recordFont, New Font(recordFont.Name, nfontsize * 1.2 + 2))
 
                 ' Without the case database, only the clipboard number is printed in the detail
                 ' header.
@@ -228,7 +228,7 @@ Partial Public Class FrmClip
             End If
 
 
-            recordFont = New Font(recordFont.Name, nfontsize + 1, FontStyle.Regular)
+            recordFont = ReplaceFont(recordFont, New Font(recordFont.Name, nfontsize + 1, FontStyle.Regular))
 
             top = rectString.Bottom
 
@@ -244,10 +244,10 @@ Partial Public Class FrmClip
                 If j > ClipSymp.GetUpperBound(1) Then Exit For
                 rectString.X = e.MarginBounds.Left
                 rectString.Width = e.MarginBounds.Width
-                recordFont = New Font(recordFont.Name, nfontsize + 1, FontStyle.Regular)
+                recordFont = ReplaceFont(recordFont, New Font(recordFont.Name, nfontsize + 1, FontStyle.Regular))
                 stng = ""
                 If bShowInfo Then
-                    recordFont = New Font(recordFont.Name, recordFont.Size, FontStyle.Regular)
+                    recordFont = ReplaceFont(recordFont, New Font(recordFont.Name, recordFont.Size, FontStyle.Regular))
                     stng = ClipData(clipindex, j).Book & " "
                     stng = stng & ClipData(clipindex, j).Chapter
                     If ClipData(clipindex, j).Elim Then stng = stng & ", Eliminative"
@@ -266,7 +266,7 @@ Partial Public Class FrmClip
                     rectString.Width = e.MarginBounds.Width
                     rectString.Size = e.Graphics.MeasureString(stng, recordFont, rectString.Width)
                     e.Graphics.DrawString(stng, recordFont, Scolor, rectString, stringFormat)
-                    recordFont = New Font(recordFont.Name, nfontsize - 1, FontStyle.Regular)
+                    recordFont = ReplaceFont(recordFont, New Font(recordFont.Name, nfontsize - 1, FontStyle.Regular))
                     rectString.X = e.MarginBounds.Left
 
                     Dim npos As Integer = 0
@@ -310,6 +310,11 @@ Partial Public Class FrmClip
 
 
     End Sub
+
+    Private Shared Function ReplaceFont(ByVal oldFont As Font, ByVal newFont As Font) As Font
+        If oldFont IsNot Nothing Then oldFont.Dispose()
+        Return newFont
+    End Function
 
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
         Dim i As Integer
@@ -411,7 +416,7 @@ Partial Public Class FrmClip
                     Next
                     ClipData(clipindex, EndRow) = TmpRow
                     ClipSymp(clipindex, EndRow) = TmpRow0
-                    RowIndex += 1
+                    RowIndex = EndRow
 
 
             End Select
@@ -430,8 +435,8 @@ Partial Public Class FrmClip
 
     Private Sub PicDisplay_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel, PicDisplay.MouseWheel
         Dim wDelta As Integer
-        ' One wheel notch is 120, so -240 scrolls by -2. CInt rounds, so a 60 delta gives 0.
-        wDelta = CInt(e.Delta / 120)
+        ' One wheel notch is 120 and the sign is reversed, so -240 scrolls by 2. CInt rounds, so a 60 delta gives 0.
+        wDelta = -CInt(e.Delta / 120)
 
         ' The value is clamped because setting a ScrollBar value outside Minimum to Maximum
         ' throws.
@@ -502,7 +507,7 @@ Partial Public Class FrmClip
             End If
         Next
 
-        If picrowindex > ClipSymp.GetUpperBound(1) Then Exit Sub
+        If picrowindex > ClipSymp.GetUpperBound(1) Then vf.Dispose() : Exit Sub
 
         ' Media names are "r" plus the row's lOrdRef padded to nine digits. For example, 1234
         ' gives "r000001234".
@@ -518,6 +523,7 @@ Partial Public Class FrmClip
             vf.ShowDialog()
             vf.Close()
         End If
+        vf.Dispose()
     End Sub
 
     Private Sub MnuCaus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuCaus.Click

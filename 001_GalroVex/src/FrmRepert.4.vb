@@ -449,7 +449,7 @@ Partial Friend Class FrmRepert
                 Exit For
 			End If
 		Next 
-		If picrowindex > ClipSymp.GetUpperBound(1) Then Exit Sub
+		If picrowindex > ClipSymp.GetUpperBound(1) Then im.Dispose() : Exit Sub
         ' The media base name is "r" plus lOrdRef padded to seven digits. For example, 1234 gives
         ' "Media\r0001234".
         sPicPath = sAppPath & "Media\r" & Format(ClipSymp(clipindex, picrowindex).lOrdRef, "0000000")
@@ -462,6 +462,7 @@ Partial Friend Class FrmRepert
             im.ShowDialog()
             im.Close()
         End If
+        im.Dispose()
 		
 	End Sub
 	
