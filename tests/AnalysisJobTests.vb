@@ -107,8 +107,10 @@ Public Class AnalysisJobTests
         ' Copied into the open clipboard 2.
         CaseClipboard(1, 901)
         ClickRubric(fc, 0)
+        bChangedClipboards = False
         fc.MnuCopy2.PerformClick()
         Assert.Equal("Anxiety 1", Rubrics(1))
+        Assert.True(bChangedClipboards)
         ' Uncombining a rubric that was never combined is refused; combining two of them with the
         ' remedies they share makes one rubric in their place, which uncombines again.
         Dim said As List(Of String) = DialogAnswers.During(Sub() fc.MnuUncombine.PerformClick())

@@ -104,6 +104,7 @@ Partial Public Class FrmClip
                                             ' p counts same-book selections met in this scan. Once
                                             ' it passes the book's Text Amount, the rubric is
                                             ' refused with the same alert text.
+                                            p = 0
                                             For dCount = 0 To nCount - 1
                                                 If (ClipSymp(clipindex, dCount).bHighlight Or bAll) And Len(ClipSymp(clipindex, dCount).strRubric) > 0 Then
 
@@ -333,6 +334,7 @@ Partial Public Class FrmClip
             Finally
                 If Not IsNothing(view) Then view.Dispose()
                 If Not IsNothing(d) Then d.Dispose()
+                r.Dispose()
                 Cursor.Current = Cursors.Default
             End Try
 
@@ -456,6 +458,7 @@ Partial Public Class FrmClip
                 Next
                 fDRAVIRIO.PicDisplay.Refresh()
                 fDRAVIRIO.PicClips.Refresh()
+                bChangedClipboards = True
                 Cursor.Current = Cursors.Arrow
 
             End If
