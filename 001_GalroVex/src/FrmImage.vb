@@ -78,16 +78,19 @@ Friend Class FrmImage
             ' slider bar shows.
             If sSound.Length > 0 Then
                 PlayMedia(sSound, Panel1)
+                BPlay.Tag = 2
                 TbSound.Visible = True
             ElseIf sMovie.Length > 0 Then
                 Panel1.Visible = True
                 PlayMedia(sMovie, Panel1)
+                BPlay.Tag = 2
                 TbSound.Visible = True
             Else
                 TbSound.Visible = False
             End If
 
         Catch exc As Exception
+            System.Windows.Forms.MessageBox.Show(exc.Message)
         Finally
             ' Set only after the SetBounds above, so the Resize it raises does not run
             ' ResizeImage; it is set even when loading failed, and any exception leaves the rest
@@ -103,10 +106,12 @@ Friend Class FrmImage
         rr.Width = Me.ClientRectangle.Width
         rr.Height = Me.ClientRectangle.Height
         Mt = eventArgs.Graphics.MeasureString(sText, fFont).Height
-        ' Places the caption so its bottom edge is 30 pixels above the bottom of the window.
-        rr.Y = Me.Height - 30 - Mt
+        ' Places the caption so its bottom edge is 30 pixels above the bottom of the client area.
+        rr.Y = Me.ClientSize.Height - 30 - Mt
         rr.Height = rr.Top + Mt
-        eventArgs.Graphics.DrawString(sText, New Font("Arial", 8), New SolidBrush(Color.Black), rr)
+        Using fCaption As New Font("Arial", 8)
+            eventArgs.Graphics.DrawString(sText, fCaption, Brushes.Black, rr)
+        End Using
     End Sub
 
     Private Sub FrmImage_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
@@ -160,22 +165,24 @@ Friend Class FrmImage
     End Sub
 
     Public Sub ResizeImage(ByVal sFile As String)
+        Dim oldImage As System.Drawing.Image = ImgRemedy.Image
         ImgRemedy.Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         If IO.File.Exists(sFile) Then
             ImgRemedy.Image = System.Drawing.Image.FromFile(sFile)
             ' The smaller ratio fits the picture inside the client area above the sound bar and
             ' keeps its aspect. For example, an 800x600 picture in a 480x290 client with a 42-high
             ' bar gives 0.6 and 0.413, so the box becomes 330x248.
-            Dim fRatio1 As Single = ClientSize.Width / System.Drawing.Image.FromFile(sFile).Width
-            Dim fRatio2 As Single = (ClientSize.Height - TbSound.Height) / System.Drawing.Image.FromFile(sFile).Height
+            Dim fRatio1 As Single = ClientSize.Width / ImgRemedy.Image.Width
+            Dim fRatio2 As Single = (ClientSize.Height - TbSound.Height) / ImgRemedy.Image.Height
             If fRatio1 < fRatio2 Then
                 ImgRemedy.Size =
-                    New Size(System.Drawing.Image.FromFile(sFile).Width * fRatio1, System.Drawing.Image.FromFile(sFile).Height * fRatio1)
+                    New Size(ImgRemedy.Image.Width * fRatio1, ImgRemedy.Image.Height * fRatio1)
             ElseIf fRatio2 < fRatio1 Then
                 ImgRemedy.Size =
-                    New Size(System.Drawing.Image.FromFile(sFile).Width * fRatio2, System.Drawing.Image.FromFile(sFile).Height * fRatio2)
+                    New Size(ImgRemedy.Image.Width * fRatio2, ImgRemedy.Image.Height * fRatio2)
             Else
-                ImgRemedy.Size = New Size(System.Drawing.Image.FromFile(sFile).Width, System.Drawing.Image.FromFile(sFile).Height)
+                ImgRemedy.Size = New Size(ImgRemedy.Image.Width, ImgRemedy.Image.Height)
             End If
         Else
             ImgRemedy.Image = Nothing
@@ -196,7 +203,7 @@ Friend Class FrmImage
 
     Private Sub BPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BPlay.Click
         Dim myButton As Button = sender
-        ' Tag starts as Nothing, which compares equal to 0, so the first click starts playback;
+        ' Tag is Nothing, which compares equal to 0, until playback starts, so a click then starts it;
         ' after that Tag stays 2 and each click toggles pause.
         If myButton.Tag = 0 Then
             If sSound.Length > 0 Then
