@@ -151,16 +151,16 @@ Friend Class FrmInsight
             ' The two 20 by 29 icons start at the inner edges of the state and family lists and
             ' move toward each other by XVal. Seven lines are drawn 3 pixels apart, from yval+5 to
             ' yval+23.
-            eventArgs.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.DarkMagenta), CType(CShort(XVal + XOrig), Integer), yval, CType(20, Integer), CType(29, Integer))
+            eventArgs.Graphics.DrawRectangle(System.Drawing.Pens.DarkMagenta, CType(CShort(XVal + XOrig), Integer), yval, CType(20, Integer), CType(29, Integer))
             For i = 0 To 6
-                eventArgs.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.DarkMagenta), CShort(XVal + XOrig) + 4, yval + 5 + i * 3, CShort(XVal + XOrig) + 12, yval + 5 + i * 3)
+                eventArgs.Graphics.DrawLine(System.Drawing.Pens.DarkMagenta, CShort(XVal + XOrig) + 4, yval + 5 + i * 3, CShort(XVal + XOrig) + 12, yval + 5 + i * 3)
             Next i
             XOrig = CShort(Lstfamily.Left)
-            eventArgs.Graphics.DrawRectangle(New System.Drawing.Pen(System.Drawing.Color.DarkMagenta), CType(CShort(-XVal + XOrig), Integer), yval, CType(20, Integer), CType(29, Integer))
+            eventArgs.Graphics.DrawRectangle(System.Drawing.Pens.DarkMagenta, CType(CShort(-XVal + XOrig), Integer), yval, CType(20, Integer), CType(29, Integer))
             For i = 0 To 6
                 ' The family icon's lines run to its left, from 5 to 17 pixels left of the box's
                 ' left edge.
-                eventArgs.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.DarkMagenta), CShort(-XVal + XOrig) - 5, yval + 5 + i * 3, CShort(-XVal + XOrig) - 17, yval + 5 + i * 3)
+                eventArgs.Graphics.DrawLine(System.Drawing.Pens.DarkMagenta, CShort(-XVal + XOrig) - 5, yval + 5 + i * 3, CShort(-XVal + XOrig) - 17, yval + 5 + i * 3)
             Next i
         End If
         ' The StringFormat and Font are created on every paint and released here.
@@ -222,10 +222,10 @@ Friend Class FrmInsight
                         ' This keeps the tooltip at least 150 pixels above the bottom of the
                         ' client area. With a client height of 378 and a tooltip height of 49, Top
                         ' is capped at 179.
-                        If Lstfamily.Top + j * Lstfamily.ItemHeight + .Height + 150 > Me.ClientRectangle.Height Then
+                        If Lstfamily.Top + (j - Lstfamily.TopIndex) * Lstfamily.ItemHeight + .Height + 150 > Me.ClientRectangle.Height Then
                             .Top = Me.ClientRectangle.Height - .Height - 150
                         Else
-                            .Top = Lstfamily.Top + j * Lstfamily.ItemHeight
+                            .Top = Lstfamily.Top + (j - Lstfamily.TopIndex) * Lstfamily.ItemHeight
                         End If
                         If .Visible = False Then
                             .Visible = True
@@ -399,10 +399,10 @@ Friend Class FrmInsight
                         sTooltip = dvS.Item(i).Item(sStateTypeText) & " " & LocGetStr(ELocGuruStringID.Hardcode159_str) & vbCrLf & " - - - - - - - - - - - - - " & vbCrLf & dvS.Item(i).Item(sStateTypeText)
                     End If
                     With PicTooltip
-                        If LstState.Top + j * LstState.ItemHeight + .Height + 150 > Me.ClientRectangle.Height Then
+                        If LstState.Top + (j - LstState.TopIndex) * LstState.ItemHeight + .Height + 150 > Me.ClientRectangle.Height Then
                             .Top = Me.ClientRectangle.Height - .Height - 150
                         Else
-                            .Top = LstState.Top + j * LstState.ItemHeight
+                            .Top = LstState.Top + (j - LstState.TopIndex) * LstState.ItemHeight
                         End If
                         .Left = LstState.Left + LstState.Width
                         If .Visible = False Then
@@ -428,16 +428,18 @@ Friend Class FrmInsight
 
     Private Sub PicTooltip_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles PicTooltip.Paint
         Dim rect1 As RectangleF
+        Dim fntTip As System.Drawing.Font = New System.Drawing.Font("Tahoma", 9)
         With PicTooltip
             rect1.X = 2
             rect1.Y = 2
             ' This leaves a 2-pixel inset on the left plus room for the border on the right.
             rect1.Width = .Width - 6
-            rect1.Height = eventArgs.Graphics.MeasureString(sTooltip, New System.Drawing.Font("Tahoma", 9), CInt(rect1.Width)).Height
+            rect1.Height = eventArgs.Graphics.MeasureString(sTooltip, fntTip, CInt(rect1.Width)).Height
             ' The height is changed only when the measured text needs a different one. Resizing
             ' causes another paint, and an unconditional set would keep repainting.
             If eventSender.height <> rect1.Height + 4 Then eventSender.height = rect1.Height + 4
-            eventArgs.Graphics.DrawString(sTooltip, New System.Drawing.Font("Tahoma", 9), bBr, rect1)
+            eventArgs.Graphics.DrawString(sTooltip, fntTip, bBr, rect1)
+            fntTip.Dispose()
         End With
     End Sub
 
