@@ -82,6 +82,13 @@ Public Class FrmKFilter
         End With
     End Sub
 
+    Private Sub FrmKFilter_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If Button1.Image IsNot Nothing Then Button1.Image.Dispose() : Button1.Image = Nothing
+        If Button2.Image IsNot Nothing Then Button2.Image.Dispose() : Button2.Image = Nothing
+        If Button3.Image IsNot Nothing Then Button3.Image.Dispose() : Button3.Image = Nothing
+        If Button4.Image IsNot Nothing Then Button4.Image.Dispose() : Button4.Image = Nothing
+    End Sub
+
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click, Button3.Click, Button4.Click
         Dim icount As Integer
         Dim oTV As TreeView
@@ -111,7 +118,7 @@ Public Class FrmKFilter
         Dim handle As New FrmSubClass
 
         ' Without a selected node nothing is toggled or opened.
-        If IsNothing(sender.selectedNode) Then Exit Sub
+        If IsNothing(sender.selectedNode) Then handle.Dispose() : Exit Sub
         sender.selectedNode.Checked = Not (sender.selectedNode.Checked)
         handle.nSCRef = sender.selectedNode.Tag
         handle.sSCName = sender.selectedNode.Text
@@ -136,7 +143,10 @@ Public Class FrmKFilter
         ' When the detail window asks to close, the current ticks are applied as a filter and this
         ' dialog closes too.
         If handle.bClose Then
+            handle.Dispose()
             CloseApp()
+        Else
+            handle.Dispose()
         End If
 
     End Sub
