@@ -104,6 +104,9 @@ Friend Class FrmMMBooks
             bSynMM = GetBoolValue("Search", "Synonym MM", True)
             ChkSynonym.Checked = bSynMM
         Catch ex As Exception
+            bMMCancel = True
+            VB.MsgBox(ex.Message)
+            Me.Close()
         Finally
             loading = False
         End Try
