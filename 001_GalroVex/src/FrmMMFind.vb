@@ -120,6 +120,11 @@ Partial Public Class FrmMMFind
 	End Sub
 
 	Private Sub CmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdNext.Click
+		' A changed search word needs a new list of positions, so it runs a full Find instead.
+		If Not String.Equals(Text1.Text, strSearchstring) Then
+			CmdOK_Click(CmdOK, EventArgs.Empty)
+			Exit Sub
+		End If
 		strSearchstring = Text1.Text
 
 
