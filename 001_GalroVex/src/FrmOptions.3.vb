@@ -43,10 +43,12 @@ Partial Friend Class FrmOptions
                 Else
                     Dim rD As modDeclare.RepData
 
-                    ' Assumes TreeView1 has a selected node whose Tag is a RepData. Without one
-                    ' this throws and the rest of OK is skipped.
-                    rD = fDRAVIRIO.TreeView1.SelectedNode.Tag
-                    fDRAVIRIO.LoadDisplay((rD.ChapterCode))
+                    ' Reloads only when TreeView1 has a selected node, whose Tag is a RepData.
+                    ' Without a selected node there is no record to reload.
+                    If Not IsNothing(fDRAVIRIO.TreeView1.SelectedNode) Then
+                        rD = fDRAVIRIO.TreeView1.SelectedNode.Tag
+                        fDRAVIRIO.LoadDisplay((rD.ChapterCode))
+                    End If
                 End If
 
                 If nDCode = 15 Then
