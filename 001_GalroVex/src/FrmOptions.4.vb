@@ -181,6 +181,10 @@ Partial Friend Class FrmOptions
 
             ' Each section refills a fresh table from Books. The filter and sort here do not
             ' depend on the previous section's view.
+            dv.Dispose()
+            dt.Dispose()
+            OledbDataAdapter1.Dispose()
+            OledbCommand1.Dispose()
             OledbCommand1 = New System.Data.OleDb.OleDbCommand("SELECT * FROM Books;", OledbConnection1)
             dt = New DataTable
             OledbDataAdapter1 = New System.Data.OleDb.OleDbDataAdapter(OledbCommand1)
@@ -255,6 +259,10 @@ Partial Friend Class FrmOptions
             ListBox3.Items.Clear()
             ListBox4.Items.Clear()
 
+            dv.Dispose()
+            dt.Dispose()
+            OledbDataAdapter1.Dispose()
+            OledbCommand1.Dispose()
             OledbCommand1 = New OleDbCommand("SELECT * FROM Books;", OledbConnection1)
             dt = New DataTable
             OledbDataAdapter1 = New OleDbDataAdapter(OledbCommand1)
