@@ -392,32 +392,36 @@ Partial Friend Class FrmOptions
     Private Sub Panel1_Paint(sender As Object, e As PaintEventArgs) Handles Panel1.Paint
         Dim Caption As String = LocGetStr(ELocGuruStringID.Hardcode67_str)
 
+        Using fnt As New Font("Arial", 9), br As New SolidBrush(Color.Black)
         ' Each caption is drawn 24 pixels above its NumericUpDown, so the captions follow the spin
         ' boxes if they move.
-        e.Graphics.DrawString(Caption, New Font("Arial", 9), New SolidBrush(Color.Black), 0, NumUD1.Top - 24)
+        e.Graphics.DrawString(Caption, fnt, br, 0, NumUD1.Top - 24)
 
         Caption = LocGetStr(ELocGuruStringID.Hardcode68_str)
-        e.Graphics.DrawString(Caption, New Font("Arial", 9), New SolidBrush(Color.Black), 0, NumUD2.Top - 24)
+        e.Graphics.DrawString(Caption, fnt, br, 0, NumUD2.Top - 24)
 
         Caption = LocGetStr(ELocGuruStringID.Hardcode69_str)
-        e.Graphics.DrawString(Caption, New Font("Arial", 9), New SolidBrush(Color.Black), 0, NumUD3.Top - 24)
+        e.Graphics.DrawString(Caption, fnt, br, 0, NumUD3.Top - 24)
 
         Caption = LocGetStr(ELocGuruStringID.Hardcode70_str)
-        e.Graphics.DrawString(Caption, New Font("Arial", 9), New SolidBrush(Color.Black), 0, NumUD4.Top - 24)
+        e.Graphics.DrawString(Caption, fnt, br, 0, NumUD4.Top - 24)
 
         Caption = LocGetStr(ELocGuruStringID.Hardcode71_str)
-        e.Graphics.DrawString(Caption, New Font("Arial", 9), New SolidBrush(Color.Black), 0, NumUD5.Top - 24)
+        e.Graphics.DrawString(Caption, fnt, br, 0, NumUD5.Top - 24)
 
         Caption = LocGetStr(ELocGuruStringID.Hardcode72_str)
-        e.Graphics.DrawString(Caption, New Font("Arial", 9), New SolidBrush(Color.Black), 0, NumUD6.Top - 24)
+        e.Graphics.DrawString(Caption, fnt, br, 0, NumUD6.Top - 24)
+        End Using
     End Sub
 
     Private Sub PicLabel_Paint1(sender As Object, e As PaintEventArgs) Handles PicLabel.Paint
         Dim Caption As String = LocGetStr(ELocGuruStringID.HardCode49_str)
-        e.Graphics.DrawString(Caption, New Font("Arial", 8), New SolidBrush(Color.Black), 0, 0)
+        Using fnt As New Font("Arial", 8), br As New SolidBrush(Color.Black)
+        e.Graphics.DrawString(Caption, fnt, br, 0, 0)
         Caption = LocGetStr(ELocGuruStringID.HardCode39_str)
         ' The second caption starts at 55% of the picture's width.
-        e.Graphics.DrawString(Caption, New Font("Arial", 8), New SolidBrush(Color.Black), sender.width * 0.55, 0)
+        e.Graphics.DrawString(Caption, fnt, br, sender.width * 0.55, 0)
+        End Using
     End Sub
 
     Private Sub ColourBackLeftButton_Click(sender As Object, e As EventArgs) Handles Button13.Click
