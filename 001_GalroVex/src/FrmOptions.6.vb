@@ -44,7 +44,7 @@ Partial Friend Class FrmOptions
         End Try
         Try
             'check we have values that can be converted to colors
-            If left.GetUpperBound(0) = 3 Then cForeColorRight = Color.FromArgb(CInt(left(3)))
+            If left.GetUpperBound(0) >= 3 Then cForeColorRight = Color.FromArgb(CInt(left(3)))
             If cForeColorRight.ToArgb = 0 Then cForeColorRight = Color.White
         Catch
             'no, add default
@@ -70,6 +70,7 @@ Partial Friend Class FrmOptions
         If rDraw.Width > 0 And rDraw.Height > 0 Then
             idx = New System.Drawing.Drawing2D.LinearGradientBrush(rDraw, cBackColorLeft, cBackColorRight, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
             e.Graphics.FillRectangle(idx, rDraw)
+            idx.Dispose()
         End If
         'create the foreground colour gradient for the border
         rDraw = New Rectangle(CInt(sender.Width / 2), 0, CInt(sender.Width / 2), CInt(sender.Height))
@@ -211,10 +212,11 @@ Partial Friend Class FrmOptions
 
         Try
             ' A click below the last item gives -1, and Items(-1) throws. The catch then leaves
-            ' TxtDrag holding the previously pressed item.
+            ' TxtDrag empty with a Tag of -1.
             idx = sender.IndexFromPoint(New System.Drawing.Point(e.X, e.Y))
-            TxtDrag.Text = sender.Items(idx)
+            TxtDrag.Text = ""
             TxtDrag.Tag = idx
+            TxtDrag.Text = sender.Items(idx)
         Catch
 
         End Try
@@ -261,11 +263,12 @@ Partial Friend Class FrmOptions
                 Dim text As String = TxtDrag.Text
                 Dim index As Int16 = tidx
                 sender.Items.RemoveAt(tidx)
-                ' The item goes one row above the drop row after removal. For example, dragging
+                ' The item goes one row above the drop row after removal, or to the top for a drop
+                ' on the first row. For example, dragging
                 ' row 2 onto row 5 removes index 2 and inserts at 4; dragging row 5 onto row 2
                 ' inserts at 1.
-                sender.Items.Insert(idx - 1, text)
-                sender.SelectedIndex = idx - 1
+                sender.Items.Insert(Math.Max(idx - 1, 0), text)
+                sender.SelectedIndex = Math.Max(idx - 1, 0)
                 CmdApply.Enabled = True
                 bChanged = True
             End If
