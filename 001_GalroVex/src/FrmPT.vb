@@ -134,7 +134,9 @@ Friend Class FrmPT
                 rshape.Height = Element(row, col).r.Height
                 rshape.X = Element(row, col).r.Left - 1
                 rshape.Width = Element(row, col).r.Width
-                eventArgs.Graphics.DrawRectangle(New Pen(Color.White), rshape)
+                Using p As New Pen(Color.White)
+                    eventArgs.Graphics.DrawRectangle(p, rshape)
+                End Using
             End If
 
             ' asPer(clipindex) is read on every repaint, so clipindex must stay within asPer's
@@ -151,19 +153,25 @@ Friend Class FrmPT
                     ' becomes 44.
                     rshape.Y = Rows(asPer(clipindex).X).Width
                     rshape.Height = Rows(asPer(clipindex).X).Height
-                    eventArgs.Graphics.DrawRectangle(New Pen(Color.Blue, 4), rshape)
+                    Using p As New Pen(Color.Blue, 4)
+                        eventArgs.Graphics.DrawRectangle(p, rshape)
+                    End Using
                 ElseIf asPer(clipindex).X = -1 Then
                     rshape.Y = 0
                     rshape.Height = PicPT.Height
                     rshape.X = Cols(asPer(clipindex).Y).Width
                     rshape.Width = Cols(asPer(clipindex).Y).Height
-                    eventArgs.Graphics.DrawRectangle(New Pen(Color.Blue, 4), rshape)
+                    Using p As New Pen(Color.Blue, 4)
+                        eventArgs.Graphics.DrawRectangle(p, rshape)
+                    End Using
                 Else
                     rshape.Y = Element(asPer(clipindex).X, asPer(clipindex).Y).r.Top
                     rshape.Height = Element(asPer(clipindex).X, asPer(clipindex).Y).r.Height
                     rshape.X = Element(asPer(clipindex).X, asPer(clipindex).Y).r.Left
                     rshape.Width = Element(asPer(clipindex).X, asPer(clipindex).Y).r.Width
-                    eventArgs.Graphics.DrawRectangle(New Pen(Color.Blue, 4), rshape)
+                    Using p As New Pen(Color.Blue, 4)
+                        eventArgs.Graphics.DrawRectangle(p, rshape)
+                    End Using
                 End If
             End If
         Catch ex As Exception
