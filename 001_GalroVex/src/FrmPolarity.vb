@@ -19,7 +19,9 @@ Public Class FrmPolarity
         Dim nRetSize As SizeF
         ' Fits the header to the rubric wrapped at the panel width, plus 2 pixels. Resize repeats
         ' this so the wrap follows width changes.
-        nRetSize = Panel2.CreateGraphics.MeasureString(Symp.strRubric, Panel2.Font, Panel2.Size.Width)
+        Using g As Graphics = Panel2.CreateGraphics
+            nRetSize = g.MeasureString(Symp.strRubric, Panel2.Font, Panel2.Size.Width)
+        End Using
         Panel2.Height = CInt(nRetSize.Height + 2)
 
     End Sub
@@ -261,7 +263,9 @@ Public Class FrmPolarity
 
     Private Sub FrmPolarity_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Dim nRetSize As SizeF
-        nRetSize = Panel2.CreateGraphics.MeasureString(Symp.strRubric, Panel2.Font, Panel2.Size.Width)
+        Using g As Graphics = Panel2.CreateGraphics
+            nRetSize = g.MeasureString(Symp.strRubric, Panel2.Font, Panel2.Size.Width)
+        End Using
         Panel2.Height = CInt(nRetSize.Height + 2)
     End Sub
 
@@ -271,6 +275,10 @@ Public Class FrmPolarity
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
+    End Sub
+
+    Private Sub FrmPolarity_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        br.Dispose()
     End Sub
 
 End Class
