@@ -36,7 +36,7 @@ Partial Friend Class FrmRSDisp
 		ElseIf keyCode = System.Windows.Forms.Keys.Home Then
 			VScrollBar1.Value = 0
 		ElseIf keyCode = System.Windows.Forms.Keys.End Then
-			VScrollBar1.Value = VScrollBar1.Maximum
+			VScrollBar1.Value = Math.Max(VScrollBar1.Minimum, VScrollBar1.Maximum - VScrollBar1.LargeChange + 1)
 		ElseIf keyCode = System.Windows.Forms.Keys.PageUp Then
 			' Pages by the visible row count less one, so one row stays in view. For example, 300
 			' px at 20 px per row steps 14 rows.
@@ -58,7 +58,7 @@ Partial Friend Class FrmRSDisp
 				VScrollBar1.Value = VScrollBar1.Value - 1
 			End If
 		ElseIf keyCode = System.Windows.Forms.Keys.Down Then 
-			If VScrollBar1.Value < VScrollBar1.Maximum Then
+			If VScrollBar1.Value < VScrollBar1.Maximum - VScrollBar1.LargeChange + 1 Then
 				VScrollBar1.Value = VScrollBar1.Value + 1
 			End If
 		End If
@@ -73,7 +73,7 @@ Partial Friend Class FrmRSDisp
 				e.Handled = True
 			' Marking the key handled stops the character from reaching the focused control.
 			Case "("c
-				If VScrollBar1.Value < VScrollBar1.Maximum Then
+				If VScrollBar1.Value < VScrollBar1.Maximum - VScrollBar1.LargeChange + 1 Then
 					VScrollBar1.Value = VScrollBar1.Value + 1
 				End If
 				e.Handled = True
@@ -258,7 +258,7 @@ Partial Friend Class FrmRSDisp
 				If nHelp > Int(nHelp) Then
 					nHelp = Int(nHelp) + 1
 				End If
-				HScrollBar2.Maximum = nRemSCount - PicRem.Width / nRemWid + HScrollBar2.LargeChange - 1
+				HScrollBar2.Maximum = nRemSCount - PicRem.Width / nRemWid + HScrollBar2.LargeChange
 				' This rounds an odd scroll range up to the next even count, for example 7 to 8.
 				If (HScrollBar2.Maximum - HScrollBar2.LargeChange + 1) / 2 <> (HScrollBar2.Maximum - HScrollBar2.LargeChange + 1) \ 2 Then
 					HScrollBar2.Maximum = ((HScrollBar2.Maximum - HScrollBar2.LargeChange + 1) \ 2 + 1) * 2 + HScrollBar2.LargeChange - 1

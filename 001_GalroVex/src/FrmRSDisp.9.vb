@@ -360,8 +360,8 @@ Partial Friend Class FrmRSDisp
         ' negative step. A delta of 60 from a fine-grained wheel rounds to 0 and does not move.
         nMoveIndex = -e.Delta / 120
         ' Clamped because setting Value outside Minimum..Maximum throws.
-        If VScrollBar1.Value + nMoveIndex > VScrollBar1.Maximum Then
-            VScrollBar1.Value = VScrollBar1.Maximum
+        If VScrollBar1.Value + nMoveIndex > VScrollBar1.Maximum - VScrollBar1.LargeChange + 1 Then
+            VScrollBar1.Value = VScrollBar1.Maximum - VScrollBar1.LargeChange + 1
         ElseIf VScrollBar1.Value + nMoveIndex < VScrollBar1.Minimum Then
             VScrollBar1.Value = VScrollBar1.Minimum
         Else
