@@ -57,9 +57,15 @@ Partial Friend Class FrmRSDisp
         ht = x0         'right margin
         If ht < y0 Then ht = y0 'bottom of chart
         Try
-            ' Worked example: m = 20 and i = 10 add 23 * 13 = 299. A sum too large for Integer
-            ' throws on assignment and the Catch also caps it at 32000.
-            ht += (m + 3) * (i + 3)
+            ' Worked example: m = 20 adds 23 * 3 = 69, and each of the i rubrics the height its
+            ' text wraps to, at least 23. A sum too large for Integer throws on assignment and the
+            ' Catch also caps it at 32000.
+            ht += (m + 3) * 3
+            Using gM As Graphics = Me.CreateGraphics
+                For r As Integer = 0 To i - 1
+                    ht += CInt(Math.Max(m + 3, gM.MeasureString(If(bShowBkRep, l_RSItem(r).Book & "; ", "") & If(bShowChapRxComp, l_RSItem(r).Chapter & "; ", "") & l_aRSSymp(r).strRubric & If(bShowRemCountRep, ": (" & l_aRSSymp(r).lCrossRef & "); ", ""), fFont, PicAna.Width).Height))
+                Next
+            End Using
             If ht > 32000 Then ht = 32000 'make sure height less than 32000 
         Catch ex As Exception
             ht = 32000
@@ -436,7 +442,9 @@ Partial Friend Class FrmRSDisp
                             strR &= ": (" & l_aRSSymp(i).lCrossRef & "); "
                         End If
                         If bShowRxCompGridLines Then
-                            gr.DrawRectangle(New Pen(clr(0)), New Rectangle((-1), CInt(nLineHt * (i + 0.05) - t + y0), wid, CInt(nLineHt * 0.85)))
+                            Using pnGrid As New Pen(clr(0))
+                                gr.DrawRectangle(pnGrid, New Rectangle((-1), CInt(nLineHt * (n + 0.05) - t + y0), wid, CInt(nLineHt * 0.85)))
+                            End Using
                         End If
                         cRect.X = 0
                         cRect.Y = nLineHt * (n + 0.05) - t + y0
@@ -465,10 +473,10 @@ Partial Friend Class FrmRSDisp
                             .X = gr.MeasureString(strR, fFont).Width - nStarRem
                             .Y = cRect.Top
                             .Height = cRect.Height
-                            ' Text taller than two lines advances n once more, so the next rubric
-                            ' starts one line lower.
-                            If cRect.Height > (2 * nLineHt) Then
-                                n += 1
+                            ' Text that wraps advances n by its extra lines, so the next rubric
+                            ' starts below the last wrapped line.
+                            If cRect.Height > (1.5 * nLineHt) Then
+                                n += CInt(cRect.Height / nLineHt) - 1
                             End If
                             .Width = CInt(nLineHt * 0.85)
                         End With
@@ -631,6 +639,7 @@ Partial Friend Class FrmRSDisp
             End Try
         End If
 
+        gr.Dispose()
         Dim pic As PictureBox
         pic = New PictureBox
 
