@@ -26,21 +26,22 @@ Partial Friend Class FrmRSDisp
         Call SetColorFont(12, False, False, False)
         If nRxCaraBlock = 0 Or nRxCaraBlock = 1 Then
             fSz = fFont.Size
+            Dim fOrig As Font = fFont
             ' Grow the font one point at a time until its height reaches the cell height plus 2,
             ' then step back one point if it overshot. The size check ends the loop if a point
             ' change no longer alters the font, so it cannot spin forever.
             Do While fFont.Height < szRxCaraBlock.Height + 2
-                fFont = New Font(fFont.Name, fFont.Size + 1, nStyle)
+                ReplaceGridFont(New Font(fFont.Name, fFont.Size + 1, nStyle), fOrig)
                 If fSz = fFont.Size Then Exit Do
                 fSz = fFont.Size
             Loop
-            If fFont.Height > szRxCaraBlock.Height + 2 Then fFont = New Font(fFont.Name, fFont.Size - 1, nStyle)
+            If fFont.Height > szRxCaraBlock.Height + 2 Then ReplaceGridFont(New Font(fFont.Name, fFont.Size - 1, nStyle), fOrig)
             Do While fFont.Height > szRxCaraBlock.Height + 2
-                fFont = New Font(fFont.Name, fFont.Size - 1, nStyle)
+                ReplaceGridFont(New Font(fFont.Name, fFont.Size - 1, nStyle), fOrig)
                 If fSz = fFont.Size Then Exit Do
                 fSz = fFont.Size
             Loop
-            If fFont.Height < szRxCaraBlock.Height + 2 Then fFont = New Font(fFont.Name, fFont.Size + 1, nStyle)
+            If fFont.Height < szRxCaraBlock.Height + 2 Then ReplaceGridFont(New Font(fFont.Name, fFont.Size + 1, nStyle), fOrig)
         End If
         nLineHt = fFont.Height
         PicData.BackColor = fntCol(5)
@@ -110,12 +111,16 @@ Partial Friend Class FrmRSDisp
                                 rRect.Height = CSng(nLineHt * -0.2 + nHt)
                                 rRect.Width = CSng(nRemWid * 0.85)
                                 If bShowRxCompGridLines Then
-                                    e.Graphics.DrawLine(New Pen(Color.Black), -1, CSng(nLineHt * (i - 0.08 - iVsIndex)), PicData.Width, CSng(nLineHt * (i - 0.08 - iVsIndex)))
+                                    Using pn As New Pen(Color.Black)
+                                        e.Graphics.DrawLine(pn, -1, CSng(nLineHt * (i - 0.08 - iVsIndex)), PicData.Width, CSng(nLineHt * (i - 0.08 - iVsIndex)))
+                                    End Using
                                 End If
                                 ' The cell colour is fntCol(5 + score). A zero or non-numeric
                                 ' score gives fntCol(5), which is the panel background, so empty
                                 ' cells blend in.
-                                DrawBlocks(e.Graphics, New SolidBrush(fntCol(CInt(5 + Val(l_RepRemSort(i, l_asRemSort(1, nIndex)))))), rRect, 1)
+                                Using br As New SolidBrush(fntCol(CInt(5 + Val(l_RepRemSort(i, l_asRemSort(1, nIndex))))))
+                                    DrawBlocks(e.Graphics, br, rRect, 1)
+                                End Using
 
                                 rRect.Y = rRect.Y + 1
                                 bBr.Color = fntStd(20).Colour
@@ -131,6 +136,11 @@ Partial Friend Class FrmRSDisp
                 Next i
             End If
         Next nIndex
+    End Sub
+
+    Private Sub ReplaceGridFont(ByVal fNew As Font, ByVal fOrig As Font)
+        If fFont IsNot fOrig Then fFont.Dispose()
+        fFont = fNew
     End Sub
 
     Private Sub PicAna_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles PicAna.Paint
@@ -244,6 +254,7 @@ Partial Friend Class FrmRSDisp
             .Document = PrintDocument1
             Cursor.Current = Cursors.Default
             .ShowDialog()
+            .Dispose()
         End With
 ExitHere:
         Exit Sub
@@ -321,10 +332,11 @@ ErrHandler:
                         ReDim Preserve ClipRem(ClipRem.GetUpperBound(0) + 1)
                     End If
 
-                    ' Each rubric's remedies are appended after the current end of ClipRem.
+                    ' The first rubric's remedies are appended after the current end of ClipRem,
+                    ' and each later rubric's directly after the previous rubric's.
                     ' Firstrem..Lastrem is their inclusive range, and a rubric with no
                     ' cross-references ends with Lastrem = Firstrem - 1.
-                    nRemOffset = ClipRem.GetUpperBound(0)
+                    If j = 0 Then nRemOffset = ClipRem.GetUpperBound(0)
                     ClipData(nPage, nCt).Firstrem = nRemOffset + 1
                     For i = 0 To l_aRSSymp(j).lCrossRef - 1
                         nRemOffset = nRemOffset + 1
@@ -359,6 +371,10 @@ ErrHandler:
             End If
             nRemHt = 0
         Catch exc As Exception
+            MsgBox(exc.Message, MsgBoxStyle.OkOnly, "Vision")
+            If Not IsNothing(fPr) Then fPr.Hide()
+            Cursor.Current = Cursors.Arrow
+            Exit Sub
         End Try
         For Each frmRepert In cRepertForm
             If frmRepert.clipindex = nPage Then
@@ -374,6 +390,7 @@ ErrHandler:
                         End With
                     End If
                 End If
+                Exit For
             End If
         Next frmRepert
         ' After the loop, frmRepert holds the last form enumerated. When that is not the page-10
@@ -425,7 +442,7 @@ ErrHandler:
 		' On error 400 the form is shown modeless instead.
 		If Err().Number = 400 Then
             tmpRem.Show()
-            Resume Next
+            Resume ExitHere
 		End If
         MsgBox(Err().Number & ": " & Err().Description, MsgBoxStyle.OkOnly, "Vision")
 		Resume ExitHere
