@@ -143,7 +143,9 @@ Partial Friend Class FrmRSDisp
                 For i = 0 To UBound(l_asRemSort, 2)
                     ' Remedies that match no symptom do not widen the header.
                     If l_asRemSort(0, i) > 0 Then
-                        nWidth = Me.CreateGraphics.MeasureString(l_RepRemSort(0, l_asRemSort(1, i)), TmpFont).Width
+                        Using gMeasure As System.Drawing.Graphics = Me.CreateGraphics
+                            nWidth = gMeasure.MeasureString(l_RepRemSort(0, l_asRemSort(1, i)), TmpFont).Width
+                        End Using
                         If nWidth > nRemHt Then nRemHt = nWidth
                     End If
                 Next i
@@ -183,9 +185,9 @@ Partial Friend Class FrmRSDisp
             ' This is the upper bound, one less than the number of remedies.
             nRemSCount = l_asRemSort.GetUpperBound(1)
             ' The highest reachable Value is Maximum - LargeChange + 1. For example, upper bound
-            ' 49, PicRem 400 wide and width 40 give 10 visible. With LargeChange 10, Maximum is 48
-            ' and the top Value is 39.
-            Me.HScrollBar2.Maximum = CInt(nRemSCount - PicRem.Width / nRemWid + HScrollBar2.LargeChange - 1)
+            ' 49, PicRem 400 wide and width 40 give 10 visible. With LargeChange 10, Maximum is 49
+            ' and the top Value is 40.
+            Me.HScrollBar2.Maximum = CInt(nRemSCount - PicRem.Width / nRemWid + HScrollBar2.LargeChange)
             ' When every remedy fits, the highest reachable Value is held at 0.
             If HScrollBar2.Maximum - HScrollBar2.LargeChange + 1 < 0 Then
                 HScrollBar2.Maximum = 0 + HScrollBar2.LargeChange - 1
@@ -385,6 +387,7 @@ Partial Friend Class FrmRSDisp
         PicData.Refresh()
         PicRem.Refresh()
         PicSymp.Refresh()
+        FontDialogue.Dispose()
 
     End Sub
 
