@@ -157,7 +157,9 @@ Partial Friend Class FrmRSDisp
                     RR.Y = nDataTop + (nPreHt * 0.54)
                     RR.Height = (nFntCorrn / 2) + holdfntsize
                     RR.Width = nPreWid * 0.85
-                    DrawBlocks(ev.Graphics, New SolidBrush(fntCol(11)), RR, 1)
+                    Using l_Brush As New SolidBrush(fntCol(11))
+                        DrawBlocks(ev.Graphics, l_Brush, RR, 1)
+                    End Using
                     bBr.Color = fntStd(13).Colour
                     thisstring = tmpasSort(0, r)
                     ev.Graphics.DrawString(thisstring, PrtFont, bBr, RR, l_Format)
@@ -166,7 +168,9 @@ Partial Friend Class FrmRSDisp
                     RR.Y = nDataTop + (nPreHt * 0.8)
                     RR.Height = (nFntCorrn / 2) + holdfntsize
                     RR.Width = nPreWid * 0.85
-                    DrawBlocks(ev.Graphics, New SolidBrush(fntCol(12)), RR, 1)
+                    Using l_Brush As New SolidBrush(fntCol(12))
+                        DrawBlocks(ev.Graphics, l_Brush, RR, 1)
+                    End Using
                     bBr.Color = fntStd(13).Colour
                     thisstring = tmpasSort(2, r)
                     ev.Graphics.DrawString(thisstring, PrtFont, bBr, RR, l_Format)
@@ -223,8 +227,10 @@ Partial Friend Class FrmRSDisp
         Dim nPrtRectHtPart As Single = f1.Height
         If nPrtRectHtPart > nPrtRectHt Then nPrtRectHt = nPrtRectHtPart
 
+        f1.Dispose()
         f1 = New Font(fntStd(14).Name, fntStd(14).Size)
         nPrtRectHtPart = f1.Height
+        f1.Dispose()
         If nPrtRectHtPart > nPrtRectHt Then nPrtRectHt = nPrtRectHtPart
 
         ' The font fitted above only feeds the row pitch. Rubrics are drawn in the plain
@@ -259,14 +265,16 @@ Partial Friend Class FrmRSDisp
                         ' arRct is indexed by symptom number, so it must reach the upper bound of
                         ' l_aRSSymp.
                         arRct(i) = New RectangleF(nMLeft, nDataTop + (nPrtRectHt * (j + nDataStep)), nMWidth * nPrintscaler, ev.Graphics.MeasureString(sb.ToString, PrtFont, CInt(nPrintscaler * nMWidth)).Height)
-                        ev.Graphics.DrawString(sb.ToString, PrtFont, New SolidBrush(nFRCol), arRct(i))
+                        Using l_Brush As New SolidBrush(nFRCol)
+                            ev.Graphics.DrawString(sb.ToString, PrtFont, l_Brush, arRct(i))
+                        End Using
 
                         ' Adds the wrapped lines beyond the first, and the sum is rounded to a
                         ' whole Integer. A rubric 2.6 lines tall adds 1.6, so nDataStep goes from
                         ' 0 to 2.
                         If ev.Graphics.MeasureString(sb.ToString, PrtFont, CInt(nPrintscaler * nMWidth)).Height > PrtFont.Height Then nDataStep = nDataStep + ((ev.Graphics.MeasureString(sb.ToString, PrtFont, CInt(nPrintscaler * nMWidth)).Height / PrtFont.Height) - 1)
                     ElseIf nDataTop + (nPrtRectHt * (j + nDataStep)) > nMHeight Then
-                        nNewStart = nEnd
+                        nNewStart = i
                         Exit For
                     End If
                 End If
@@ -344,6 +352,7 @@ Partial Friend Class FrmRSDisp
         Dim l_FrmMN As New FrmAppearance
         l_FrmMN.bRX = True
         l_FrmMN.ShowDialog()
+        l_FrmMN.Dispose()
 
         'rescale remedy info
         nRemHt = 0
@@ -394,7 +403,9 @@ Partial Friend Class FrmRSDisp
             l_rec.Width = sender.Width - 1
             l_rec.Y = 0
             l_rec.Height = sender.Height - 1
-            e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 1), l_rec)
+            Using l_Pen As New Pen(Color.DarkSlateGray, 1)
+                e.Graphics.DrawRectangle(l_Pen, l_rec)
+            End Using
 
             If nPopupValue = 1 Then 'remedy
 
@@ -422,7 +433,9 @@ Partial Friend Class FrmRSDisp
                 l_rec.Width = PicRemPopup.Width - VscRemPopup.Width
                 l_rec.Y = 0
                 l_rec.Height = PicRemPopup.Height
-                e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 2), l_rec)
+                Using l_Pen As New Pen(Color.DarkSlateGray, 2)
+                    e.Graphics.DrawRectangle(l_Pen, l_rec)
+                End Using
 
                 'NEW REMEDY ITEMS
                 Dim l_sizef As SizeF
@@ -571,7 +584,6 @@ Partial Friend Class FrmRSDisp
                 l_Authname = sEnglish
 
                 If l_Authname.Length > 0 Then p = GetPrintLimit(l_Authname, fFont, r1, e.Graphics)
-                If l_Authname.Length > 0 Then r1.Y = r1.Y + p.Y
                 If r1.Height = 0 Then r1.Height = fFont.Height
                 e.Graphics.DrawString(l_Authname, fFont, bBr, r1)
                 If l_Authname.Length > 0 Then r1.Y = r1.Y + p.Y
@@ -580,6 +592,10 @@ Partial Friend Class FrmRSDisp
 
         Catch
 
+        Finally
+            For r = 0 To 3
+                If IsNothing(l_fnt(r)) = False Then l_fnt(r).Dispose()
+            Next r
         End Try
     End Sub
 

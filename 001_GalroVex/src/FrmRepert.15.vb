@@ -65,7 +65,7 @@ Partial Friend Class FrmRepert
 						' Once a row would start below the page bottom, nNewStart is set and the
 						' loop stops, so nothing after that rubric is drawn on this page.
 						If nDataTop + nPrtRectHt * (wrap + heightdiff - 1) > nMHeight Then
-							nNewStart = nEnd
+							nNewStart = J
 							Exit For
 						End If
 					End If
