@@ -84,6 +84,7 @@ Partial Friend Class FrmRSDisp
                     ' All remedies are loaded and filtered in memory; quotes are doubled for the
                     ' filter literal.
                     aDvChgs.RowFilter = "Abbreviation='" & Replace(strRemedy, "'", "''") & "'"
+                    For j = 1 To nCntFamilies + nCntGenerals : intFam(10, j) = 0 : Next j
                     If aDvChgs.Count > 0 Then
                         With aDvChgs
                             lngPos(0).sLongname = NulltoBlank(.Item(0)("Long_Name"))
@@ -269,6 +270,7 @@ Partial Friend Class FrmRSDisp
                     vrtMax.Height = minlen + 68
                     bBrLin = New LinearGradientBrush(vrtMax, cForeColorLeft, cForeColorRight, LinearGradientMode.Vertical)
                     e.Graphics.FillRectangle(bBrLin, vrtMax)
+                    bBrLin.Dispose()
                 End If
                 If (nRemWid * ((nRepCnt0) - (xn))) > PicRem.Width Then Exit For
             Next nRepCnt
@@ -348,7 +350,7 @@ Partial Friend Class FrmRSDisp
                 szTxt = CSng(e.Graphics.MeasureString(strStr, fntRemedyText).Width * 1.1)
                 If szTxt > (vrtMax.Width) Then
                     fntRemedyText = New System.Drawing.Font(fntRemedyText.Name, fntRemedyText.Size, fntRemedyText.Style)
-                    While szTxt > (vrtMax.Width)
+                    While szTxt > (vrtMax.Width) And fntRemedyText.Size > 1
                         fntRemedyText = New System.Drawing.Font(fntRemedyText.Name, fntRemedyText.Size - 1, fntRemedyText.Style)
                         szTxt = CSng(e.Graphics.MeasureString(strStr, fntRemedyText).Width * 1.1)
                     End While
@@ -358,7 +360,7 @@ Partial Friend Class FrmRSDisp
                 szTxt = CSng(e.Graphics.MeasureString(strStr, fntRemedyText).Width * 1.1)
                 If szTxt > (vrtMax.Width) Then
                     fntRemedyText = New System.Drawing.Font(fntRemedyText.Name, fntRemedyText.Size, fntRemedyText.Style)
-                    While szTxt > (vrtMax.Width)
+                    While szTxt > (vrtMax.Width) And fntRemedyText.Size > 1
                         fntRemedyText = New System.Drawing.Font(fntRemedyText.Name, fntRemedyText.Size - 1, fntRemedyText.Style)
                         szTxt = CSng(e.Graphics.MeasureString(strStr, fntRemedyText).Width * 1.1)
                     End While
@@ -484,7 +486,9 @@ Partial Friend Class FrmRSDisp
                 If aBnRubRSSelect(i) = True Then
                     With TxtDrag
                         .Parent = Me
-                        .SetBounds(0, CInt(Y), CInt(1.5 * PicSymp.CreateGraphics.MeasureString(l_aRSSymp(i).strRubric.Trim, fFont).Width), 0, Windows.Forms.BoundsSpecified.X Or Windows.Forms.BoundsSpecified.Y Or Windows.Forms.BoundsSpecified.Width)
+                        Using gSymp As Graphics = PicSymp.CreateGraphics
+                            .SetBounds(0, CInt(Y), CInt(1.5 * gSymp.MeasureString(l_aRSSymp(i).strRubric.Trim, fFont).Width), 0, Windows.Forms.BoundsSpecified.X Or Windows.Forms.BoundsSpecified.Y Or Windows.Forms.BoundsSpecified.Width)
+                        End Using
                         ddObject = TxtDrag
                         ' Both drop flags stay on only until MouseUp clears them.
                         fDRAVIRIO.PicDisplay.AllowDrop = True

@@ -118,6 +118,7 @@ Partial Friend Class FrmRepert
                         ' Apostrophes are doubled so that an abbreviation containing one does not
                         ' break the filter expression.
                         thisview.RowFilter = "Abbreviation='" & Replace(strRemedy, "'", "''") & "'"
+                        For i = 1 To nCntFamilies + nCntGenerals : intFam(clipindex, i) = 0 : Next i
                         If thisview.Count > 0 Then
                             With thisview
                                 lngPos(0).sLongname = NulltoBlank(.Item(0)("Long_Name"))

@@ -256,6 +256,7 @@ Partial Friend Class FrmRepert
                     ' Apostrophes are doubled so an abbreviation holding one still forms a valid
                     ' filter literal.
                     dv.RowFilter = "Abbreviation='" & Replace(strRemedy, "'", "''") & "'"
+                    For nF As Integer = 1 To nCntFamilies + nCntGenerals : intFam(clipindex, nF) = 0 : Next
                     If dv.Count > 0 Then
                         With dv
                             lngPos(0).sLongname = NulltoBlank(.Item(0)("Long_Name"))
