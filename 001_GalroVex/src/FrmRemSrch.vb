@@ -30,9 +30,9 @@ Friend Class FrmRemSrch
         OledbDataAdapter1.Fill(OledbDataTable1)
         Dim oV1 As New DataView(OledbDataTable1)
         Try
-            ' A filter string that cannot be parsed, such as a book name containing a quote, is
-            ' swallowed here. The view then stays unfiltered and lists chapters from every book.
-            oV1.RowFilter = "[Book Name]='" & CboBook.Text & "'"
+            ' A filter string that cannot be parsed is swallowed here. The view then stays
+            ' unfiltered and lists chapters from every book.
+            oV1.RowFilter = "[Book Name]='" & CboBook.Text.Replace("'", "''") & "'"
         Catch
             '
         End Try
@@ -466,10 +466,10 @@ Friend Class FrmRemSrch
         '
     End Sub
     Private Sub LstRxCompare_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles LstRxCompare.MouseMove
-        Dim nInd As Int16 = LstRxCompare.IndexFromPoint(eventArgs.X, eventArgs.Y) + 1
+        Dim nInd As Int16 = LstRxCompare.IndexFromPoint(eventArgs.X, eventArgs.Y)
         '
         Try
-            If nInd <= asRxCompare.Count - 1 Then
+            If nInd > -1 And nInd <= asRxCompare.Count - 1 Then
                 ToolTip1.SetToolTip(LstRxCompare, CStr(asRxCompare(nInd)))
             Else
                 ToolTip1.SetToolTip(LstRxCompare, "")
@@ -763,6 +763,8 @@ Friend Class FrmRemSrch
             OledbDataAdapter1.Fill(OledbDataTable1)
             oV = New DataView(OledbDataTable1)
 
+            ' Reset here so result rows from every chapter of this run are numbered from 0.
+            sctr = -1
             If oV.Count > 0 Then
                 Dim i1 As Integer
                 If IsNothing(fPr) Then fPr = New FrmProgress
@@ -776,16 +778,13 @@ Friend Class FrmRemSrch
                 fPr.Text = LocGetStr(ELocGuruStringID.Hardcode65_str)
                 fPr.Refresh()
                 nProgress = 0
-                ' Reset here so result rows from every chapter of this run are numbered from 0.
-                sctr = -1
                 For i1 = 0 To oV.Count - 1
                     nChap = oV(i1)("Chapter Code")
                     ' Chapter files are named with the code padded to five digits, so chapter 42
-                    ' reads "SYM00042". A chapter without a SYM file is skipped, and its SDL file
-                    ' is read only if present.
-                    If FileExists(sAppPath & "Data\SYM" & Format(nChap, "00000")) Then
+                    ' reads "SYM00042". A chapter without its SYM or SDL file is skipped.
+                    If FileExists(sAppPath & "Data\SYM" & Format(nChap, "00000")) AndAlso FileExists(sAppPath & "Data\SDL" & Format(nChap, "00000")) Then
                         RepReader(oV(i1)("Chapter Code"), RSSymptom, True)
-                        If FileExists(sAppPath & "Data\SDL" & Format(nChap, "00000")) Then RemReader(nChap, rsRemedy, True, False)
+                        RemReader(nChap, rsRemedy, True, False)
                         ' User rubrics for a chapter come from USER\UserSym plus the five-digit
                         ' code plus ".bin". They are merged into RSSymptom before the chapter is
                         ' analysed.
@@ -800,19 +799,19 @@ Friend Class FrmRemSrch
                                 For Each symptom As Symptom In userCollection
                                     ctr = RubricIndex(One, symptom.lOrdRef)
                                     If ctr > -1 Then
-                                        ' A user rubric with lOrdRefAdd > 0 is inserted after the
-                                        ' matching book rubric, offset by the number already
-                                        ' inserted. Otherwise it replaces the book rubric at that
-                                        ' index. A user rubric with no matching lOrdRef is
-                                        ' ignored.
+                                        ' A user rubric with lOrdRefAdd > 0 is inserted directly
+                                        ' after the matching rubric, whose index in the merged
+                                        ' list already counts earlier inserts. Otherwise it
+                                        ' replaces the book rubric at that index. A user rubric
+                                        ' with no matching lOrdRef is ignored.
                                         If symptom.lOrdRefAdd > 0 Then
-                                            One.Insert(ctr + nAdd, symptom) : nAdd += 1
+                                            ctr += 1 : One.Insert(ctr, symptom) : nAdd += 1
                                         Else
                                             One(ctr) = symptom
                                         End If
-                                        ' The previous rubric's node is taken from the unmerged
-                                        ' RSSymptom array, not from the merged list.
-                                        If ctr > 0 Then BreakSymptom(symptom.strRubric, symptom.sNode, RSSymptom(ctr - 1).sNode, ctr, nChap) Else BreakSymptom(symptom.strRubric, symptom.sNode, Nothing, ctr, nChap)
+                                        ' The previous rubric's node is taken from the merged
+                                        ' list.
+                                        If ctr > 0 Then BreakSymptom(symptom.strRubric, symptom.sNode, One(ctr - 1).sNode, ctr, nChap) Else BreakSymptom(symptom.strRubric, symptom.sNode, Nothing, ctr, nChap)
                                     End If
                                 Next
                                 ' From here on the chapter's rubric array includes the user
@@ -992,20 +991,19 @@ Friend Class FrmRemSrch
                             If g_aRSRemList(i).iRemNo = rsRemedy(RSSymptom(j).iNumRem \ RemedyFileSize + k).iCodeRem Mod 10000 Then
                                 For Cnt = 1 To 5
                                     ' Only grades 1 to 5 are tested, so bGrade(0) is never read. A
-                                    ' selected remedy at an unchecked grade jumps straight to
-                                    ' nextRem, which skips any remaining book remedy records of
-                                    ' this rubric.
+                                    ' selected remedy at an unchecked grade is skipped, and the
+                                    ' remaining book remedy records of this rubric are still
+                                    ' tested.
                                     If rsRemedy(RSSymptom(j).iNumRem \ RemedyFileSize + k).iCodeRem \ 10000 = Cnt And bGrade(Cnt) = True Then
                                         ' A record whose iCodeSrc is listed in asAuthEx is not
-                                        ' counted. bOut keeps the result for the last record
-                                        ' tested, and the nCount test after nextUserRem reads it.
+                                        ' counted. bOut holds the result for this record only.
                                         bOut = asAuthEx.IndexOf(rsRemedy(RSSymptom(j).iNumRem \ RemedyFileSize + k).iCodeSrc) > -1
                                         If bOut = False Then
                                             nCount += 1
                                             ParsedData.Add(rsRemedy(RSSymptom(j).iNumRem \ RemedyFileSize + k))
                                         End If
                                     ElseIf rsRemedy(RSSymptom(j).iNumRem \ RemedyFileSize + k).iCodeRem \ 10000 = Cnt And bGrade(Cnt) = False Then
-                                        GoTo nextRem
+                                        Exit For
                                     End If
                                 Next
                             End If
@@ -1027,7 +1025,7 @@ nextRem:
                                                 ParsedData.Add(RSSymptom(j).uRem(k))
                                             End If
                                         ElseIf RSSymptom(j).uRem(k).iCodeRem \ 10000 = Cnt And bGrade(Cnt) = False Then
-                                            GoTo nextUserRem
+                                            Exit For
                                         End If
                                     Next
                                 End If
@@ -1035,7 +1033,7 @@ nextRem:
                         Next
                     End If
 nextUserRem:
-                    If nCount > 0 And bOut = False Then
+                    If nCount > 0 Then
                         'Check Coverage
                         If ((OptDiff.Checked And nCount = 1) Xor (OptSim.Checked And nCount = g_aRSRemList.GetUpperBound(0) + 1) Xor OptFull.Checked Xor (OptMost.Checked And nCount >= g_aRSRemList.GetUpperBound(0) / 2) Xor (Opt2.Checked And nCount >= nRxCompCount)) = True Then
                             '
@@ -1153,7 +1151,7 @@ nextUserRem:
                     Case TreRem.SelectedNode.Text
                         Exit Sub
                     Case Else
-                        If InStr(SelectList(j), TreRem.SelectedNode.FullPath, CompareMethod.Text) > 0 Then TV.Nodes.Remove(n1)
+                        If InStr(SelectList(n1.Tag), TreRem.SelectedNode.FullPath, CompareMethod.Text) > 0 Then TV.Nodes.Remove(n1)
                 End Select
             Next
             'AddToClippingNodes
@@ -1224,6 +1222,7 @@ nextUserRem:
             OledbDataAdapter1 = New OleDb.OleDbDataAdapter(OledbCommand1)
             OledbDataAdapter1.Fill(OledbDataTable1)
             oV = New DataView(OledbDataTable1)
+            If aRep.Length = 0 Then aRep = "1=0"
             oV.RowFilter = aRep
             oV.Sort = "[Abbreviation] Desc"
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
