@@ -44,6 +44,7 @@ Friend Class FrmRemedy
                 If Not (VsbScroll.Value > VsbScroll.Maximum - VsbScroll.LargeChange + 1 - VsbScroll.SmallChange) Then VsbScroll.Value = VsbScroll.Value + VsbScroll.SmallChange
             Case Else : KeyCode = 0
         End Select
+        If KeyCode <> 0 AndAlso Not Me.IsDisposed Then Picture1.Refresh()
     End Sub
 
     Private Sub FrmRemedy_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -192,7 +193,9 @@ Friend Class FrmRemedy
                         nStartXX = nStartXX + e.Graphics.MeasureString(sText, ft).Width
                         If [rem].iCodeSrc <> -1 And bShowAuthors Then
                             ' reduce the font size by 2 to print the authors
+                            Dim ftOld As Font = ft
                             ft = New Font(ft.Name, ft.Size - 2, ft.Style)
+                            ftOld.Dispose()
                             ' print author code
                             sAuths = sAuths & [rem].iCodeSrc
                             sText = CStr([rem].iCodeSrc)
@@ -200,7 +203,9 @@ Friend Class FrmRemedy
                             nStartXX = nStartXX + e.Graphics.MeasureString(sText, ft).Width
                             ' After an author code is drawn, later items use fntStd(2) instead of
                             ' the clip font.
+                            ftOld = ft
                             ft = New Font(fntStd(2).Name, fntStd(2).Size, ft.Style)
+                            ftOld.Dispose()
                         End If
                         SetColorFont(2, False, False, False)
                         sText = ", "
@@ -270,10 +275,10 @@ Friend Class FrmRemedy
 
     Private Sub Picture1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseWheel, MyBase.MouseWheel
         ' One wheel notch (Delta 120) moves the value by 20 in the opposite direction, clamped to
-        ' Minimum and Maximum.
+        ' Minimum and the highest value the user can reach.
         Dim nStep As Integer = CInt(-e.Delta / 6)
-        If VsbScroll.Value + nStep > VsbScroll.Maximum Then
-            VsbScroll.Value = VsbScroll.Maximum
+        If VsbScroll.Value + nStep > VsbScroll.Maximum - VsbScroll.LargeChange + 1 Then
+            VsbScroll.Value = VsbScroll.Maximum - VsbScroll.LargeChange + 1
         ElseIf VsbScroll.Value + nStep < VsbScroll.Minimum Then
             VsbScroll.Value = VsbScroll.Minimum
         Else
