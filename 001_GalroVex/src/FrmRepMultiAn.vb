@@ -126,9 +126,9 @@ Public Class FrmRepMultiAn
 
         Dim sdA As SortDataA, tabN As Integer, FR As FrmRepert = Nothing
 
-        ' For example, with a 695-pixel panel and 3 columns the divisor is about 227, so a click
+        ' For example, with a 695-pixel panel and 3 columns the column pitch is about 231.7, so a click
         ' at X = 500 selects column 2.
-        tabN = e.X \ ((sender.width / nCBCount) - 5)  'define to which patient the user is pointing to
+        tabN = Int(e.X / (nPanelWidth + 10))  'define to which patient the user is pointing to
         If tabN = 10 Then tabN = 9 'error trap when pointing to the very right edge
         ' This clamps the index to the last real column so alCB(tabN) stays in range.
         If tabN > alCB.Count - 1 Then tabN = alCB.Count - 1
@@ -184,15 +184,19 @@ Public Class FrmRepMultiAn
         If fRepMAFont.Underline Then fS += FontStyle.Underline
         Dim fNT As Font = New Font(fRepMAFont.Name, fRepMAFont.Size, fS) 'set the font
 
-        If nCBCount = 0 Then Exit Sub 'error trapping
+        If nCBCount = 0 Then fNT.Dispose() : Exit Sub 'error trapping
 
         Dim aB As New SolidBrush(fRepMAFont.Colour) 'set the font brush to the saved font colour
         Try
-            e.Graphics.FillRectangle(New SolidBrush(Color.Silver), New RectangleF(0, 0, sender.width, sender.height)) 'fill the panel with silver
-            For x = 0 To alData.Count - 1 'for each patient
-                e.Graphics.FillRectangle(New SolidBrush(Color.White), New RectangleF(x * (nPanelWidth + 10) + 5, 0, nPanelWidth, sender.height)) 'fill the rubric panel column with white for that patient
-                e.Graphics.DrawRectangle(New Pen(Color.Black), New Rectangle(x * (nPanelWidth + 10) + 4, 0, nPanelWidth + 1, sender.height)) 'draw a black line to seperate the patients
-            Next
+            Using bS As New SolidBrush(Color.Silver)
+                e.Graphics.FillRectangle(bS, New RectangleF(0, 0, sender.width, sender.height)) 'fill the panel with silver
+            End Using
+            Using bW As New SolidBrush(Color.White), pK As New Pen(Color.Black)
+                For x = 0 To alData.Count - 1 'for each patient
+                    e.Graphics.FillRectangle(bW, New RectangleF(x * (nPanelWidth + 10) + 5, 0, nPanelWidth, sender.height)) 'fill the rubric panel column with white for that patient
+                    e.Graphics.DrawRectangle(pK, New Rectangle(x * (nPanelWidth + 10) + 4, 0, nPanelWidth + 1, sender.height)) 'draw a black line to seperate the patients
+                Next
+            End Using
 
             tH = fNT.Height
             If tH <= 0 Then tH = 1
@@ -212,6 +216,7 @@ Public Class FrmRepMultiAn
                     ' 6 of 12 with a 200-pixel column gives 100 pixels, and the top remedy fills
                     ' the column.
                     rBar = New RectangleF(((nPanelWidth + 10) * x) + 5, y + 3, ((aT(i).nTotR) * nPanelWidth) / nMax(CType(alCB(x), SortDataA).nTot), tH - 5)
+                    If Not IsNothing(bR) Then bR.Dispose()
                     bR = New Drawing2D.LinearGradientBrush(rBar, Color.CornflowerBlue, Color.LightBlue, Drawing2D.LinearGradientMode.Vertical)
                     e.Graphics.FillRectangle(bR, rBar)
 
@@ -230,7 +235,7 @@ Public Class FrmRepMultiAn
     Private Sub Panel2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel2.Paint
         If nCBCount = 0 Then Exit Sub 'error trapping
 
-        Dim x As Integer, Sf As New StringFormat, bT As New SolidBrush(Color.Yellow), r As RectangleF
+        Dim x As Integer, Sf As New StringFormat, bT As New SolidBrush(Color.Yellow), r As RectangleF, pW As New Pen(Color.White)
 
         Sf.Alignment = StringAlignment.Center 'centre text
         r.Y = 0
@@ -242,10 +247,11 @@ Public Class FrmRepMultiAn
             ' columns. Both must change together.
             r.X = (nPanelWidth + 10) * x + 5
             e.Graphics.DrawString(CType(alCB(x), SortDataA).sname, Me.Font, bT, r, Sf)
-            e.Graphics.DrawLine(New Pen(Color.White), r.Left - 1, r.Top, r.Left - 1, r.Bottom) 'draw the white vertical seperators
-            e.Graphics.DrawLine(New Pen(Color.White), r.Right, r.Top, r.Right, r.Bottom) 'draw the white vertical seperators
+            e.Graphics.DrawLine(pW, r.Left - 1, r.Top, r.Left - 1, r.Bottom) 'draw the white vertical seperators
+            e.Graphics.DrawLine(pW, r.Right, r.Top, r.Right, r.Bottom) 'draw the white vertical seperators
         Next
         bT.Dispose()
+        pW.Dispose()
         Sf.Dispose()
     End Sub
 
@@ -329,6 +335,7 @@ Public Class FrmRepMultiAn
             ReDim aTot(tsort.GetUpperBound(0))
             For x = 0 To tsort.GetUpperBound(0)
                 aTot(x) = tsort(x)
+                If aTot(x).nCount = 0 Then aTot(x).nTot = 0 : aTot(x).nTotR = 0
             Next
 
             tsortR = New TotalMultiRComparer
@@ -364,6 +371,7 @@ Public Class FrmRepMultiAn
             tsort = Nothing
             If Not loading Then Panel1.Refresh()
         Catch ex As Exception
+            Throw
         Finally
             If Not IsNothing(pdv) Then pdv.Dispose()
             If Not IsNothing(pdt) Then pdt.Dispose()
