@@ -341,6 +341,7 @@ Partial Friend Class FrmRepert
             Dim Fields As New List(Of String)
             Dim sb2 As New StringBuilder
             For J = 0 To asClass.GetUpperBound(1)
+                If Len(asClass(clipindex, J).key) = 0 Then Exit For
                 ' Keys are ORed, so a remedy matching any one level passes the RowFilter.
                 If sb2.Length > 0 Then sb2.Append(" OR ") ' G34 G35 associated with "OR" not "AND"
                 ' A key containing "SC2" filters Sub-Class 2, and one containing "SC1" filters
@@ -365,6 +366,7 @@ Partial Friend Class FrmRepert
                     sb2.Append("[" & s1 & "] = " & CStr(wLev(J)))
                 End If
             Next J
+            ReDim Preserve wLev(J - 1)
 
             Dim L1 As String = ""
             ' Only the columns used in the filter are selected, each once.
@@ -396,7 +398,7 @@ Partial Friend Class FrmRepert
                         ' level is not tied to its own column here.
                         For J = 0 To UBound(wLev)
                             For Each str1 In Fields
-                                If wLev(J) = qu2.Item(nIndex).Item(str1) Then
+                                If Not IsDBNull(qu2.Item(nIndex).Item(str1)) AndAlso wLev(J) = qu2.Item(nIndex).Item(str1) Then
                                     bFound = True
                                     Exit For
                                 End If

@@ -1017,6 +1017,7 @@ Public Class FrmRepAnalyse
             ReDim aryClass(asClass.GetUpperBound(1))
             With New System.Text.StringBuilder
                 For loop1 = 0 To asClass.GetUpperBound(1)
+                    If Len(asClass(clipindex, loop1).key) = 0 Then Exit For
                     If .Length > 0 Then
                         .Append(" OR ")
                     End If
@@ -1036,6 +1037,7 @@ Public Class FrmRepAnalyse
                         .Append("[" & temp & "] = " & aryClass(loop1))
                     End If
                 Next
+                ReDim Preserve aryClass(loop1 - 1)
                 ' temp holds the column of the last class key only. Only that column is fetched
                 ' here and compared with aryClass below.
                 OledbCommand1 = New OleDbCommand("SELECT Remedies.[" & temp & "], Abbreviation FROM Remedies", OledbConnection1)
@@ -1055,7 +1057,7 @@ Public Class FrmRepAnalyse
                         For loop4 = 0 To UBound(aryClass, 1)
                             ' A remedy is kept if its class value equals any of the selected
                             ' classes.
-                            If aryClass(loop4) = vRemFilter(i).Item(temp) Then
+                            If Not IsDBNull(vRemFilter(i).Item(temp)) AndAlso aryClass(loop4) = vRemFilter(i).Item(temp) Then
                                 bMatch = True
                                 Exit For
                             End If
