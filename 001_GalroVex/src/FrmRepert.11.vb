@@ -138,7 +138,9 @@ Partial Friend Class FrmRepert
                 Case 3
                     Points(2).Y = Y + CSng((assort(a).Val3 * sender.Height / 1.2) / (ntemp + 1))
             End Select
-            e.Graphics.FillPolygon(New SolidBrush(hbrs), Points)
+            Using sideBrush As New SolidBrush(hbrs)
+                e.Graphics.FillPolygon(sideBrush, Points)
+            End Using
             bBr.Color = hbr
             myRectangleF.X = X + 10 + nRemWid * (a - nctr)
             Select Case Index
@@ -154,7 +156,9 @@ Partial Friend Class FrmRepert
             ' Y is the top edge, so every column grows downward from the same line.
             myRectangleF.Y = Y
             myRectangleF.Width = 30
-            e.Graphics.FillRectangle(New SolidBrush(hbr), myRectangleF)
+            Using frontBrush As New SolidBrush(hbr)
+                e.Graphics.FillRectangle(frontBrush, myRectangleF)
+            End Using
         Else
             myRectangleF.X = X + 5 + nRemWid * (a - nctr)
             Select Case Index
@@ -169,7 +173,9 @@ Partial Friend Class FrmRepert
             End Select
             myRectangleF.Y = Y
             myRectangleF.Width = 30
-            e.Graphics.FillRectangle(New SolidBrush(hbr), myRectangleF)
+            Using flatBrush As New SolidBrush(hbr)
+                e.Graphics.FillRectangle(flatBrush, myRectangleF)
+            End Using
         End If
 
     End Sub
