@@ -27,7 +27,7 @@ Partial Friend Class FrmRepert
 	Public Sub Expert(ByVal Index As Short, ByRef assort() As ArraySorter, ByRef repsort(,) As String)
         Dim sizens As New Collection
         Dim dcs As DataView
-        Dim intvalues() As Integer
+        Dim intvalues() As Single
 		Dim lowindex As Short
 		Dim remfound As Integer
 		Dim a As Short
@@ -502,6 +502,8 @@ Partial Friend Class FrmRepert
         PicRem.Height = PicAna.Height
     End Sub
 #Region "Printing Support"
+    Private nPrevRubStart As Integer
+
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
         'Be careful if you change this there are two intances together
 
@@ -532,15 +534,15 @@ Partial Friend Class FrmRepert
         If PrintDocument1.PrinterSettings.FromPage > 0 Then
             Dim nstartpage As Integer
             Dim nendpage As Integer
-            If PrintDocument1.PrinterSettings.FromPage > alPagePrint.Count - 1 Then
+            If PrintDocument1.PrinterSettings.FromPage > alPagePrint.Count Then
                 nstartpage = 0
             Else
-                nstartpage = PrintDocument1.PrinterSettings.FromPage
+                nstartpage = PrintDocument1.PrinterSettings.FromPage - 1
             End If
-            If PrintDocument1.PrinterSettings.ToPage > alPagePrint.Count - 1 Then
+            If PrintDocument1.PrinterSettings.ToPage > alPagePrint.Count Then
                 nendpage = alPagePrint.Count - 1
             Else
-                nendpage = PrintDocument1.PrinterSettings.ToPage
+                nendpage = PrintDocument1.PrinterSettings.ToPage - 1
             End If
             nStart = CType(alPagePrint.Item(nstartpage), PageArray).nRubStart
             nEnd = CType(alPagePrint.Item(nendpage), PageArray).nRubEnd
@@ -584,14 +586,16 @@ Partial Friend Class FrmRepert
         ' nStart.
         If nStart = 0 Then
             nPMajor = 1
+            nPrevRubStart = 0
         Else
             If nRemStart = 0 Then
                 'only increment when new rubric started
                 nPMajor += 1
                 'add the previous page to the collection of page sdata
-                pgdesc.nRubStart = 0
+                pgdesc.nRubStart = nPrevRubStart
                 pgdesc.nRubEnd = nStart - 1
                 alPagePrint.Add(pgdesc)
+                nPrevRubStart = nStart
             End If
         End If
         PrtFont = New Font("Arial", 10)
@@ -608,12 +612,12 @@ Partial Friend Class FrmRepert
         'Log the end page reached (BOTH rubrics and remedies on the supplicated page!
         nStart = 0
         ' Restores the full rubric and remedy range so the next job starts at the beginning. It
-        ' then adds a last alPagePrint entry spanning all rubrics.
+        ' then adds the last page's alPagePrint entry.
         nEnd = clipsymp.GetUpperBound(1)
         nRemStart = 0
         nRemEnd = tmpasSort.GetUpperBound(1)
         Dim pto As PageArray
-        pto.nRubStart = nStart
+        pto.nRubStart = nPrevRubStart
         pto.nRubEnd = nEnd
         alPagePrint.Add(pto)
         If bLog Then LogData("Print finished")

@@ -1239,7 +1239,7 @@ Public Class FrmRepAnalyse
         vDv = New DataView(oDt)
         vDv.Sort = "Remedy_Number"
         ' Starts with one slot and grows to the highest assort index seen.
-        Dim nCount() As Integer = New Integer(0) {}
+        Dim nCount() As Single = New Single(0) {}
         Dim x, y, z As Short
         Dim sngFct As Single
         For loop1 = 0 To ClipSymp.GetUpperBound(1)
@@ -1297,12 +1297,6 @@ Public Class FrmRepAnalyse
                                     If z > UBound(nCount, 1) Then
                                         ReDim Preserve nCount(z)
                                     End If
-                                    ' nCount is Integer, so the Single factor is rounded to a
-                                    ' whole number when it is stored, with halves going to the
-                                    ' even neighbour. 1.4 becomes 1, both 1.5 and 2.5 become 2,
-                                    ' and anything under 0.5 becomes 0. A stored 0 is skipped when
-                                    ' multiplying, so it leaves nExpert unchanged rather than
-                                    ' clearing it.
                                     nCount(z) = sngFct
                                 End If
                             End If
