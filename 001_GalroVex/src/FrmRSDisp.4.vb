@@ -397,7 +397,7 @@ Partial Friend Class FrmRSDisp
             nStarRem = HScrollBar1.Value  'hscroll value
             t = 0
 
-            clr(0) = Color.FromArgb(RGB(127, 223, 255))
+            clr(0) = Color.FromArgb(127, 223, 255)
             Dim clrLine As Color
             clrLine = Color.Black
             n = -1

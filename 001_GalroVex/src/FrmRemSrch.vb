@@ -1302,7 +1302,7 @@ nextUserRem:
                 n1 = .Nodes.Add(LocGetStr(ELocGuruStringID.Feature20_str))
                 ' Without bFull the group headers are greyed, to match the tree being disabled in
                 ' Load.
-                If bFull = False Then n1.ForeColor = Color.FromArgb(RGB(168, 168, 168))
+                If bFull = False Then n1.ForeColor = Color.FromArgb(168, 168, 168)
                 '
                 OledbCommand1 = New OleDb.OleDbCommand("SELECT * From Families;", OledbConnection1)
 
@@ -1333,7 +1333,7 @@ nextUserRem:
                 'Add classifications
                 n1 = .Nodes.Add(LocGetStr(ELocGuruStringID.Feature19_str))
 
-                If bFull = False Then n1.ForeColor = Color.FromArgb(RGB(168, 168, 168))
+                If bFull = False Then n1.ForeColor = Color.FromArgb(168, 168, 168)
                 '
                 OledbCommand1 = New OleDb.OleDbCommand("SELECT * From Classifications;", OledbConnection1)
 

@@ -188,6 +188,7 @@ Partial Friend Class FrmRepert
                                             End If
                                             If bShowRubricGridLines Then ev.Graphics.DrawRectangle(New Pen(System.Drawing.Color.Black), CInt(nMLeft + 0.5 * nMWidth), CInt(arRct(i).Top), CInt(0.5 * nMWidth), 0)
                                             DrawBlocks(ev.Graphics, PrtBrush, PrtRect, 0)
+                                            If Not bColour Then PrtBrush.Dispose()
 
                                             ' Val returns 0 for empty or non-numeric text, so
                                             ' those cells show a single dash as well.
@@ -245,7 +246,7 @@ Partial Friend Class FrmRepert
                                                         If PrtRect.Width < ev.Graphics.MeasureString(sTemp, fPol).Width Then
                                                             PrtRect.X += (PrtRect.Width - ev.Graphics.MeasureString(sTemp, fPol).Width) / 2
                                                             Dim nc As Integer = 1
-                                                            Do While ev.Graphics.MeasureString(sTemp, New Font(fPol.Name, fPol.Size - nc)).Width > PrtRect.Width
+                                                            Do While MeasureWithSize(ev.Graphics, sTemp, fPol, fPol.Size - nc) > PrtRect.Width
                                                                 nc += 1
                                                             Loop
                                                             PrtRect.Width = ev.Graphics.MeasureString(sTemp, fPol).Width
@@ -442,7 +443,7 @@ Partial Friend Class FrmRepert
         ' If neither patient block was drawn, PrtRect still holds the title line, so the chart
         ' name goes directly below it.
         nDataTop = CInt(PrtRect.Bottom)
-        If bColour Then lBr.Color = Color.FromArgb(RGB(16, 16, 163))
+        If bColour Then lBr.Color = Color.FromArgb(16, 16, 163)
 
         nC = LocGetStr(ELocGuruStringID.HardCode41_str) & ": " & Me.Text
         ev.Graphics.DrawString(nC, PrtFont, lBr, nMLeft, PrtRect.Bottom)
@@ -529,4 +530,10 @@ Partial Friend Class FrmRepert
         ' the header. Text beyond that box is clipped.
         ev.Graphics.DrawString(nSaf, PrtFont, lBr, New RectangleF(nMLeft, nDataTop + 25, CSng(0.5 * nMWidth), 2 * FontHt))
     End Sub
+
+    Private Function MeasureWithSize(ByVal g As Graphics, ByVal s As String, ByVal f As Font, ByVal sz As Single) As Single
+        Using fTmp As New Font(f.Name, sz)
+            Return g.MeasureString(s, fTmp).Width
+        End Using
+    End Function
 End Class

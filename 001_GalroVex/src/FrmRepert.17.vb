@@ -528,7 +528,7 @@ Partial Friend Class FrmRepert
 
                 k = 0
 
-                CSymbol(0) = Color.FromArgb(RGB(127, 223, 255))
+                CSymbol(0) = Color.FromArgb(127, 223, 255)
 
                 Dim fcolor As Color = Color.Black
 

@@ -392,7 +392,7 @@ Partial Friend Class FrmRSDisp
         nDataTop = rLoc.Bottom
 
         If bColour = True Then
-            lBr.Color = System.Drawing.Color.FromArgb(CType(RGB(16, 16, 163), Integer))
+            lBr.Color = System.Drawing.Color.FromArgb(16, 16, 163)
         End If
         strPrt = LocGetStr(ELocGuruStringID.HardCode41_str) & ": " & Text
         rLoc.Height = ev.Graphics.MeasureString(strTxt, PrtFont, nMWidth).Height * 1.5
