@@ -89,6 +89,7 @@ Partial Friend Class FrmRepert
                     If aBnRemSelect(i) Then
                         lgBrush = New Drawing2D.LinearGradientBrush(recNextBit, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
                         ev.Graphics.FillRectangle(lgBrush, recNextBit)
+                        lgBrush.Dispose()
                     End If
 
                     If 0.5 * nMWidth + nPreWid * (ix + 0.1) + 8 > nMWidth Then
@@ -138,10 +139,9 @@ Partial Friend Class FrmRepert
                         Exit For
                     End If
                     strTxt = tmpRepSort(0, tmpasSort(1, i)).ToLower
-                    ' In rotated coordinates X is the page height turned negative. A larger nPreHt
-                    ' places the name's start lower on the page, leaving room for the longest name
-                    ' above the score rows.
-                    pointF = New PointF(0 - nMTop - 100 + nPreHt, nMLeft + 0.5 * nMWidth + nPreWid * (ix + 0) + dOffSet)
+                    ' In rotated coordinates a page height y is X = 160 - y. Each name starts at
+                    ' nDataTop + nPreHt and runs up, so the longest name fits above the score rows.
+                    pointF = New PointF(160 - nDataTop - nPreHt, nMLeft + 0.5 * nMWidth + nPreWid * (ix + 0) + dOffSet)
                     ev.Graphics.DrawString(strTxt, fFont, bBr, pointF, RemLineSort)
                 End If
             Next i
@@ -158,7 +158,7 @@ Partial Friend Class FrmRepert
 
             ix = -1
             For i = nRemStart To nRemEnd
-                If tmpasSort(0, i) <> 0 Then
+                If tmpasSort(0, i) > 0 Then
                     ix = ix + 1
                     If 0.5 * nMWidth + nPreWid * (ix + 0.1) + 8 > nMWidth Then
                         nNewRemStart = i
@@ -192,9 +192,13 @@ Partial Friend Class FrmRepert
                     recNextBit.Width = nPreWid * 0.85
 
                     If bColour Then
-                        DrawBlocks(ev.Graphics, New SolidBrush(fntCol(11)), recNextBit, 0)
+                        Using blockBr As New SolidBrush(fntCol(11))
+                            DrawBlocks(ev.Graphics, blockBr, recNextBit, 0)
+                        End Using
                     Else
-                        DrawBlocks(ev.Graphics, New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent05, Color.Black, Color.White), recNextBit, 0)
+                        Using blockBr As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent05, Color.Black, Color.White)
+                            DrawBlocks(ev.Graphics, blockBr, recNextBit, 0)
+                        End Using
                     End If
 
                     If bColour Then
@@ -213,7 +217,9 @@ Partial Friend Class FrmRepert
                     If nStringWid > recNextBit.Width Then
                         Dim fntTmp1 As Font = New Font(fFont.Name, fFont.Size, fFont.Style)
                         Do Until nStringWid <= recNextBit.Width
-                            fntTmp1 = New Font(fntTmp1.Name, fntTmp1.Size - 1, fntTmp1.Style)
+                            Dim fntPrev As Font = fntTmp1
+                            fntTmp1 = New Font(fntPrev.Name, fntPrev.Size - 1, fntPrev.Style)
+                            fntPrev.Dispose()
                             nStringWid = CSng(ev.Graphics.MeasureString(strTxt, fntTmp1).Width * 1.1)
                         Loop
                         ev.Graphics.DrawString(strTxt, fntTmp1, bBr, recNextBit, RemLineSort)
@@ -235,9 +241,13 @@ Partial Friend Class FrmRepert
                     recNextBit.Width = nPreWid * 0.85
 
                     If bColour Then
-                        DrawBlocks(ev.Graphics, New SolidBrush(fntCol(12)), recNextBit, 0)
+                        Using blockBr As New SolidBrush(fntCol(12))
+                            DrawBlocks(ev.Graphics, blockBr, recNextBit, 0)
+                        End Using
                     Else
-                        DrawBlocks(ev.Graphics, New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent05, Color.Black, Color.White), recNextBit, 0)
+                        Using blockBr As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent05, Color.Black, Color.White)
+                            DrawBlocks(ev.Graphics, blockBr, recNextBit, 0)
+                        End Using
                     End If
 
                     If bColour Then
@@ -250,7 +260,9 @@ Partial Friend Class FrmRepert
                     If nStringWid > recNextBit.Width Then
                         Dim fntTmp1 As Font = New Font(fFont.Name, fFont.Size, fFont.Style)
                         Do Until nStringWid <= recNextBit.Width
-                            fntTmp1 = New Font(fntTmp1.Name, fntTmp1.Size - 1, fntTmp1.Style)
+                            Dim fntPrev As Font = fntTmp1
+                            fntTmp1 = New Font(fntPrev.Name, fntPrev.Size - 1, fntPrev.Style)
+                            fntPrev.Dispose()
                             nStringWid = CSng(ev.Graphics.MeasureString(strTxt, fntTmp1).Width * 1.1)
                         Loop
                         ev.Graphics.DrawString(strTxt, fntTmp1, bBr, recNextBit, RemLineSort)
@@ -271,9 +283,13 @@ Partial Friend Class FrmRepert
                         recNextBit.Width = nPreWid * 0.85
 
                         If bColour Then
-                            DrawBlocks(ev.Graphics, New SolidBrush(fntCol(14)), recNextBit, 0)
+                            Using blockBr As New SolidBrush(fntCol(14))
+                                DrawBlocks(ev.Graphics, blockBr, recNextBit, 0)
+                            End Using
                         Else
-                            DrawBlocks(ev.Graphics, New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent05, Color.Black, Color.White), recNextBit, 0)
+                            Using blockBr As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent05, Color.Black, Color.White)
+                                DrawBlocks(ev.Graphics, blockBr, recNextBit, 0)
+                            End Using
                         End If
 
                         If bColour Then
@@ -295,7 +311,9 @@ Partial Friend Class FrmRepert
                         If nStringWid > recNextBit.Width Then
                             Dim fntTmp1 As Font = New Font(fFont.Name, fFont.Size, fFont.Style)
                             Do Until nStringWid <= recNextBit.Width
-                                fntTmp1 = New Font(fntTmp1.Name, fntTmp1.Size - 1, fntTmp1.Style)
+                                Dim fntPrev As Font = fntTmp1
+                                fntTmp1 = New Font(fntPrev.Name, fntPrev.Size - 1, fntPrev.Style)
+                                fntPrev.Dispose()
                                 nStringWid = CSng(ev.Graphics.MeasureString(strTxt, fntTmp1).Width * 1.1)
                             Loop
                             ev.Graphics.DrawString(strTxt, fntTmp1, bBr, recNextBit, RemLineSort)
@@ -533,7 +551,7 @@ Partial Friend Class FrmRepert
                                         DrawBlocks(ev, bBr, rectDraw, 0)
 
                                         If bShowRubricGridLines Then
-                                            ev.DrawRectangle(New Pen(Color.Black), New Rectangle(nMLeft + fGridFactor * nMWidth, arRct(i).Top, fGridFactor * nMWidth, 0))
+                                            ev.DrawRectangle(Pens.Black, New Rectangle(nMLeft + fGridFactor * nMWidth, arRct(i).Top, fGridFactor * nMWidth, 0))
                                         End If
 
                                         ' A zero or blank grade prints as "-" so empty cells are
