@@ -27,6 +27,7 @@ Partial Friend Class FrmRepert
 		nPrtRectHt = PrtRepFont.Height
 		PrtRepFont = New System.Drawing.Font(PrtRepFont.Name, PrtRepFont.Size - 3, nStyle)
 		c1 = System.Drawing.Color.Black
+		c2 = System.Drawing.Color.Black
 		wrap = -1
 		t = New System.Text.StringBuilder
 		For J = nStart To nEnd
@@ -87,13 +88,14 @@ Partial Friend Class FrmRepert
 								If J <= aBnRubSelect.GetUpperBound(0) Then
 									If aBnRubSelect(J) = True Then
 										recHot = New RectangleF(arRct(J).Left, arRct(J).Top + PrtRepFont.Height, arRct(J).Width, arRct(J).Height)
+										If Not IsNothing(p) Then p.Dispose()
 										p = New Drawing2D.LinearGradientBrush(recHot, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
 										ev.Graphics.FillRectangle(p, recHot)
 									Else
-										ev.Graphics.DrawLine(New Pen(c2), -1, arRct(J).Top, CSng(PicSymp.Width * 1.1), arRct(J).Right)
+										ev.Graphics.DrawLine(New Pen(c2), -1, arRct(J).Top, CSng(PicSymp.Width * 1.1), arRct(J).Top)
 									End If
 								Else
-									ev.Graphics.DrawLine(New Pen(c2), -1, arRct(J).Top, CSng(PicSymp.Width * 1.1), arRct(J).Right)
+									ev.Graphics.DrawLine(New Pen(c2), -1, arRct(J).Top, CSng(PicSymp.Width * 1.1), arRct(J).Top)
 								End If
 							End If
 						End If
@@ -324,7 +326,9 @@ Partial Friend Class FrmRepert
 		nRemWid = 0
 		For i = 0 To assort.GetUpperBound(0)
 			If assort(i).Val0 > 0 Then
-				sMeasure = CreateGraphics.MeasureString(repsort(0, assort(i).Val1), fFont).Width
+				Using g As Graphics = CreateGraphics()
+					sMeasure = g.MeasureString(repsort(0, assort(i).Val1), fFont).Width
+				End Using
 				If sMeasure > nRemHt Then nRemHt = sMeasure
 			End If
 		Next i
