@@ -125,7 +125,9 @@ Partial Friend Class FrmRepert
         Dim fntRemPopup(3) As Font
         Try
             rpRemPopup = New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
-            e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 1), rpRemPopup)
+            Using pOutline As New Pen(Color.DarkSlateGray, 1)
+                e.Graphics.DrawRectangle(pOutline, rpRemPopup)
+            End Using
             ' DataView.Find searches on the Sort column, so this must be set before dvAuth.Find
             ' below.
             dvAuth.Sort = "Author Number"
@@ -153,7 +155,9 @@ Partial Friend Class FrmRepert
                     .Y = 0
                     .Height = PicRemPopup.Height
                 End With
-                e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 2), rpRemPopup)
+                Using pFrame As New Pen(Color.DarkSlateGray, 2)
+                    e.Graphics.DrawRectangle(pFrame, rpRemPopup)
+                End Using
                 rpRemPopup.Height = fFont.Height
                 sh = e.Graphics.MeasureString(sender.tag, fFont)
                 rfRemPopup.X = 0
@@ -315,7 +319,6 @@ Partial Friend Class FrmRepert
                 If s.Length > 0 Then
                     ptOff = GetPrintLimit(s, fFont, rfRemPopup, e.Graphics)
                 End If
-                If s.Length > 0 Then rfRemPopup.Y += ptOff.Y
                 If rfRemPopup.Height = 0 Then rfRemPopup.Height = fFont.Height
                 e.Graphics.DrawString(s, fFont, bBr, rfRemPopup)
                 If s.Length > 0 Then rfRemPopup.Y += ptOff.Y
@@ -387,7 +390,9 @@ Partial Friend Class FrmRepert
             .Y = 0
             .Height = sender.Height - 2
         End With
-        e.Graphics.DrawRectangle(New Pen(Color.DarkSlateGray, 2), rpTitle)
+        Using pTitle As New Pen(Color.DarkSlateGray, 2)
+            e.Graphics.DrawRectangle(pTitle, rpTitle)
+        End Using
         With rH
             .X = 0
             .Width = sender.Width - 2
@@ -399,7 +404,9 @@ Partial Friend Class FrmRepert
         If nPopupValue = 1 Then
             e.Graphics.DrawString(PicRemPopup.Tag.Split("|")(0), fFont, bBr, rH)
         ElseIf nPopupValue = -1 Then
-            e.Graphics.DrawString(GetLocalString("Translation"), New Font(fFont.Name, fFont.Size, FontStyle.Bold), bBr, rH)
+            Using fBold As New Font(fFont.Name, fFont.Size, FontStyle.Bold)
+                e.Graphics.DrawString(GetLocalString("Translation"), fBold, bBr, rH)
+            End Using
         End If
     End Sub
 
@@ -423,7 +430,9 @@ Partial Friend Class FrmRepert
                             ' PicRemPopup_Paint draws part 1, so the separator must not occur
                             ' inside the rubric.
                             PicRemPopup.Tag = ClipSymp(clipindex, h.nMkr).strRubric
-                            PnlRPUTitle.Height = PnlRPUTitle.CreateGraphics.MeasureString(PicRemPopup.Tag, fFont, CInt(PicSymp.Width / 2)).Height + 2
+                            Using gTitle As Graphics = PnlRPUTitle.CreateGraphics
+                                PnlRPUTitle.Height = gTitle.MeasureString(PicRemPopup.Tag, fFont, CInt(PicSymp.Width / 2)).Height + 2
+                            End Using
                             If PnlRPUTitle.Height < fFont.Height Then PnlRPUTitle.Height = fFont.Height + 2
                             OledbCommand1 = New System.Data.OleDb.OleDbCommand("SELECT * FROM Remedies WHERE Abbreviation=?;", OledbConnection1)
                             ' OleDb binds the ? placeholder by position, so the parameter name is
