@@ -344,12 +344,14 @@ Partial Friend Class FrmRepert
         ' among the entries with Val0 > 0.
         If nRemHt = 0 Then
             SetColorFont(13, False, False, False)
-            For i = 0 To assort.GetUpperBound(0)
-                If assort(i).Val0 > 0 Then
-                    j = Me.CreateGraphics().MeasureString(repsort(0, assort(i).Val1), fFont).Width
-                    If j > nRemHt Then nRemHt = j
-                End If
-            Next i
+            Using gr As Graphics = Me.CreateGraphics()
+                For i = 0 To assort.GetUpperBound(0)
+                    If assort(i).Val0 > 0 Then
+                        j = gr.MeasureString(repsort(0, assort(i).Val1), fFont).Width
+                        If j > nRemHt Then nRemHt = j
+                    End If
+                Next i
+            End Using
             ' Example: a widest name of 110 gives 60, and the cap is 70. In block modes 0 and 1
             ' with a block height of 20, 60 becomes 20 + 40 * 0.25 = 30. Any value below 22 is
             ' raised to 22.
@@ -372,6 +374,7 @@ Partial Friend Class FrmRepert
                 Panel1.Width = repWidth
             Else
                 repWidth = Me.Width / 4
+                Panel1.Width = repWidth
             End If
         End If
 
@@ -405,6 +408,7 @@ Partial Friend Class FrmRepert
         For i = 0 To ClipSymp.GetUpperBound(1)
             If SympWd < g.MeasureString(ClipSymp(clipindex, i).strRubric, fFont).Width Then SympWd = g.MeasureString(ClipSymp(clipindex, i).strRubric, fFont).Width
         Next
+        g.Dispose()
         ' A scrollbar's highest reachable value is Maximum - LargeChange + 1, so adding
         ' LargeChange lets the widest rubric scroll fully into view.
         HsbSymp.Maximum = SympWd + HsbSymp.LargeChange
