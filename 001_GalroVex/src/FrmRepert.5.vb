@@ -354,9 +354,9 @@ Partial Friend Class FrmRepert
                                 End Try
                                 If XRefForm.bCombined Then 'combine link has been selected
 
-                                    ' Rows after i move up one place, which overwrites row i in
-                                    ' this clip. When the loop ends, j - 1 is the last row.
-                                    For j = i + 1 To ClipData.GetUpperBound(1)
+                                    ' Rows after the rubric's row move up one place, which overwrites
+                                    ' that row in this clip. When the loop ends, j - 1 is the last row.
+                                    For j = asRepList(i).nIndex + 1 To ClipData.GetUpperBound(1)
                                         ClipData(clipindex, j - 1) = ClipData(clipindex, j)
                                         ClipSymp(clipindex, j - 1) = ClipSymp(clipindex, j)
                                     Next
@@ -509,6 +509,8 @@ Partial Friend Class FrmRepert
         Catch exc As Exception
             MsgBox(exc.Message & " in fR.Rubric Show link")
 
+        Finally
+            XRefForm.Dispose()
         End Try
 
 
@@ -590,7 +592,9 @@ Partial Friend Class FrmRepert
                     For k = 0 To aBnRubSelect.GetUpperBound(0)
                         If aBnRubSelect(k) And k <= ClipSymp.GetUpperBound(1) Then
                             With TxtDrag
-                                .SetBounds(eventArgs.X, Y, 1.5 * Me.CreateGraphics.MeasureString(ClipSymp(clipindex, k).strRubric.Trim, fFont).Width, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
+                                Using g As System.Drawing.Graphics = Me.CreateGraphics
+                                    .SetBounds(eventArgs.X, Y, 1.5 * g.MeasureString(ClipSymp(clipindex, k).strRubric.Trim, fFont).Width, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
+                                End Using
                                 .Text = CStr(k)
                                 .Tag = CStr(clipindex)
                                 ' Both panels accept drops only while a drag is running.
@@ -651,10 +655,10 @@ Partial Friend Class FrmRepert
     Private Sub TmrXRef_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TmrXRef.Tick
 
         ' Replays a click at the last hover point. The dialog opens only if Cursor.Current is
-        ' still Hand. The timer is switched off only after the handler returns, which comes after
-        ' any dialog it opened is closed.
-        PicSymp_MouseDown(PicSymp, New System.Windows.Forms.MouseEventArgs(MouseButtons.Left, 0, mseX, mseY, 0))
+        ' still Hand. The timer is switched off before the click is replayed, so it does not
+        ' tick while any dialog it opens is shown.
         TmrXRef.Enabled = False
+        PicSymp_MouseDown(PicSymp, New System.Windows.Forms.MouseEventArgs(MouseButtons.Left, 0, mseX, mseY, 0))
     End Sub
 
 End Class
