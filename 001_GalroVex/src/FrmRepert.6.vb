@@ -359,6 +359,8 @@ Partial Friend Class FrmRepert
         dv2 = dv1
         If dv2.Count > 0 Then ClipData(clipindex, nFrom).Book = dv2(0)("Book Name")
 
+        OledbDataAdapter1.Dispose()
+        OledbCommand1.Dispose()
         OledbCommand1 = New System.Data.OleDb.OleDbCommand("SELECT * FROM Chapters", OledbConnection1)
         dt = New DataTable
         OledbDataAdapter1 = New System.Data.OleDb.OleDbDataAdapter(OledbCommand1)
@@ -370,6 +372,9 @@ Partial Friend Class FrmRepert
         dv2 = dv1
 
         If dv2.Count > 0 Then ClipData(clipindex, nFrom).Chapter = dv2(0)("Chapter Name")
+
+        OledbDataAdapter1.Dispose()
+        OledbCommand1.Dispose()
 
         'assign remedies to new records
 
