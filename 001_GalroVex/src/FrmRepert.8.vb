@@ -140,6 +140,7 @@ Partial Friend Class FrmRepert
         Dim sLDraw As String
         Dim sfCenter As New StringFormat
         Dim sfVCentre As StringFormat
+        Dim ftNum As Font
         Dim n As Single
         Dim nMinRemHt As Single
         Const nMaxRemWid As Short = 170 'to give 7 rems in 2 scrollbar positions 2 spare
@@ -161,7 +162,7 @@ Partial Friend Class FrmRepert
             nMinRemHt = 90 'minimum vertical size of remedy rows incl blocks
             For intRowCount = 0 To assort.GetUpperBound(0)
                 If assort(intRowCount).Val0 > 0 Then 'Have a grade so count rem names up to bBgShow
-                    nLen = Me.CreateGraphics.MeasureString(repsort(0, assort(intRowCount).Val1), fFont).Width
+                    nLen = e.Graphics.MeasureString(repsort(0, assort(intRowCount).Val1), fFont).Width
                     If nLen > nRemHt Then nRemHt = nLen
                 End If
             Next
@@ -204,8 +205,9 @@ Partial Friend Class FrmRepert
                         rct.Y = 0
                         rct.Width = nRemWid * 0.9
                         rct.Height = nMinRemHt + 66
-                        Dim lgbrush As New Drawing2D.LinearGradientBrush(rct, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
-                        e.Graphics.FillRectangle(lgbrush, rct) ' outline each for a spacing minus the outline
+                        Using lgbrush As New Drawing2D.LinearGradientBrush(rct, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
+                            e.Graphics.FillRectangle(lgbrush, rct) ' outline each for a spacing minus the outline
+                        End Using
                     End If
                     ' The loop stops once a column starts beyond the panel's right edge. A column
                     ' only partly inside is still drawn.
@@ -273,7 +275,9 @@ Partial Friend Class FrmRepert
                 nWidth = e.Graphics.MeasureString(sLDraw, ftmp).Width
                 If nWidth > nRemWid Then
                     While nWidth > nRemWid
-                        ftmp = New Font(ftmp.Name, ftmp.Size - 1, ftmp.Style)
+                        Dim ftOld As Font = ftmp
+                        ftmp = New Font(ftOld.Name, ftOld.Size - 1, ftOld.Style)
+                        ftOld.Dispose()
                         nWidth = e.Graphics.MeasureString(sLDraw, ftmp).Width
                     End While
                 End If
@@ -281,7 +285,9 @@ Partial Friend Class FrmRepert
                 nWidth = e.Graphics.MeasureString(sLDraw, ftmp).Width
                 If nWidth > nRemWid Then
                     While nWidth > nRemWid
-                        ftmp = New Font(ftmp.Name, ftmp.Size - 1, ftmp.Style)
+                        Dim ftOld As Font = ftmp
+                        ftmp = New Font(ftOld.Name, ftOld.Size - 1, ftOld.Style)
+                        ftOld.Dispose()
                         nWidth = e.Graphics.MeasureString(sLDraw, ftmp).Width
                     End While
                 End If
@@ -293,7 +299,9 @@ Partial Friend Class FrmRepert
                     nWidth = e.Graphics.MeasureString(sLDraw, ftmp).Width
                     If nWidth > nRemWid Then
                         While nWidth > nRemWid
-                            ftmp = New Font(ftmp.Name, ftmp.Size - 1, ftmp.Style)
+                            Dim ftOld As Font = ftmp
+                            ftmp = New Font(ftOld.Name, ftOld.Size - 1, ftOld.Style)
+                            ftOld.Dispose()
                             nWidth = e.Graphics.MeasureString(sLDraw, ftmp).Width
                         End While
                     End If
@@ -307,9 +315,11 @@ Partial Friend Class FrmRepert
             sfVCentre.LineAlignment = StringAlignment.Far
             sfVCentre.Alignment = StringAlignment.Center
             ' Numbers are drawn 1 point smaller than the values, and no taller than 24 pixels.
-            Dim ftNum As New Font(ftmp.Name, ftmp.Size - 1)
+            ftNum = New Font(ftmp.Name, ftmp.Size - 1)
             Do While ftNum.Height > 24
-                ftNum = New Font(ftNum.Name, ftNum.Size - 1)
+                Dim ftNumOld As Font = ftNum
+                ftNum = New Font(ftNumOld.Name, ftNumOld.Size - 1)
+                ftNumOld.Dispose()
             Loop
             For intRowCount = 0 To assort.GetUpperBound(0)
                 ' This loop counts any non-zero grade, while the name loop counts only positive
@@ -412,6 +422,9 @@ Partial Friend Class FrmRepert
         Catch
         Finally
             If Not IsNothing(sfCenter) Then sfCenter.Dispose()
+            If Not IsNothing(sfVCentre) Then sfVCentre.Dispose()
+            If Not IsNothing(ftNum) Then ftNum.Dispose()
+            If Not IsNothing(ftmp) AndAlso ftmp IsNot fFont Then ftmp.Dispose()
         End Try
     End Sub
 #End Region
