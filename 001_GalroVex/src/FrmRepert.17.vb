@@ -602,7 +602,7 @@ Partial Friend Class FrmRepert
                                         End If
 
                                     Else
-                                        oGrfxBm.DrawRectangle(New Pen(CSymbol(0)), New Rectangle(-1, nLineHt * (i + 0.05) - k + nCenHt, nCenWidth, nLineHt * 0.85))
+                                        oGrfxBm.DrawRectangle(New Pen(CSymbol(0)), New Rectangle(-1, nLineHt * (j + 0.05) - k + nCenHt, nCenWidth, nLineHt * 0.85))
                                     End If
 
                                 Else

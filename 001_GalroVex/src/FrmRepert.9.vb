@@ -112,6 +112,7 @@ Partial Class FrmRepert
                                         pdfSize.Height = nStatic
                                         verticalGradientBrush = New Drawing2D.LinearGradientBrush(pdfSize, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
                                         e.Graphics.FillRectangle(verticalGradientBrush, pdfSize)
+                                        verticalGradientBrush.Dispose()
                                     End If
                                 End If
                             Else
@@ -120,18 +121,19 @@ Partial Class FrmRepert
                                         pdfSize = New RectangleF(0, nStatic * nSub - nZ, PicSymp.Width * 1.1, nStatic)
                                         verticalGradientBrush = New Drawing2D.LinearGradientBrush(pdfSize, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
                                         e.Graphics.FillRectangle(verticalGradientBrush, pdfSize)
+                                        verticalGradientBrush.Dispose()
                                     Else
-                                        e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nIdx + 0.92) - nZ), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nIdx + 0.92) - nZ))
+                                        e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nSub + 0.92) - nZ), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nSub + 0.92) - nZ))
                                     End If
                                 Else
-                                    e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nIdx + 0.92) - nZ), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nIdx + 0.92) - nZ))
+                                    e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nSub + 0.92) - nZ), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nSub + 0.92) - nZ))
                                 End If
                             End If
 
                             e.Graphics.DrawString(sTemp.ToString, fFont, bBr, 0 - nPntr, nStatic * (nSub + 0.05) - nZ)
                             If nIdx < asRepXRefData.GetLength(0) Then
                                 If asRepXRefData(nIdx).nEntries > 0 Then
-                                    DrawRubCrossRef(e.Graphics, e.Graphics.MeasureString(sTemp.ToString, fFont).Width - nPntr, CInt(nStatic * (nIdx - 0.05) - nZ), nStatic * 0.7)
+                                    DrawRubCrossRef(e.Graphics, e.Graphics.MeasureString(sTemp.ToString, fFont).Width - nPntr, CInt(nStatic * (nSub - 0.05) - nZ), nStatic * 0.7)
                                 End If
                             End If
                             ' asRepList holds one entry per drawn row. rPosn is the
@@ -151,7 +153,7 @@ Partial Class FrmRepert
                             asRepList(nRepIdx).nIndex = nIdx
                             With asRepList(nRepIdx).rPosn
                                 .X = e.Graphics.MeasureString(sTemp.ToString, fFont).Width - nPntr
-                                .Y = nStatic * (nIdx - 0.05) - nZ
+                                .Y = nStatic * (nSub - 0.05) - nZ
                                 .Height = CInt(nStatic * 0.85)
                                 .Width = CInt(nStatic * 0.85)
                             End With
@@ -175,11 +177,12 @@ Partial Class FrmRepert
                                                 pdfSize = New RectangleF(0, nStatic * nSub - nZ, PicSymp.Width * 1.1, nStatic + 1)
                                                 verticalGradientBrush = New Drawing2D.LinearGradientBrush(pdfSize, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
                                                 e.Graphics.FillRectangle(verticalGradientBrush, pdfSize)
+                                                verticalGradientBrush.Dispose()
                                             Else
-                                                e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nIdx + 0.92) - nZ + 1), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nIdx + 0.92) - nZ + 1))
+                                                e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nSub + 0.92) - nZ + 1), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nSub + 0.92) - nZ + 1))
                                             End If
                                         Else
-                                            e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nIdx + 0.92) - nZ + 1), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nIdx + 0.92) - nZ + 1))
+                                            e.Graphics.DrawLine(New Pen(fillColour), -1, CSng(nStatic * (nSub + 0.92) - nZ + 1), CSng(PicSymp.Width * 1.1), CSng(nStatic * (nSub + 0.92) - nZ + 1))
                                         End If
                                     End If
                                 End If
@@ -325,7 +328,7 @@ Partial Class FrmRepert
                     ' further right.
                     If nRemWid * (nColIdx - nLeftXPos) > (PicData.Width) Then
                         Exit For
-                    ElseIf nRemWid * (nRowIdx - nLeftXPos) < 0 Then
+                    ElseIf nRemWid * (nColIdx - nLeftXPos) < 0 Then
                     Else
                         'Following are the integers for following remedy indicaton choices
                         'loops will execute only when remdy indications become visible
@@ -341,6 +344,7 @@ Partial Class FrmRepert
                             pdfSize.Height = PicRem.Height * 6
                             Dim verticalGradientBrush As New Drawing2D.LinearGradientBrush(pdfSize, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
                             e.Graphics.FillRectangle(verticalGradientBrush, pdfSize)
+                            verticalGradientBrush.Dispose()
                         End If
                         ' Row 0 of repsort holds the remedy name and rows 1 upward hold grades per
                         ' rubric, so nIdx - 1 is the ClipSymp index. The column is
@@ -363,6 +367,7 @@ Partial Class FrmRepert
                                             pdfSize.Height = (fFontHt + 2)
                                             Dim verticalGradientBrush As New Drawing2D.LinearGradientBrush(pdfSize, cForeColorLeft, cForeColorRight, Drawing2D.LinearGradientMode.Vertical)
                                             e.Graphics.FillRectangle(verticalGradientBrush, pdfSize)
+                                            verticalGradientBrush.Dispose()
                                         End If
                                         sTemp = repsort(nIdx, assort(nRowIdx).Val1)
                                         ' Grades up to 7 choose their colour by absolute value.
@@ -440,12 +445,15 @@ Partial Class FrmRepert
                                                             If pdfSize.Width < e.Graphics.MeasureString(sTemp, fPol).Width Then
                                                                 pdfSize.X += (pdfSize.Width - e.Graphics.MeasureString(sTemp, fPol).Width) / 2
                                                                 Dim nFntDec As Integer = 1
-                                                                Do While e.Graphics.MeasureString(sTemp, New Font(fPol.Name, fPol.Size - nFntDec)).Width > pdfSize.Width
+                                                                Dim fFit As New Font(fPol.Name, fPol.Size - nFntDec)
+                                                                Do While e.Graphics.MeasureString(sTemp, fFit).Width > pdfSize.Width AndAlso fPol.Size - nFntDec > 1
                                                                     nFntDec += 1
+                                                                    fFit.Dispose()
+                                                                    fFit = New Font(fPol.Name, fPol.Size - nFntDec)
                                                                 Loop
                                                                 pdfSize.Width = e.Graphics.MeasureString(sTemp, fPol).Width
-                                                                e.Graphics.DrawString(sTemp, New Font(fPol.Name, fPol.Size -
-                                                                      nFntDec), New SolidBrush(Color.Black), pdfSize, pdfStrFmt)
+                                                                e.Graphics.DrawString(sTemp, fFit, New SolidBrush(Color.Black), pdfSize, pdfStrFmt)
+                                                                fFit.Dispose()
                                                             Else
                                                                 e.Graphics.DrawString(sTemp, fPol, New SolidBrush(Color.Black), pdfSize, pdfStrFmt)
                                                             End If
