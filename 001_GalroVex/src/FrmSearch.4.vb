@@ -249,6 +249,8 @@ Partial Friend Class FrmSearch
                 ChkRxFamilies.CheckState = CheckState.Unchecked
                 ChkKingdoms.CheckState = CheckState.Unchecked
                 ChkFamilies.CheckState = CheckState.Unchecked
+                ChkRxState.CheckState = CheckState.Unchecked
+                ChkRxMiasm.CheckState = CheckState.Unchecked
                 TvRxSelect.Nodes.Clear() 'empty treeviews
                 TvSelThemes.Nodes.Clear()
                 LstSelect.Nodes.Clear()
@@ -282,7 +284,8 @@ Partial Friend Class FrmSearch
                         ' same.
                         Dim lWordCount As Long = CheckForRepSearchWordCount(1000000)
                         If lWordCount > 1000000 Then
-                            With New FrmMessage
+                            Using msgForm As New FrmMessage
+                            With msgForm
                                 .CheckBox1.Visible = False
                                 .Button1.SetBounds(40, 112, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
                                 .Button2.SetBounds(120, 112, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
@@ -302,6 +305,7 @@ Partial Friend Class FrmSearch
                                         Exit Sub
                                 End Select
                             End With
+                            End Using
                         End If
 
                         ' SplitTextforOr takes no text and is called after WordExtract on the
@@ -322,7 +326,8 @@ Partial Friend Class FrmSearch
                     If bRepStemMM And Not bDoNotShowAgain Then
                         wordCount = CheckForSearchWordCount
                         If wordCount > 20 Then
-                            With New FrmMessage
+                            Using msgForm As New FrmMessage
+                            With msgForm
                                 .CheckBox1.Visible = True
                                 .Button1.SetBounds(72, 112, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
                                 .Button2.SetBounds(168, 112, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
@@ -334,6 +339,7 @@ Partial Friend Class FrmSearch
                                 ' continues the search.
                                 If .ShowDialog() = Windows.Forms.DialogResult.No Then Exit Sub
                             End With
+                            End Using
                         End If
                     End If
                     ' The primary MM index is loaded once. bLoadMMIndex keeps later searches from
@@ -483,8 +489,11 @@ Partial Friend Class FrmSearch
             If TvThemes.Visible Then 'if in theme searching
                 strSearch = strSearch & Chr(KeyCode)
                 KeyCode = 0
-                index = TvThemes.Nodes.IndexOf(New System.Windows.Forms.TreeNode(strSearch))
-                If index >= 1 And index <= TvThemes.GetNodeCount(False) - 1 Then
+                index = -1
+                For i As Integer = 0 To TvThemes.Nodes.Count - 1
+                    If TvThemes.Nodes(i).Text Like strSearch & "*" Then index = i : Exit For
+                Next
+                If index >= 0 And index <= TvThemes.GetNodeCount(False) - 1 Then
                     TvThemes.SelectedNode = TvThemes.Nodes(index)
                 End If
                 ' Tmrsearch is re-enabled on each key typed into the theme search.
