@@ -219,7 +219,7 @@ Partial Friend Class FrmSearch
     Private Sub TvRemedy_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TvRemedy.DragDrop
         Dim ctr As Control
         Dim nx, ny As Single
-        ctr = CType(e.Data, Control)
+        ctr = CType(e.Data.GetData(GetType(Label)), Control)
         nx = CType(e.X, Single)
         ny = CType(e.Y, Single)
         If ctr.Name = LblDrag.Name And (LblDrag.Parent.ToString = FraRemedy.Text) Then
@@ -447,6 +447,7 @@ Partial Friend Class FrmSearch
 
     Private Sub OptStemming_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptStemming.CheckedChanged
         If eventSender.Checked Then
+            bRepStem = OptStemming.Checked
             bRepWW = Not bRepStem
         End If
     End Sub
