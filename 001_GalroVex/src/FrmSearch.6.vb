@@ -156,6 +156,7 @@ Partial Friend Class FrmSearch
 
                         End If
 
+                        grh.Dispose()
 
                     End With
 
@@ -182,14 +183,14 @@ Partial Friend Class FrmSearch
 			' returns 0. The length check prevents that.
 			If ModLocal.GetLocalString("by book").Length > 0 Then 
 				If Not eventSender.Text.ToLower.IndexOf(ModLocal.GetLocalString("by book").ToLower) < 0 Then 
-					eventSender.Text = eventSender.Text.Replace(ModLocal.GetLocalString("by book"), "").TrimEnd
+					eventSender.Text = VB.Replace(eventSender.Text, ModLocal.GetLocalString("by book"), "", , , VB.CompareMethod.Text).TrimEnd
 					Me.RadDispRepBook.Checked = True
 				End If
 			End If
 			
 			If ModLocal.GetLocalString("by all").Length > 0 Then 
 				If Not eventSender.Text.ToLower.IndexOf(ModLocal.GetLocalString("by all").ToLower) < 0 Then 
-					eventSender.Text = eventSender.Text.Replace(ModLocal.GetLocalString("by all"), "")
+					eventSender.Text = VB.Replace(eventSender.Text, ModLocal.GetLocalString("by all"), "", , , VB.CompareMethod.Text)
 					Me.RadDispRepAll.Checked = True
 				End If
 			End If
@@ -235,14 +236,14 @@ Partial Friend Class FrmSearch
 			
 			If ModLocal.GetLocalString("by remedy").Length > 0 Then 
 				If Not eventSender.Text.ToLower.IndexOf(ModLocal.GetLocalString("by remedy").ToLower) < 0 Then 
-					eventSender.Text = eventSender.Text.Replace(ModLocal.GetLocalString("by remedy"), " ")
+					eventSender.Text = VB.Replace(eventSender.Text, ModLocal.GetLocalString("by remedy"), " ", , , VB.CompareMethod.Text)
 					Me.RbDisplayRemedy.Checked = True
 				End If
 			End If
 			
 			If ModLocal.GetLocalString("by book").Length > 0 Then 
 				If Not eventSender.Text.ToLower.IndexOf(ModLocal.GetLocalString("by book").ToLower) < 0 Then 
-					eventSender.Text = eventSender.Text.Replace(ModLocal.GetLocalString("by book"), " ")
+					eventSender.Text = VB.Replace(eventSender.Text, ModLocal.GetLocalString("by book"), " ", , , VB.CompareMethod.Text)
 					Me.RbDisplayBook.Checked = True
 				End If
 			End If
@@ -576,7 +577,7 @@ Partial Friend Class FrmSearch
                     k = MyDataView.Count + g_asBook.Count
                     For iCounter = 0 To MyDataView.Count - 1
                         If SearchRtbMM(MyDataView.Item(iCounter)) = True Then
-                            goo = CBool(asMMSrchExcl.IndexOf(MyDataView.Item(iCounter)("matmedfileprefix")) > -1)
+                            goo = CBool(asMMSrchExcl.IndexOf(MyDataView.Item(iCounter)("Book Name")) > -1)
                             ' Books listed in asMMSrchExcl, or with a blank matmedfileprefix, are
                             ' left out.
                             If goo = False And Len(NulltoBlank(MyDataView.Item(iCounter)("matmedfileprefix"))) > 0 Then
@@ -635,7 +636,7 @@ Partial Friend Class FrmSearch
             If Me.TreKing.SelectedNode.Tag = "Fam" Or Me.TreKing.SelectedNode.Tag = "King" Then Exit Sub
 
             .Enabled = True
-            For i = 0 To .GetNodeCount(False) - 1
+            For i = .GetNodeCount(False) - 1 To 0 Step -1
                 ' A node with the same text ends the drop, so no duplicate is added. A node with
                 ' the same tag is removed and replaced.
                 If CStr(Me.TvKingdoms.Nodes(i).Text) = CStr(Me.TreKing.SelectedNode.Text) Then Exit Sub
@@ -656,9 +657,9 @@ Partial Friend Class FrmSearch
                               ByVal e As System.Windows.Forms.DragEventArgs) _
                               Handles TreRem.DragDrop
 
-        ' LstSelect's node is removed only when LblDrag's parent string matches LstSelect.Text.
+        ' LstSelect's node is removed only when LblDrag's parent text matches LstSelect.Text.
         ' Both branches end the drag with DragDropEffects.None.
-        If Me.LblDrag.Parent.ToString = Me.LstSelect.Text Then
+        If Me.LblDrag.Parent.Text = Me.LstSelect.Text Then
             Me.LstSelect.Nodes.Remove(Me.LstSelect.SelectedNode)
             Me.LblDrag.DoDragDrop(Nothing, DragDropEffects.None)
         Else
@@ -680,7 +681,7 @@ Partial Friend Class FrmSearch
             If Me.TreRx.SelectedNode.Tag = "Fam" Or Me.TreRx.SelectedNode.Tag = "King" Then Exit Sub
 
             .Enabled = True
-            For i = 0 To .GetNodeCount(False) - 1
+            For i = .GetNodeCount(False) - 1 To 0 Step -1
                 If CStr(Me.TvRxSelect.Nodes(i).Text) = CStr(Me.TreRx.SelectedNode.Text) Then Exit Sub
                 If Me.TvRxSelect.Nodes(i).Tag = Me.TreRx.SelectedNode.Tag Then
                     .Nodes.RemoveAt(i)
