@@ -192,7 +192,7 @@ Partial Friend Class FrmSearch
 							Try
 								' Walks forward through the sorted index from the first partial
 								' hit for as long as entries keep starting with the typed word.
-								While sIndWord.ToLower.IndexOf(sIndividualWords(k).ToLower) >= 0 Or CStr(aAthIndex.Item(i)).ToLower.IndexOf(sIndividualWords(k).ToLower) = 0
+								While sIndWord.ToLower.IndexOf(sIndividualWords(k).ToLower) = 0 Or CStr(aAthIndex.Item(i)).ToLower.IndexOf(sIndividualWords(k).ToLower) = 0
 									
 									'search through each index file from the collection
 									For j = -1 To nFileCount - 1
@@ -202,6 +202,7 @@ Partial Friend Class FrmSearch
 											' counted, so this exit fires only once earlier lines
 											' already exceed nMax.
 											If nTotalCount > nMax Then
+												AthFreeSearchResult()
 												Return nTotalCount
 											End If
 											
@@ -214,6 +215,7 @@ Partial Friend Class FrmSearch
 										If AthSetCurrentIndexFile32(j) = True Then
 											If AthSearchIndex32(CStr(aAthIndex.Item(i)).ToLower, True) > 0 Then nCount(k) += 1
 											If nTotalCount > nMax Then
+												AthFreeSearchResult32()
 												Return nTotalCount
 											End If
 											
@@ -499,7 +501,7 @@ Partial Friend Class FrmSearch
                 ' front of it. The longest alternative's last word is never copied.
                 If arr.GetUpperBound(0) < arr2.GetUpperBound(0) Then
                     'pad start of string with shorter strings out with larger strings
-                    For j = 0 To arr2.GetUpperBound(0) - 1
+                    For j = arr2.GetUpperBound(0) - arr.GetUpperBound(0) - 1 To 0 Step -1
                         sArr(i) = arr2(j) & " " & sArr(i)
                     Next
 
@@ -555,7 +557,7 @@ Partial Friend Class FrmSearch
 			aThemes.Clear()
 			
 			If File.Exists(sAppPath & "Themes.dta") Then
-				Dim fsThemes As New FileStream(sAppPath & "Themes.dta", FileMode.Open)
+				Dim fsThemes As New FileStream(sAppPath & "Themes.dta", FileMode.Open, FileAccess.Read)
 				Dim brThemes As New BinaryReader(fsThemes, fEncU) ' sets binary writer to encryption format
 
 				Do While brThemes.BaseStream.Position < brThemes.BaseStream.Length
@@ -575,7 +577,7 @@ Partial Friend Class FrmSearch
 				brThemes.Close()
 				fsThemes.Close()
 			ElseIf File.Exists(sAppPath & "Themes.dat") Then
-				Dim fsThemes As New System.IO.FileStream(sAppPath & "Themes.dat", FileMode.Open)
+				Dim fsThemes As New System.IO.FileStream(sAppPath & "Themes.dat", FileMode.Open, FileAccess.Read)
 				Dim brThemes As New System.IO.BinaryReader(fsThemes, fEncA) ' sets binary writer to encryption format
 
 				Do While brThemes.BaseStream.Position < brThemes.BaseStream.Length
@@ -629,8 +631,8 @@ Partial Friend Class FrmSearch
 							For i = VScrollBar1.Value To aAthIndex.Count - 1
 								If Not IsNothing(CStr(aAthIndex(i))) Then
 									If i = nIndex Then
-										e.Graphics.FillRectangle(New SolidBrush(Color.Blue), 0, y, e.Graphics.MeasureString(CStr(aAthIndex(i)), LstIndex.Font).Width, LstIndex.Font.Height)
-										e.Graphics.DrawString(CStr(aAthIndex(i)), LstIndex.Font, New SolidBrush(Color.White), 0, y)
+										e.Graphics.FillRectangle(Brushes.Blue, 0, y, e.Graphics.MeasureString(CStr(aAthIndex(i)), LstIndex.Font).Width, LstIndex.Font.Height)
+										e.Graphics.DrawString(CStr(aAthIndex(i)), LstIndex.Font, Brushes.White, 0, y)
 									Else
 										e.Graphics.DrawString(CStr(aAthIndex(i)), LstIndex.Font, bBlack, 0, y)
 									End If
@@ -651,8 +653,8 @@ Partial Friend Class FrmSearch
 							For i = VScrollBar1.Value To aMMIndex.Count - 1
 								If Not IsNothing(CStr(aMMIndex(i))) Then
 									If i = nIndex Then
-										e.Graphics.FillRectangle(New SolidBrush(Color.Blue), 0, y, e.Graphics.MeasureString(CStr(aMMIndex(i)), LstIndex.Font).Width, LstIndex.Font.Height)
-										e.Graphics.DrawString(CStr(aMMIndex(i)), LstIndex.Font, New SolidBrush(Color.White), 0, y)
+										e.Graphics.FillRectangle(Brushes.Blue, 0, y, e.Graphics.MeasureString(CStr(aMMIndex(i)), LstIndex.Font).Width, LstIndex.Font.Height)
+										e.Graphics.DrawString(CStr(aMMIndex(i)), LstIndex.Font, Brushes.White, 0, y)
 									Else
 										e.Graphics.DrawString(CStr(aMMIndex(i)), LstIndex.Font, bBlack, 0, y)
 									End If
@@ -731,9 +733,9 @@ Partial Friend Class FrmSearch
 						LogData("BinSrch")
 				End Select
 			Else
-				' An entry shorter than the prefix cannot match, so the low bound only moves past
-				' it by one.
-				nLow = nLow + 1
+				' An entry shorter than the prefix cannot match, so the search moves to the side
+				' of it where matching entries sort.
+				If String.Compare(CStr(aList.Item(nMid)), sValue, True) < 0 Then nLow = nMid + 1 Else nHigh = nMid - 1
 			End If
 		Loop 
 		
