@@ -83,8 +83,10 @@ Public Class FrmSubClass
                 If File.Exists(sPath) Then
                     ' Both lists get the same image in the same order, so one index serves small
                     ' and large icons; -1 means no picture.
-                    imagelist.Images.Add(System.Drawing.Image.FromFile(sPath))
-                    imagelist2.Images.Add(System.Drawing.Image.FromFile(sPath))
+                    Using img As System.Drawing.Image = System.Drawing.Image.FromFile(sPath)
+                        imagelist.Images.Add(New System.Drawing.Bitmap(img))
+                        imagelist2.Images.Add(New System.Drawing.Bitmap(img))
+                    End Using
                     imageint = imagelist.Images.Count - 1
                 Else
                     imageint = -1
@@ -191,7 +193,7 @@ Public Class FrmSubClass
                     Dv0 = New DataView(dtOption1)
                     ' Quotes are doubled so a name with an apostrophe does not break the filter
                     ' expression.
-                    Dv0.RowFilter = "[" & sSubClass2Name & "]='" & sFullPath.Replace("'", "''") & "'"
+                    Dv0.RowFilter = "[" & sSubClass2Name & "]='" & sFullPath.Replace("'", "''") & "' AND [Sub-Class 1 Ref]=" & nSCRef
                     Dv2 = Dv0
                     If Dv2.Count > 0 Then
                         sTemp = sTemp & "\" & Dv2.Item(0)("Sub-Class 2 Name")
