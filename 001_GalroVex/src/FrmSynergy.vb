@@ -245,6 +245,11 @@ Public Class FrmSynergy
             sComment = ""
             e.Graphics.DrawString(sComment, oFont, oBrush, New RectangleF(8, Me.GroupBox1.Top + Me.GroupBox1.Height + 5, Me.GroupBox1.Width, (Me.Height / 2)), sfComment)
         End If
+        oBrush.Dispose()
+        sfComment.Dispose()
+        If oFont IsNot Me.Font Then
+            oFont.Dispose()
+        End If
 
     End Sub
 
