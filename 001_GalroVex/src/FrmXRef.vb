@@ -74,7 +74,9 @@ Friend Class FrmXRef
             newRect.Width = Picture1.Width   'List item rectangles fill the display
             newRect.Height = newRect.Bottom + 5 'Size of item rectangle
             sText = asList(cItem).sName & " (" & CStr(asList(cItem).nCount) & ")"
-            newRect.Height = CreateGraphics.MeasureString(sText, fFont, newRect.Width).Height
+            Using g As Graphics = CreateGraphics()
+                newRect.Height = g.MeasureString(sText, fFont, newRect.Width).Height
+            End Using
             asList(cItem).rPosn = newRect    'Save dimensions for later clicks
 
         Next cItem
@@ -185,7 +187,7 @@ Friend Class FrmXRef
         Dim cItem As Short
         Dim newRect As RectangleF
         Dim sText As String
-        Dim newFont As New Font("Verdana", 9.75)
+        Dim newFont As Font = Nothing : SetColorFont(2, newFont)
         Dim fgColour As Color = Picture1.ForeColor 'The Main List has no separate forecolour for selected items
         Dim bgColour As Color = Picture1.BackColor
 
