@@ -127,6 +127,9 @@ Partial Friend Class FrmRepert
                                         ' to Val0 and Val2.
                                         repsort(ind + 1, k) = GetGradeValue(lSt(j).iCodeRem)
                                         assort(k).sAbb = tRem
+                                        If bBgH AndAlso Not IsNothing(ClipSymp(clipindex, ind).oRem) Then
+                                            GetGradeValuePolarity(lSt(j).iCodeRem, ind, tUnd, assort(k))
+                                        End If
                                         ' Val0 counts the symptom hits; Val2 accumulates the
                                         ' score for the chosen method.
                                         assort(k).Val0 += 1
@@ -431,14 +434,16 @@ Partial Friend Class FrmRepert
             Dim strStr As String
             Dim wFit As Short
             If nRemHt = 0 Then
+                Using g As System.Drawing.Graphics = Me.CreateGraphics
                 For ind = 0 To assort.GetUpperBound(0)
                     If assort(ind).Val0 > 0 Then
-                        wFit = Me.CreateGraphics.MeasureString(repsort(0, assort(ind).Val1), fFont).Width
+                        wFit = g.MeasureString(repsort(0, assort(ind).Val1), fFont).Width
                         If wFit > nRemHt Then
                             nRemHt = wFit
                         End If
                     End If
                 Next
+                End Using
                 ' Uses the room left of 170 by the widest kept name, capped at 70; a widest
                 ' name of 120 gives 50.
                 nRemHt = 170 - nRemHt
