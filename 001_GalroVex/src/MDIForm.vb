@@ -603,11 +603,14 @@ FileError:
                     IntPos = InStr(IntBackPos, TempSaveDir, "\")
                 End While
                 If Not Directory.Exists(TempSaveDir.Substring(0, IntBackPos - 1)) Then Directory.CreateDirectory(TempSaveDir.Substring(0, IntBackPos - 1))
+                If Not TempSaveDir.EndsWith("\") Then TempSaveDir &= "\"
                 Resume
             Case 13
                 Resume TickExit
             Case Else
-                TempSaveDir = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+                Dim sDocDir As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\"
+                If TempSaveDir = sDocDir Then Resume TickExit
+                TempSaveDir = sDocDir
                 Resume
         End Select
     End Sub
