@@ -126,8 +126,8 @@ Module ModSort
                         End If
                     Else
                         ' NO SUPER OPTIONS REQUESTED
-                        If StrComp(strArray(0, intTemp).ToUpper, _
-                            strArray(0, intLoop1).ToUpper, _
+                        If StrComp(UCase(strArray(0, intTemp)), _
+                            UCase(strArray(0, intLoop1)), _
                             vbBinaryCompare) >= 0 Then
                             strTemp = strArray(0, intLoop1)
                             strArray(0, intLoop1) = strArray(0, intTemp)
