@@ -90,6 +90,9 @@ Public Class UserContentJobTests
             Dim mdi As MDIForm = TestApp.LoadProgram()
             fDRAVIRIO.TabControl2.SelectedIndex = 1
             fDRAVIRIO.TreeView2.SelectedNode = fDRAVIRIO.TreeView2.Nodes(0)
+            ' Delete with the My Notes root chosen deletes nothing.
+            NotesBar().Items("btnDelete").PerformClick()
+            Assert.Same(fDRAVIRIO.TreeView2.Nodes(0), fDRAVIRIO.TreeView2.SelectedNode)
             ' A new book: a name with a comma is refused and asked for again.
             user.Inputs.Enqueue("Cases, spring")
             user.Inputs.Enqueue("Cases spring")

@@ -147,7 +147,8 @@ Public Class MyNotesFunctions
 
         ' The parent's name is kept because the reload replaces the nodes, and it is used to
         ' reselect the parent afterwards.
-        Dim s As String = fDRAVIRIO.TreeView2.SelectedNode.Parent.Text
+        Dim s As String = ""
+        If IsNothing(tv) = False AndAlso IsNothing(tv.Parent) = False Then s = tv.Parent.Text
 
         If IsNothing(tv) = False Then
             Dim noteFile As MyNoteBook
@@ -158,7 +159,7 @@ Public Class MyNotesFunctions
 
                 ' Notes whose parent is the My Notes root live at the top level, not in a
                 ' subfolder.
-                If tv.Parent.Text = GetLocalString("My Notes") Then
+                If IsNothing(tv.Parent) OrElse tv.Parent.Text = GetLocalString("My Notes") Then
                     MyNotebookname = ""
                 Else
                     MyNotebookname = tv.Parent.Text ' loads full text with parent to find file location in the sub folders
