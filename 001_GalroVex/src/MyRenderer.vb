@@ -122,9 +122,8 @@ Friend Class MyRenderer
     ''' Renders the toolstrip backcolor
     ''' </summary>
     Protected Overrides Sub OnRenderToolStripBackground(ByVal e As System.Windows.Forms.ToolStripRenderEventArgs)
-        ' ConnectedArea is empty unless the strip is a drop-down joined to its owner item, and the
-        ' guard then returns without painting.
-        Dim rect As New Rectangle(Point.Empty, e.ConnectedArea.Size)
+        ' Sized from the whole ToolStrip, so the gradient covers the strip.
+        Dim rect As New Rectangle(Point.Empty, e.ToolStrip.Size)
         If rect.Width = 0 Or rect.Height = 0 Then
             Return
         End If
