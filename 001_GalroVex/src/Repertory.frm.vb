@@ -66,6 +66,7 @@ Partial Friend Class FrmRepert
         ' The synergy form gets the currently selected remedy abbreviation and is shown modally.
         a.sAbb = strRemedy
         a.ShowDialog()
+        a.Dispose()
     End Sub
 
     Private Sub ChangePolFont(ByVal ffont As Font)
@@ -83,8 +84,8 @@ Partial Friend Class FrmRepert
     ''' remembered choice back.
     ''' </summary>
     Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles ToolBarButton1.Click
+        If Not bBgHShow Then nOldC1Index = nRepCombo1
         bBgHShow = True
-        nOldC1Index = nRepCombo1
         Me.Combo1.SelectedIndex = 5
         nRepCombo1 = 5
         Array.Sort(assort, New PolSortBgH())
@@ -438,6 +439,7 @@ Partial Friend Class FrmRepert
             PrintDocument1.PrinterSettings = prset
             Me.PrintDocument1.Print()
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
 
         End Try
@@ -545,18 +547,23 @@ Partial Friend Class FrmRepert
         genBrush.Color = Color.FromName(colChartColour("Other Energies"))
         gnRect = New Rectangle(0, 132, PnlKingdomKey.Width, 20)
         eventArgs.Graphics.FillRectangle(genBrush, gnRect)
-        eventArgs.Graphics.DrawString(UpperLower(GetLocalString("Other Energies")), fF, New SolidBrush(Color.Black), gnRect)
+        eventArgs.Graphics.DrawString(UpperLower(GetLocalString("Other Energies")), fF, Brushes.Black, gnRect)
         ' The border ends at the bottom of the last band.
         eventArgs.Graphics.DrawRectangle(myPen, New Rectangle(0, 0, PnlKingdomKey.Width - 1, gnRect.Bottom - 2))
+        myBrush.Dispose()
+        genBrush.Dispose()
+        myPen.Dispose()
+        fF.Dispose()
     End Sub
 
     Private Sub ToolStrip_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles ToolBar1.Paint
         Dim rctStrip As Rectangle
         Dim rctBru As Drawing2D.LinearGradientBrush
-        rctStrip = New Rectangle(ToolBar1.Location, ToolBar1.Size)
+        rctStrip = New Rectangle(Point.Empty, ToolBar1.Size)
         ' Vertical mode runs from cBackColorLeft at the top to cBackColorRight at the bottom.
         rctBru = New Drawing2D.LinearGradientBrush(rctStrip, cBackColorLeft, cBackColorRight, Drawing2D.LinearGradientMode.Vertical)
         eventArgs.Graphics.FillRectangle(rctBru, rctStrip)
+        rctBru.Dispose()
     End Sub
 
     ''' <summary>
