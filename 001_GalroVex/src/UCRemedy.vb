@@ -30,8 +30,8 @@ Public Class UCRemedy
                         If h <= 0 Then h = 12
                     End If
                 End If
-                ' The test uses each entry's stored H.
-                If e.Y >= lngPos(l).Y And e.Y <= lngPos(l).Y + lngPos(l).H Then
+                ' The test uses the row height computed above.
+                If e.Y >= lngPos(l).Y And e.Y <= lngPos(l).Y + h Then
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Hand
 
                     Exit For
@@ -366,7 +366,11 @@ Public Class UCRemedy
         Dim r As System.Drawing.RectangleF
         If nTabCtlIndex = 1 Or (nTabCtlIndex = 5 And srchIndex = 1) Then
             Try
-                bBr = New SolidBrush(Color.Black)
+                If IsNothing(bBr) Then
+                    bBr = New SolidBrush(Color.Black)
+                Else
+                    bBr.Color = Color.Black
+                End If
                 OledbCommand1 = New OleDb.OleDbCommand("SELECT * FROM Generals;", OledbConnection1)
                 drsGen = New DataTable
                 OledbDataAdapter1 = New OleDb.OleDbDataAdapter(OledbCommand1)
@@ -419,7 +423,7 @@ Public Class UCRemedy
                 dvrGen.RowFilter = "Abbreviation='" & Replace(strBody, "'", "''") & "'"
                 If dvrGen.Count > 0 Then
                     SetColorFont(18, fntStd(18).Bold, fntStd(18).Italic, True)
-                    bBr = New SolidBrush(Color.Blue)
+                    bBr.Color = Color.Blue
                     lngPos(0).Y = 0
                     lngPos(0).sLongname = NulltoBlank(dvrGen.Item(0)("Long_Name"))
                     lngPos(0).sCommonname = NulltoBlank(dvrGen.Item(0)("Common Name"))
@@ -548,7 +552,7 @@ Public Class UCRemedy
                         ' sub-class 1, 3 sub-class 2, 4 to 3 + nCntFamilies families, then
                         ' generals. On the first paint j starts at 0, which matches no Case, so
                         ' the first pass only advances it.
-                        Do While CDbl(strGenus) <= 1
+                        Do While Val(strGenus) <= 1
                             Select Case j
                                 Case 1
                                     If Not IsDBNull(dvrGen.Item(0)(sClassText)) Then
