@@ -98,7 +98,9 @@ Partial Friend Class FrmCboRubric
 	End Sub
 	
 	Private Sub FrmCboRubric_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-		eventArgs.Graphics.DrawString(LocGetStr(ELocGuruStringID.HardCode37_str), New System.Drawing.Font("Tahoma", 10), New SolidBrush(Color.Black), 3, 1)
+		Using fnt As New System.Drawing.Font("Tahoma", 10), brs As New SolidBrush(Color.Black)
+			eventArgs.Graphics.DrawString(LocGetStr(ELocGuruStringID.HardCode37_str), fnt, brs, 3, 1)
+		End Using
 	End Sub
 	
 	''' <summary>
