@@ -163,7 +163,8 @@ Friend Class FrmFamily
 		Label1.Text = strSC2
 		Label1.Visible = Len(strSC2) > 0
 		' Width is measured with the 10 pt fFont rather than the label's own font, plus 32 px.
-		Label1.Width = Me.CreateGraphics.MeasureString(Label1.Text, fFont).Width + 32
+		Dim gLab As Graphics = Me.CreateGraphics
+		Label1.Width = gLab.MeasureString(Label1.Text, fFont).Width + 32
 
 		' Each visible link takes a 16 px row and hidden ones take none, so the links stack
 		' without gaps.
@@ -175,10 +176,11 @@ Friend Class FrmFamily
             cLabel("L" & index).Visible = Len(strfam(index)) > 0
 
             If cLabel("L" & index).Visible Then
-                cLabel("L" & index).SetBounds(Label1.Left + 2, nIndex, Me.CreateGraphics.MeasureString(cLabel("L" & index).Text, fFont).Width + 32, Label1.Height)
+                cLabel("L" & index).SetBounds(Label1.Left + 2, nIndex, gLab.MeasureString(cLabel("L" & index).Text, fFont).Width + 32, Label1.Height)
                 nIndex = nIndex + 16
             End If
         Next index
+        gLab.Dispose()
 
         'Expand the list to cover the buttons
 		If Me.Height < nIndex + 64 Then Me.Height = nIndex + 64
@@ -196,6 +198,7 @@ Friend Class FrmFamily
 	Private Sub LstFamily_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LstFamily.DoubleClick
 		Dim nKey As Short
 
+		If LstFamily.SelectedIndex < 0 Then Exit Sub
 		bSelected = True
 
 		For nKey = 0 To cLabel.Count - 1
@@ -233,6 +236,7 @@ Friend Class FrmFamily
 	Private Sub LstFamily_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles LstFamily.MouseUp
 		Dim f As New Font(LstFamily.Font.Name, LstFamily.Font.Size)
 		Dim ht As Short = f.Height
+		f.Dispose()
 		Dim wid As Short
 
 		'On a right mouse button, popup the menu on the current list
@@ -257,6 +261,7 @@ Friend Class FrmFamily
         Dim n2 As TreeView = fDRAVIRIO.TreeView3
 		Dim tnSection As Windows.Forms.TreeNode
 
+		If LstFamily.SelectedIndex < 0 Then Exit Sub
 		If n2.GetNodeCount(False) = 0 Then fDRAVIRIO.LoadBooks(3, False)
 		tnSection = TVFindvalue(fDRAVIRIO.TreeView3, LstFamily.Items(LstFamily.SelectedIndex), "Abbrev")
 
@@ -285,6 +290,7 @@ Friend Class FrmFamily
 		Dim RemPos As Integer
         Dim bscroll1 As HScrollBar
 
+		If LstFamily.SelectedIndex < 0 Then Exit Sub
 		If bRSDisp Then
 			' Number of whole remedy columns that fit in the data area, e.g. 600 \ 40 = 15.
 			nRCnt = CType(fPrevRepert, FrmRSDisp).PicData.Width \ CType(fPrevRepert, FrmRSDisp).nRemWid
@@ -300,7 +306,8 @@ Friend Class FrmFamily
 			If (String.Compare(tmpRepSort(0, tmpasSort(1, nIndex)), LstFamily.Items(LstFamily.SelectedIndex), True) = 0) And (tmpasSort(0, nIndex) > 0) Then
 				' Maps the list position onto the scroll range. For example, position 10, Maximum
 				' 100, LargeChange 10, 40 remedies and 15 visible columns gives 10 * 91 \ 25 = 36.
-				RemPos = nIndex * (bscroll1.Maximum - bscroll1.LargeChange + 1) \ (nRemCount - nRCnt)
+				If nRemCount <> nRCnt Then RemPos = nIndex * (bscroll1.Maximum - bscroll1.LargeChange + 1) \ (nRemCount - nRCnt) Else RemPos = bscroll1.Minimum
+				If RemPos > bscroll1.Maximum Then RemPos = bscroll1.Maximum
 				' Raises the value to at least Minimum, because setting a scroll bar Value below
 				' Minimum throws.
 				Do While RemPos < bscroll1.Minimum
@@ -423,6 +430,7 @@ Friend Class FrmFamily
         LstFamily.ColumnWidth = LstFamily.ClientSize.Width / nCols
         'readjust the size of the form for necessary family
         If LstFamily.Width < (g.MeasureString(Me.Text, fFont).Width + 50) Then LstFamily.Width = g.MeasureString(Me.Text, fFont).Width + 50
+        g.Dispose()
         If LstFamily.Width > Screen.PrimaryScreen.Bounds.Width Then
             LstFamily.Width = Screen.PrimaryScreen.Bounds.Width
             LstFamily.ColumnWidth = LstFamily.ClientSize.Width / (LstFamily.Width / 80)
