@@ -59,7 +59,7 @@ Friend Class FrmMyRepertory
                 For N = 0 To MyRepSymptom.GetUpperBound(0)
                     strItem = MyRepSymptom(N).strRubric
                     If InStr(strItem, vbNullChar) > 0 Then ' Check for Chapter fields
-                        strItem = strItem.Substring(1, InStr(strItem, vbNullChar) - 1)
+                        strItem = strItem.Substring(0, InStr(strItem, vbNullChar) - 1)
                     End If
                     ' Compare mode 1 is a text comparison, so rubrics that differ only in case
                     ' count as the same.
@@ -81,7 +81,7 @@ Friend Class FrmMyRepertory
                 For N = 0 To MyRepSymptom.GetUpperBound(0)
                     strItem = MyRepSymptom(N).strRubric
                     If InStr(strItem, vbNullChar) > 0 Then ' Check for Chapter fields
-                        strItem = strItem.Substring(1, InStr(strItem, vbNullChar) - 1)
+                        strItem = strItem.Substring(0, InStr(strItem, vbNullChar) - 1)
                     End If
                     If StrComp(strItem, TxtRubric.Text, 1) = 0 Then
                         nIndex = N
@@ -298,6 +298,7 @@ Friend Class FrmMyRepertory
                                 LstSelGrades.Items.Add(GetGradeValue(x.iCodeRem))
                             End If
                         Catch ex As Exception
+                            MsgBox(ex.Message & ": entry " & i.ToString)
                         End Try
                     Next i
                 End If
