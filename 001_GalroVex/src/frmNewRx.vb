@@ -7,10 +7,10 @@ Class RxSorter
         Implements IComparer.Compare
         Dim iComp1 As New ClsCompare.RLFinder
         ' Codes are reduced Mod 10000 before lookup, so 120345 becomes 345. Remedy must be ordered
-        ' as RLFinder expects, and a code that is not found gives a negative index, which makes
-        ' Item throw.
-        Return CType((Remedy.Item((Remedy.BinarySearch(CType(x, Drug).iCodeRem Mod 10000, iComp1)))), RemedyList).sRem.CompareTo _
-               (CType((Remedy.Item((Remedy.BinarySearch(CType(y, Drug).iCodeRem Mod 10000, iComp1)))), RemedyList).sRem)
+        ' as RLFinder expects; a code that is not found sorts as an empty name.
+        Dim n1 As Integer = Remedy.BinarySearch(CType(x, Drug).iCodeRem Mod 10000, iComp1)
+        Dim n2 As Integer = Remedy.BinarySearch(CType(y, Drug).iCodeRem Mod 10000, iComp1)
+        Return If(n1 > -1, CType(Remedy.Item(n1), RemedyList).sRem, "").CompareTo(If(n2 > -1, CType(Remedy.Item(n2), RemedyList).sRem, ""))
     End Function
 End Class
 Public Class FrmNewRx
@@ -64,7 +64,9 @@ Public Class FrmNewRx
 
     Private Sub FrmNewRx_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
 
-        e.Graphics.DrawString(sRem, Me.Font, New SolidBrush(Me.ForeColor), ListBox1.Left - 50, ListBox1.Top)
+        Using br As New SolidBrush(Me.ForeColor)
+            e.Graphics.DrawString(sRem, Me.Font, br, ListBox1.Left - 50, ListBox1.Top)
+        End Using
 
     End Sub
 
