@@ -140,6 +140,8 @@ Public Class CaseJobTests
             Dim preview As FrmCVPreview = Nothing
             Answer(Of FrmCVPreview)(answers, Sub(v)
                                                  preview = v
+                                                 ' Closed once its preview has been drawn (and has said that there is no printer).
+                                                 v.PrintPreviewControl1.Refresh()
                                                  v.Close()
                                              End Sub)
             Answer(Of FrmCVConsultation)(answers, Sub(c)
