@@ -265,7 +265,6 @@ Partial Public Class FrmClip
         Dim vCurrRow As Single
         Dim nGrade As Integer
         Dim fAuth As New Font(fntClipStd(clipindex, 2).Name, CSng(fntClipStd(clipindex, 2).Size * 0.75))
-        Dim fSep As Font = Nothing
 
 
         Dim objR As New ClsCompare.RLFinder()
@@ -394,7 +393,6 @@ Partial Public Class FrmClip
                                     rowctr += 1
                                 End If
                                 SetClipColorFont(0)
-                                If fSep IsNot Nothing AndAlso fSep IsNot fFont Then fSep.Dispose()
                                 nfntOffset = fFont.Height
                                 nGrade = GetGradeValue(aRemList(ctr2).iCodeRem)
                                 Select Case nGrade
@@ -480,7 +478,6 @@ Partial Public Class FrmClip
                                 End If
                                 fFont.Dispose()
                                 fFont = New Font(fntClipStd(clipindex, 2).Name, fntClipStd(clipindex, 2).Size, nStyle)
-                                fSep = fFont
                                 nRetSx = e.Graphics.MeasureString(strSep, fFont)
                                 e.Graphics.DrawString(strSep, fFont, bBr, x, y)
                                 x += nRetSx.Width
@@ -499,7 +496,6 @@ Partial Public Class FrmClip
         Finally
             If Not IsNothing(bBrush) Then bBrush.Dispose()
             fAuth.Dispose()
-            If fSep IsNot Nothing AndAlso fSep IsNot fFont Then fSep.Dispose()
         End Try
     End Sub
 #End Region

@@ -795,7 +795,6 @@ Friend Class FrmRemSrch
                                 Dim Two As Array = RSSymptom
                                 One.AddRange(Two)
                                 Dim ctr As Int32 = 0
-                                Dim nAdd As Integer = 1
                                 For Each symptom As Symptom In userCollection
                                     ctr = RubricIndex(One, symptom.lOrdRef)
                                     If ctr > -1 Then
@@ -805,7 +804,7 @@ Friend Class FrmRemSrch
                                         ' replaces the book rubric at that index. A user rubric
                                         ' with no matching lOrdRef is ignored.
                                         If symptom.lOrdRefAdd > 0 Then
-                                            ctr += 1 : One.Insert(ctr, symptom) : nAdd += 1
+                                            ctr += 1 : One.Insert(ctr, symptom)
                                         Else
                                             One(ctr) = symptom
                                         End If
@@ -1009,7 +1008,6 @@ Friend Class FrmRemSrch
                             End If
                         Next
                     Next
-nextRem:
                     If IsNothing(RSSymptom(j).uRem) = False Then
                         For k = 0 To RSSymptom(j).uRem.Count - 1
                             For i = 0 To g_aRSRemList.GetUpperBound(0)
@@ -1032,7 +1030,6 @@ nextRem:
                             Next
                         Next
                     End If
-nextUserRem:
                     If nCount > 0 Then
                         'Check Coverage
                         If ((OptDiff.Checked And nCount = 1) Xor (OptSim.Checked And nCount = g_aRSRemList.GetUpperBound(0) + 1) Xor OptFull.Checked Xor (OptMost.Checked And nCount >= g_aRSRemList.GetUpperBound(0) / 2) Xor (Opt2.Checked And nCount >= nRxCompCount)) = True Then
