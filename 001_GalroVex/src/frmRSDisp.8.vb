@@ -82,9 +82,11 @@ Partial Friend Class FrmRSDisp
         e.Graphics.DrawString(GetLocalString("Show chapter"), fntMid, sBr, CType(CheckBox3.Left + CheckBox3.Width + 2, Single), _
          CType(CheckBox3.Top + 2, Single))
         ' These draw the red close box with a white cross, in the area tested in MouseUp.
-        e.Graphics.FillRectangle(New SolidBrush(Color.Red), sender.width - 11, 0, 10, 10)
-        e.Graphics.DrawLine(New Pen(Color.White, 2), sender.width - 10, 1, sender.width - 2, 8)
-        e.Graphics.DrawLine(New Pen(Color.White, 2), sender.width - 10, 8, sender.width - 2, 1)
+        Using rBr As New SolidBrush(Color.Red), wPen As New Pen(Color.White, 2)
+            e.Graphics.FillRectangle(rBr, sender.width - 11, 0, 10, 10)
+            e.Graphics.DrawLine(wPen, sender.width - 10, 1, sender.width - 2, 8)
+            e.Graphics.DrawLine(wPen, sender.width - 10, 8, sender.width - 2, 1)
+        End Using
 
         sBr.Dispose()
         fntMid.Dispose()
@@ -263,7 +265,9 @@ Partial Friend Class FrmRSDisp
                                             ' The block colour is fntCol offset by the grade. Val
                                             ' gives 0 for text with no leading number, so such
                                             ' grades use fntCol(5).
-                                            DrawBlocks(ev.Graphics, New SolidBrush(fntCol(5 + Val(strTmp))), rctFtr, 1)
+                                            Using blkBr As New SolidBrush(fntCol(5 + Val(strTmp)))
+                                                DrawBlocks(ev.Graphics, blkBr, rctFtr, 1)
+                                            End Using
                                             If Val(tmpRepSort(j + 1, tmpasSort(1, nRem))) <> 0 Then
                                                 ' Each character is drawn separately. It is centred
                                                 ' on the column middle (i + 0.45) and shifted by the
@@ -285,6 +289,7 @@ Partial Friend Class FrmRSDisp
                                 End If
                             Next
                             'next do symptom rubric for the remedy printing
+                            If Not IsNothing(PrtFont) Then PrtFont.Dispose()
                             PrtFont = New Font(fntStd(14).Name, fntStd(14).Size)
                             'symptom that matches remedies type,degree,freq
                             If bShowInfo Then
@@ -395,8 +400,9 @@ Partial Friend Class FrmRSDisp
             lBr.Color = System.Drawing.Color.FromArgb(16, 16, 163)
         End If
         strPrt = LocGetStr(ELocGuruStringID.HardCode41_str) & ": " & Text
-        rLoc.Height = ev.Graphics.MeasureString(strTxt, PrtFont, nMWidth).Height * 1.5
-        ev.Graphics.DrawString(strPrt, PrtFont, lBr, New RectangleF(nMLeft, rLoc.Bottom, nMWidth, rLoc.Height))
+        rLoc.Y = rLoc.Bottom
+        rLoc.Height = ev.Graphics.MeasureString(strPrt, PrtFont, nMWidth).Height * 1.5
+        ev.Graphics.DrawString(strPrt, PrtFont, lBr, New RectangleF(nMLeft, rLoc.Y, nMWidth, rLoc.Height))
         nDataTop = rLoc.Bottom + 10
 
         ' The data area never starts above 175, however short the header is.
@@ -424,6 +430,7 @@ Partial Friend Class FrmRSDisp
         nLineHt = PrtFont.Height
 
         strTxt = Combo2.Text
+        nMaxWid = CInt(nPrintscaler * nMWidth)
         ' This keeps the longest leading part that fits nMaxWid. If no part fits, the text is left
         ' whole.
         For i = Len(strTxt) To 1 Step -1
