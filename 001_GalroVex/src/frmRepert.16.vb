@@ -87,9 +87,11 @@ Partial Friend Class FrmRepert
         e.Graphics.DrawString(GetLocalString("Show grade totals"), fTitle, bBrush, CheckBox12.Left + CheckBox12.Width + 2, CheckBox12.Top + 2)
         e.Graphics.DrawString(GetLocalString("Retain chart settings on restart of Vision"), fTitle, bBrush, CheckBox13.Left + CheckBox13.Width + 2, CheckBox13.Top + 2)
         ' Red square with a white cross: the close target checked in PnlPref_MouseUp.
-        e.Graphics.FillRectangle(New SolidBrush(Color.Red), sender.width - 11, 0, 10, 10)
-        e.Graphics.DrawLine(New Pen(System.Drawing.Color.White, 2), sender.width - 10, 1, sender.width - 2, 8)
-        e.Graphics.DrawLine(New Pen(System.Drawing.Color.White, 2), sender.width - 10, 8, sender.width - 2, 1)
+        Using bRed As New SolidBrush(Color.Red), pWhite As New Pen(System.Drawing.Color.White, 2)
+            e.Graphics.FillRectangle(bRed, sender.width - 11, 0, 10, 10)
+            e.Graphics.DrawLine(pWhite, sender.width - 10, 1, sender.width - 2, 8)
+            e.Graphics.DrawLine(pWhite, sender.width - 10, 8, sender.width - 2, 1)
+        End Using
         bBrush.Dispose()
         fTitle.Dispose()
     End Sub
