@@ -294,6 +294,9 @@ Partial Friend Class FrmRepert
                     Next x
                     LSelRem.Sort()
             End Select
+            If frmClass1 IsNot Nothing Then frmClass1.Dispose()
+            If frmFreq IsNot Nothing Then frmFreq.Dispose()
+            If frmPer IsNot Nothing Then frmPer.Dispose()
             Repertorise(False)
             Call LoadRemedyMenu()
             SaveIniSetting(2)
@@ -540,7 +543,8 @@ Partial Friend Class FrmRepert
                             ClipData(clipindex, y) = Nothing
                         Next
 
-                        aBnRubSelect(x) = False
+                        Array.Copy(aBnRubSelect, x + 1, aBnRubSelect, x, aBnRubSelect.GetUpperBound(0) - x)
+                        aBnRubSelect(aBnRubSelect.GetUpperBound(0)) = False
                         Repertorise(False)
                         Me.PicSymp.Refresh()
                         cClipForm("C" & clipindex).Refresh()
@@ -558,10 +562,12 @@ Partial Friend Class FrmRepert
                 End If
                 ' Restarting the timer on each key keeps collecting letters into sRxSearch, so the
                 ' search runs only after typing pauses.
-                Me.TmrRemSearch.Stop()
-                Me.sRxSearch &= sKey
-                Me.TmrRemSearch.Start()
-                eventArgs.Handled = True
+                If sKey.Length = 1 Then
+                    Me.TmrRemSearch.Stop()
+                    Me.sRxSearch &= sKey
+                    Me.TmrRemSearch.Start()
+                    eventArgs.Handled = True
+                End If
             End If
         End If
         Me.Focus()
