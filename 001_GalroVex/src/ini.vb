@@ -108,7 +108,7 @@ Public Class IniFileReader
 
         If m.Success Then
             'Split the section lines by newline
-            Dim sectlines() As String = m.Groups(2).Value.Trim().Split(Environment.NewLine)
+            Dim sectlines() As String = m.Groups(2).Value.Trim().Split(New Char() {ControlChars.Cr, ControlChars.Lf})
 
             Dim lst As New List(Of KeyValuePair(Of String, String))
 
