@@ -99,6 +99,7 @@ Module modGlobal
         End If
         'select the database
         ConnectTo(sDataBaseFolder + "cases.mdb")
+        If oleConn Is Nothing OrElse oleConn.State <> ConnectionState.Open Then Return
         ' Each of these steps opens the connection if needed and closes it before the next one
         ' runs.
         Amenddatabase(oleConn)
@@ -604,6 +605,7 @@ Err:
         ' Any failure, such as a missing file, skips to the next line without a message, so the
         ' box may be left empty.
         On Error Resume Next
+        If img.Image IsNot Nothing Then img.Image.Dispose()
         img.Image = Nothing
         imgCheck.SizeMode = PictureBoxSizeMode.AutoSize
         imgCheck.Image = Image.FromFile(sDataBaseFolder + "Cases\" + filename)
@@ -649,6 +651,7 @@ Err:
             End If
         End If
         'Transfer the coordinates to the image and resize it
+        If imgCheck.Image IsNot Nothing Then imgCheck.Image.Dispose()
         imgCheck.Image = Nothing
         imgCheck.Dispose()
         ' Image.FromFile keeps the file open while the image lives. Tag stores the file name
@@ -665,6 +668,7 @@ Err:
         ' Display the image in the box
         Dim imgCheck As New PictureBox
         On Error Resume Next
+        If img.Image IsNot Nothing Then img.Image.Dispose()
         img.Image = Nothing
         imgCheck.SizeMode = PictureBoxSizeMode.AutoSize
         imgCheck.Image = Image.FromFile(path + filename)
@@ -721,11 +725,14 @@ Err:
             End If
         End If
         'Transfer the coordinates to the image and resize it
+        If imgCheck.Image IsNot Nothing Then imgCheck.Image.Dispose()
         imgCheck.Image = Nothing
         imgCheck.Dispose()
         Dim fileLoc As String = path + filename
         Dim fstr As FileStream = New FileStream(fileLoc, FileMode.Open, FileAccess.Read)
-        img.Image = Image.FromStream(fstr)
+        Dim fstrImage As Image = Image.FromStream(fstr)
+        img.Image = New Bitmap(fstrImage)
+        fstrImage.Dispose()
         fstr.Close()
         img.SetBounds(CInt(xcoord), CInt(ycoord), CInt(imgWidth), CInt(imgHeight))
         img.Tag = filename
@@ -789,7 +796,7 @@ Err:
         Try
             ' The connection opened here stays open until the first helper closes it.
             oleConn.Open()
-        Catch e As DataException
+        Catch e As Exception
             System.Windows.Forms.MessageBox.Show(ModLocal.GetLocalString("There is a problem connecting to") + " " + ApplicationFolder, ModLocal.GetLocalString("Cases and Visits"))
         End Try
     End Sub
@@ -934,8 +941,8 @@ Err:
         Catch ex As Exception
         Finally
             cnn.Close()
-            dv.Dispose()
-            dt.Dispose()
+            If Not IsNothing(dv) Then dv.Dispose()
+            If Not IsNothing(dt) Then dt.Dispose()
             If Not IsNothing(comm) Then comm.Dispose()
             If Not IsNothing(adapter) Then adapter.Dispose()
         End Try
