@@ -332,12 +332,12 @@ Public Class CaseJobTests
     <Fact>
     Public Sub TextCase_IsImportedFromTheWindowsClipboard()
         Using mdi As MDIForm = Program(), answers As New DialogAnswers
-            ' No user remedies in the sample data (an earlier start in this process may have left some).
-            aURem = Nothing
+            ' One user remedy, which the sample data does not have.
+            aURem = {New UserRemedy With {.sAbb = "Usr-a", .nRemNo = 9001}}
             Dim c As FrmClip = Clipboard(0)
             Windows.Forms.Clipboard.Clear()
             Prop(Of ToolStripButton)(c, "TsbImport").PerformClick()
-            Windows.Forms.Clipboard.SetText("Mind;Anxiety;night:2Lil-n.,Ros-m." & vbCr & vbLf & "Head;Pain;forehead (left):Calx-v.,Xyz.")
+            Windows.Forms.Clipboard.SetText("Mind;Anxiety;night:2Lil-n.,Ros-m." & vbCr & vbLf & "Head;Pain;forehead (left):Calx-v.,Xyz.,3Usr-a.")
             Prop(Of ToolStripButton)(c, "TsbImport").PerformClick()
             Assert.Equal({"Select a case to import.", "Case imported."}, answers.Messages)
             Assert.True(fDRAVIRIO.TsddRepertorise.Enabled)
@@ -346,7 +346,8 @@ Public Class CaseJobTests
             ' Each rubric's remedies (weight * 10000 + number) from Firstrem to Lastrem; Xyz is unknown.
             Dim remedies = Function(j As Integer) Enumerable.Range(ClipData(0, j).Firstrem, ClipSymp(0, j).lCrossRef).Select(Function(k) ClipRem(k).iCodeRem)
             Assert.Equal({20003, 10004}, remedies(0))
-            Assert.Equal({10001}, remedies(1))
+            Assert.Equal({10001, 39001}, remedies(1))
+            aURem = Nothing
         End Using
     End Sub
 

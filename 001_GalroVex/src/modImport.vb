@@ -99,7 +99,7 @@ Module modImport
                     Else
                         ClipData(0, iCount).Book = "Imported"
                     End If
-                    ClipData(0, iCount).Book = "Imported"
+                    If String.IsNullOrEmpty(ClipData(0, iCount).Book) Then ClipData(0, iCount).Book = "Imported"
                     For jCount = 1 To sTemp.GetUpperBound(0)
                         ' Drops trailing characters until no "(" remains, e.g. "pain (left)"
                         ' becomes "pain".
@@ -153,13 +153,15 @@ Module modImport
                                     iFindResults = Remedy.BinarySearch(sRemed & ".", RLFA)
                                     If iFindResults > -1 Then
                                         ClipRem(iCountRem).iCodeSrc = -1
-                                        ClipRem(iCountRem).iCodeRem = CType(Remedy(iFindResults), RemedyList).ID
+                                        ClipRem(iCountRem).iCodeRem = (iWeight * 10000) + CType(Remedy(iFindResults), RemedyList).ID
                                     Else
                                         If Not IsNothing(aURem) Then
-                                            iFindResults = Array.BinarySearch(aURem, sRemed, RLFA)
+                                            iFindResults = Array.FindIndex(aURem, Function(u) String.Compare(u.sAbb, sRemed, True) = 0)
                                             If iFindResults > -1 Then
                                                 ClipRem(iCountRem).iCodeSrc = -1
-                                                ClipRem(iCountRem).iCodeRem = CType(Remedy(iFindResults), RemedyList).ID
+                                                ClipRem(iCountRem).iCodeRem = (iWeight * 10000) + aURem(iFindResults).nRemNo
+                                            Else
+                                                iCountRem = iCountRem - 1
                                             End If
                                         Else
                                             iCountRem = iCountRem - 1
