@@ -46,6 +46,7 @@ Partial Module modMain
         For Index = iStart To iEnd
             If Index = -1 Then Exit For
             s = ""
+            alRemedy.Clear()
             For i = 0 To SrchSymp(Index).lCrossRef - 1
                 ' The chapter passed is the millions part of the order reference, as in 12000123
                 ' giving 12.
@@ -386,7 +387,7 @@ Partial Module modMain
                             Case 1
                                 s = s.Split("/"c)(0).Trim
                             Case 2
-                                s = s.Split("/"c)(1).Trim
+                                If s.Contains("/") Then s = s.Split("/"c)(1).Trim Else s = s.Trim
                             Case Else
                                 s = s.Split("/"c)(0).Trim
                         End Select
