@@ -327,11 +327,11 @@ Partial Module modMain
         If File.Exists(sAppPath & "Data\SYM" & Format(nChCode, "00000") & ".bnu") Then
             ' OpenOrCreate makes a missing .bin file as an empty one, which loads as a single
             ' blank record.
-            fData = New FileStream(sAppPath & "Data\SYM" & Format(nChCode, "00000") & ".bnu", FileMode.OpenOrCreate)
+            fData = New FileStream(sAppPath & "Data\SYM" & Format(nChCode, "00000") & ".bnu", FileMode.OpenOrCreate, FileAccess.Read)
             binRead = New BinaryReader(fData, fEncU)
             nRecordLength = 486
         Else
-            fData = New FileStream(sAppPath & "Data\SYM" & Format(nChCode, "00000") & ".bin", FileMode.OpenOrCreate)
+            fData = New FileStream(sAppPath & "Data\SYM" & Format(nChCode, "00000") & ".bin", FileMode.OpenOrCreate, FileAccess.Read)
             binRead = New BinaryReader(fData, fEncA)
             nRecordLength = 286
         End If

@@ -15,10 +15,10 @@ Partial Module modMain
 		' The .bnu file wins over .bin and is read with fEncU, while .bin uses fEncA. If neither
 		' exists, FileMode.Open throws outside the Try, so the caller gets the exception.
 		If System.IO.File.Exists(sAppPath & "Data\SDL" & Format(nChCode, "00000") & ".bnu") Then
-			fstr = New FileStream(sAppPath & "Data\SDL" & Format(nChCode, "00000") & ".bnu", FileMode.Open)
+			fstr = New FileStream(sAppPath & "Data\SDL" & Format(nChCode, "00000") & ".bnu", FileMode.Open, FileAccess.Read)
 			brRem = New BinaryReader(fstr, fEncU)
 		Else
-			fstr = New FileStream(sAppPath & "Data\SDL" & Format(nChCode, "00000") & ".bin", FileMode.Open)
+			fstr = New FileStream(sAppPath & "Data\SDL" & Format(nChCode, "00000") & ".bin", FileMode.Open, FileAccess.Read)
 			brRem = New BinaryReader(fstr, fEncA)
 		End If
 		Try
@@ -116,10 +116,10 @@ Partial Module modMain
 		Dim P As Polarities
 
 		If System.IO.File.Exists(sAppPath & "Data\SDP" & Format(nChCode, "00000") & ".bnu") Then
-			fstr = New FileStream(sAppPath & "Data\SDP" & Format(nChCode, "00000") & ".bnu", FileMode.Open)
+			fstr = New FileStream(sAppPath & "Data\SDP" & Format(nChCode, "00000") & ".bnu", FileMode.Open, FileAccess.Read)
 			brSdp = New BinaryReader(fstr, fEncU)
 		Else
-			fstr = New FileStream(sAppPath & "Data\SDP" & Format(nChCode, "00000") & ".bin", FileMode.Open)
+			fstr = New FileStream(sAppPath & "Data\SDP" & Format(nChCode, "00000") & ".bin", FileMode.Open, FileAccess.Read)
 			brSdp = New BinaryReader(fstr, fEncA)
 		End If
 
@@ -178,7 +178,7 @@ Partial Module modMain
         aList = New ArrayList
         ' Only a .bnu file is read; without one the caller gets an empty list.
         If System.IO.File.Exists(sAppPath & "Data\SYN" & Format(nChCode, "00000") & ".bnu") Then
-            fstSYN = New FileStream(sAppPath & "Data\SYN" & Format(nChCode, "00000") & ".bnu", FileMode.OpenOrCreate)
+            fstSYN = New FileStream(sAppPath & "Data\SYN" & Format(nChCode, "00000") & ".bnu", FileMode.OpenOrCreate, FileAccess.Read)
             brSyn = New BinaryReader(fstSYN, fEncU)
 
             ' Each entry is seven length-prefixed strings in this fixed order, and the writer must

@@ -476,7 +476,7 @@ Partial Module modMain
         ' Reset even when the file is missing, so callers always get at least slot 0.
         ReDim tXRefData(0)
         If File.Exists(sAppPath & "Data\sxr" & Format(nBookcode * 100, "00000") & ".wcx") = True Then
-            filXRef = New FileStream(sAppPath & "Data\sxr" & Format(nBookcode * 100, "00000") & ".wcx", FileMode.Open)
+            filXRef = New FileStream(sAppPath & "Data\sxr" & Format(nBookcode * 100, "00000") & ".wcx", FileMode.Open, FileAccess.Read)
             chtReader = New BinaryReader(filXRef, fEnc)
         Else
             ReDim Preserve tXRefData(0) : Exit Sub

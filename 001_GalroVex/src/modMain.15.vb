@@ -21,7 +21,7 @@ Partial Module modMain
             ' The file holds one book's cross-references. Book 3 maps to "sxr00300.wcx". A missing
             ' file returns Nothing.
             If File.Exists(sAppPath & "Data\" & "sxr" & Format(nBook * 100, "00000") & ".wcx") Then
-                fsXRef = New FileStream(sAppPath & "Data\" & "sxr" & Format(nBook * 100, "00000") & ".wcx", FileMode.Open)
+                fsXRef = New FileStream(sAppPath & "Data\" & "sxr" & Format(nBook * 100, "00000") & ".wcx", FileMode.Open, FileAccess.Read)
             Else
                 Exit Function
             End If

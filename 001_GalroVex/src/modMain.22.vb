@@ -776,10 +776,10 @@ Partial Module modMain
         Dim cnt As Integer
 
         If File.Exists(sAppPath & "Data\SDA" & Format(nchCode, "00000") & ".bnu") Then
-            fsAuth = New FileStream(sAppPath & "Data\SDA" & Format(nchCode, "00000") & ".bnu", FileMode.Open)
+            fsAuth = New FileStream(sAppPath & "Data\SDA" & Format(nchCode, "00000") & ".bnu", FileMode.Open, FileAccess.Read)
             brAuth = New BinaryReader(fsAuth, fEncU)
         Else
-            fsAuth = New FileStream(sAppPath & "Data\SDA" & Format(nchCode, "00000") & ".bin", FileMode.Open)
+            fsAuth = New FileStream(sAppPath & "Data\SDA" & Format(nchCode, "00000") & ".bin", FileMode.Open, FileAccess.Read)
             brAuth = New BinaryReader(fsAuth, fEncA)
         End If
         Try

@@ -472,11 +472,11 @@ Partial Module modMain
         ' the encoding must match the file actually opened. If neither file exists, opening the
         ' .bin throws outside the Try block, so the exception reaches the caller.
         If IO.File.Exists(sAppPath & "Data\SYM" & Format(nchCode, "00000") & ".bnu") Then
-            bFile = New FileStream(sAppPath & "Data\SYM" & Format(nchCode, "00000") & ".bnu", FileMode.OpenOrCreate)
+            bFile = New FileStream(sAppPath & "Data\SYM" & Format(nchCode, "00000") & ".bnu", FileMode.OpenOrCreate, FileAccess.Read)
             bReader = New BinaryReader(bFile, fEncU)
             nRecordLength = 486
         Else
-            bFile = New FileStream(sAppPath & "Data\SYM" & Format(nchCode, "00000") & ".bin", FileMode.Open)
+            bFile = New FileStream(sAppPath & "Data\SYM" & Format(nchCode, "00000") & ".bin", FileMode.Open, FileAccess.Read)
             bReader = New BinaryReader(bFile, fEncA)
             nRecordLength = 286
         End If

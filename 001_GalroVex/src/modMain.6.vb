@@ -22,12 +22,12 @@ Partial Module modMain
         Dim nPos As Integer
 
         If File.Exists(sAppPath & "Data\SYM" & VB.Format(nchCode, "00000") & ".bnu") Then
-            fs = New FileStream(sAppPath & "Data\SYM" & VB.Format(nchCode, "00000") & ".bnu", FileMode.OpenOrCreate)
+            fs = New FileStream(sAppPath & "Data\SYM" & VB.Format(nchCode, "00000") & ".bnu", FileMode.OpenOrCreate, FileAccess.Read)
             r = New BinaryReader(fs, fEncU)
             ' nRecordLength is module-level and stays set to this file's width after the call.
             nRecordLength = 486
         Else
-            fs = New FileStream(sAppPath & "Data\SYM" & VB.Format(nchCode, "00000") & ".bin", FileMode.Open)
+            fs = New FileStream(sAppPath & "Data\SYM" & VB.Format(nchCode, "00000") & ".bin", FileMode.Open, FileAccess.Read)
             r = New BinaryReader(fs, fEncA)
             nRecordLength = 286
         End If
@@ -126,7 +126,7 @@ Partial Module modMain
 
         ' initially from translated remeye files
         If File.Exists(sAppPath & "Data\SDL" & VB.Format(nchCode, "00000") & ".bnu") Then
-            fs = New FileStream(sAppPath & "Data\SDL" & VB.Format(nchCode, "00000") & ".bnu", FileMode.Open)
+            fs = New FileStream(sAppPath & "Data\SDL" & VB.Format(nchCode, "00000") & ".bnu", FileMode.Open, FileAccess.Read)
             r = New BinaryReader(fs, fEncU)
             ' bV2 is never cleared here, so a True passed in by the caller still leads to the
             ' header test.
@@ -137,7 +137,7 @@ Partial Module modMain
                 nRmoff = 20
             End If
         Else
-            fs = New FileStream(sAppPath & "Data\SDL" & VB.Format(nchCode, "00000") & ".bin", FileMode.Open)
+            fs = New FileStream(sAppPath & "Data\SDL" & VB.Format(nchCode, "00000") & ".bin", FileMode.Open, FileAccess.Read)
             r = New BinaryReader(fs, fEncA)
             If File.Exists(sAppPath & "Data\SDA" & VB.Format(nchCode, "00000") & ".bin") Then
                 bV2 = True
