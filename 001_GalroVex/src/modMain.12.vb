@@ -36,6 +36,7 @@ Partial Module modMain
         Dim tLen As Integer
         Dim bolSpec As Boolean
         Dim nStart As Integer
+        Dim nSel As Integer
 
         tempString = ""
         sString = ""
@@ -95,11 +96,11 @@ Partial Module modMain
                 Next
             End If
         Else
-            ' Chapters below 66, including 0 when nChapter is omitted, become -100, so nChapter \
+            ' Chapters below 66, including 0 when nChapter is omitted, select as -100, so nSel \
             ' 100 is -1 and falls to Case Else. Otherwise the case is the chapter's hundreds, e.g.
             ' 1342 gives case 13.
-            If nChapter < 66 Then nChapter = -100
-            Select Case nChapter \ 100
+            If nChapter < 66 Then nSel = -100 Else nSel = nChapter
+            Select Case nSel \ 100
 
                 ' Space is a delimiter, so every word becomes its own fragment and the words from
                 ' the fifth onward share slot 4.
