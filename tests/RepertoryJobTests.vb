@@ -433,18 +433,34 @@ Public Class RepertoryJobTests
     <InlineData(False, "anx", "health", "Anxiety; about health")>
     <InlineData(False, "anx", "bed", "Anxiety; evening; in bed")>
     <InlineData(False, "health", "", "Weeping; consolation agg.")>
+    <InlineData(False, "weep", "consolation agg", "Weeping; consolation agg.")>
+    <InlineData(True, "weep", "x", "Weeping")>
     Public Sub StructuredFind_PositionalOrAnyOrder(ByVal bPositional As Boolean, ByVal sWord0 As String, ByVal sWord1 As String, ByVal sShown As String)
-        Program()
-        ShowChapter(0, 0)
-        fDRAVIRIO.MnuStrSrch.PerformClick()
-        Dim fs As FrmStrSrch = fStrSrch
-        fs.OptPositional.Checked = bPositional
-        fs.CmdClear.PerformClick()
-        fDRAVIRIO.VScrollBar1.Value = 9
+        Dim fs As FrmStrSrch = StructuredFind(bPositional, 9)
         fs.Text0.Text = sWord0
         fs.Text1.Text = sWord1
         Assert.Equal(sShown, recSymptom(fDRAVIRIO.VScrollBar1.Value).strRubric)
     End Sub
+
+    ' Back (<<) from rubric 1, when no rubric starts with box 0, finds nothing either.
+    <Fact>
+    Public Sub StructuredFind_BackWithNoRubricStartingAsBox0_StaysPut()
+        Dim fs As FrmStrSrch = StructuredFind(False, 1)
+        fs.Text0.Text = "health"
+        fs.CmdKey0.PerformClick()
+        Assert.Equal(1, fDRAVIRIO.VScrollBar1.Value)
+    End Sub
+
+    ''' <summary>The structured find on Mind, cleared, with the page at rubric nRubric.</summary>
+    Private Shared Function StructuredFind(ByVal bPositional As Boolean, ByVal nRubric As Integer) As FrmStrSrch
+        Program()
+        ShowChapter(0, 0)
+        fDRAVIRIO.MnuStrSrch.PerformClick()
+        fStrSrch.OptPositional.Checked = bPositional
+        fStrSrch.CmdClear.PerformClick()
+        fDRAVIRIO.VScrollBar1.Value = nRubric
+        Return fStrSrch
+    End Function
 
     ' Find in page (FindString) from the top of Mind, by the options of the Find dialog: the text
     ' anywhere, in its case, as a whole word, or at the start of the rubric.

@@ -75,7 +75,7 @@ Partial Module modMain
 
         If nTabCtlIndex = eTabCtl.REPERT Then 'if repertory form
 
-            intFirst = 0
+            intFirst = -1
             'this affects how the search is done - if searching forwards then
             'the last item searched will be the last item available
             'if searching backwards then the last item searched will be
@@ -133,9 +133,10 @@ Partial Module modMain
                     strText = recSymptom(intIndex).strRubric
 
                     ' Only the first "(" and the first ")" are used, and only when ")" comes after
-                    ' "(". Any text after "(see" is never matched.
+                    ' "(". The space after ")" is kept, so the words on both sides stay apart. Any
+                    ' text after "(see" is never matched.
                     If (strText.IndexOf(")") > strText.IndexOf("(")) And (strText.IndexOf("(") > -1) Then
-                        strText = strText.Substring(0, strText.IndexOf("(")).Trim & strText.Substring(strText.IndexOf(")") + 1).Trim
+                        strText = strText.Substring(0, strText.IndexOf("(")).Trim & strText.Substring(strText.IndexOf(")") + 1).TrimEnd
                     End If
 
                     'split rubric into words, To get First word only simply strip off all following words
@@ -249,7 +250,7 @@ Partial Module modMain
                     strText = recSymptom(intIndex).strRubric
 
                     If (strText.IndexOf(")") > strText.IndexOf("(")) And (strText.IndexOf("(") > -1) Then
-                        strText = strText.Substring(0, strText.IndexOf("(")).Trim & strText.Substring(strText.IndexOf(")") + 1).Trim
+                        strText = strText.Substring(0, strText.IndexOf("(")).Trim & strText.Substring(strText.IndexOf(")") + 1).TrimEnd
                     End If
 
                     'split rubric into words, To get First word only simply strip off all following words
@@ -307,10 +308,9 @@ Partial Module modMain
 
                 Next intIndex
 
-                ' bPolyflag still holds the flags of the last rubric examined. A match exits with
-                ' bPolyflag(0) True, so this substring fallback runs only when the last rubric
-                ' checked failed on box 0.
-                If bPolyflag(0) = False Then
+                ' intFirst stays -1 until a rubric is accepted, so this substring fallback runs only
+                ' when the word search found nothing.
+                If intFirst < 0 Then
                     intPosnLast = 1
                     For intIndex = intStartAt To intSymptoms Step Srchorder
                         intPosnLast = 0
@@ -327,15 +327,15 @@ Partial Module modMain
                                 ' previous box matched; the boxes must appear in order.
                                 intPosn = InStr(intPosnLast + 1, recSymptom(intIndex).strRubric.ToUpper, strSearch.ToUpper)
                                 While intPosn > intPosnLast
-                                    ' A hit at position 2 is taken for any box. Box 0 can only
-                                    ' match there, because the word-boundary test below is skipped
-                                    ' when intCount is 0. A hit at position 1 is never taken.
-                                    If intPosn = 2 Then
+                                    ' A hit at position 1 is taken for any box. A later hit is
+                                    ' taken for the boxes after the first, where it starts a
+                                    ' word.
+                                    If intPosn = 1 Then
                                         intPosnLast = intPosn
                                         bPolyflag(intCount) = True
                                         Exit While
                                     Else
-                                        If intPosn > 2 And intCount > 0 Then
+                                        If intPosn > 1 And intCount > 0 Then
                                             ' Substring(intPosn - 2, 1) is the character just
                                             ' before the 1-based hit, so the hit must start a
                                             ' word. HEAD in "PAIN, HEAD" passes because a space
@@ -386,7 +386,7 @@ Partial Module modMain
             End If
 
             'check if a match has been found
-            If bPolyflag(0) Then
+            If intFirst >= 0 Then
                 If intFirst < 0 Then intFirst = 0
                 ' ScrollBar.Value throws outside Minimum..Maximum, so intFirst is clamped to that
                 ' range.
@@ -406,7 +406,7 @@ Partial Module modMain
             End If
 
         ElseIf nTabCtlIndex = eTabCtl.SYMPTOM Then 'if symptom form
-            intFirst = 0
+            intFirst = -1
 
             If Srchorder = 1 Then 'forward in time
                 intStartAt = lngSearch
@@ -435,7 +435,7 @@ Partial Module modMain
                     strText = SrchSymp(intIndex).strRubric
 
                     If (strText.IndexOf(")") > strText.IndexOf("(")) And (strText.IndexOf("(") > -1) Then
-                        strText = strText.Substring(0, strText.IndexOf("(")).Trim & strText.Substring(strText.IndexOf(")") + 1).Trim
+                        strText = (strText.Substring(0, strText.IndexOf("(")).Trim & strText.Substring(strText.IndexOf(")") + 1).TrimEnd).Trim
                     End If
 
                     If strText.ToLower.IndexOf("(see") > -1 Then
@@ -543,7 +543,7 @@ Partial Module modMain
                         End If
                     End If
                 Next intIndex
-                If bPolyflag(0) = False Then
+                If intFirst < 0 Then
                     intPosnLast = 1
                     For intIndex = intStartAt To intSymptoms Step Srchorder
                         intPosnLast = 0
@@ -557,12 +557,12 @@ Partial Module modMain
                             Else
                                 intPosn = InStr(intPosnLast + 1, SrchSymp(intIndex).strRubric.ToUpper, strSearch.ToUpper)
                                 While intPosn > intPosnLast
-                                    If intPosn = 2 Then
+                                    If intPosn = 1 Then
                                         intPosnLast = intPosn
                                         bPolyflag(intCount) = True
                                         Exit While
                                     Else
-                                        If intPosn > 2 And intCount > 0 Then
+                                        If intPosn > 1 And intCount > 0 Then
                                             If SrchSymp(intIndex).strRubric.Substring(intPosn - 2, 1) Like "[!a-zA-Z]" Then
                                                 intPosnLast = intPosn
                                                 bPolyflag(intCount) = True
@@ -602,7 +602,7 @@ Partial Module modMain
                 End If
             End If
 
-            If bPolyflag(0) = True Then
+            If intFirst >= 0 Then
                 If intFirst < 0 Then intFirst = 0
                 If intFirst <= fDRAVIRIO.VScrollBar1.Maximum Then
                     fDRAVIRIO.VScrollBar1.Value = intFirst
