@@ -423,12 +423,11 @@ Partial Friend Class FrmRepert
                                             sCntPresent = tXRefData(asList(XRefForm.nSelected).nIndex).nSymRef
                                             ' Walks back and then forward from the stored position
                                             ' to the first record whose lOrdRef is not below the
-                                            ' target. This relies on recSymptom being in ascending
-                                            ' lOrdRef order and on such a record existing.
-                                            While recSymptom(sCntPresent).lOrdRef > tempab.lOrdRef
+                                            ' target, or to an end of the array.
+                                            While sCntPresent > 0 AndAlso recSymptom(sCntPresent).lOrdRef > tempab.lOrdRef
                                                 sCntPresent -= 1
                                             End While
-                                            While recSymptom(sCntPresent).lOrdRef < tempab.lOrdRef
+                                            While sCntPresent < recSymptom.GetUpperBound(0) AndAlso recSymptom(sCntPresent).lOrdRef < tempab.lOrdRef
                                                 sCntPresent += 1
                                             End While
                                             ' Assigning a Value outside Minimum..Maximum throws,

@@ -30,8 +30,8 @@ Partial Module modMain
             lEntriesCount = CInt(brXRef.BaseStream.Length)
             ' First try the record at slot loSr. Each record is 20 bytes: five Int32 values in the
             ' order read below. A hit here saves the search.
-            If (loSr * 20) > lEntriesCount Then
-                Return Nothing
+            If (loSr + 1) * 20 > lEntriesCount Then
+                ' No record at that slot; the search below looks for it.
             Else
                 brXRef.BaseStream.Position = (loSr * 20)
                 xRec.nChapter = brXRef.ReadInt32
@@ -153,6 +153,7 @@ Partial Module modMain
         Dim tSy As Symptom, xSy() As Symptom, s, s1 As String, x1 As Integer
         Dim fXRefList As New FrmXRef()
         Try
+            b = -1
             locOD = tXRefData(a).nEntries
             GetXRef(pSymptomlOrdref, locOD, tXRefData)
             ReDim asList(0)
@@ -249,6 +250,7 @@ Partial Module modMain
         Catch ex As Exception
         Finally
             fXRefList.Hide()
+            fXRefList.Dispose()
         End Try
         ShowXRefList = b
     End Function
@@ -359,11 +361,11 @@ Partial Module modMain
                             If tXRefData(asList(nSelected).nIndex).nSymRef <= .VScrollBar1.Maximum Then
                                 Dim lIndex As Long = tXRefData(asList(nSelected).nIndex).nSymRef
                                 ' Step down and then up from nSymRef. The view ends on the first
-                                ' rubric whose ordref is not below nXRRub.
-                                While recSymptom(CInt(lIndex)).lOrdRef > nXRRub
+                                ' rubric whose ordref is not below nXRRub, or at an end of the array.
+                                While lIndex > 0 AndAlso recSymptom(CInt(lIndex)).lOrdRef > nXRRub
                                     lIndex = lIndex - 1
                                 End While
-                                While recSymptom(CInt(lIndex)).lOrdRef < nXRRub
+                                While lIndex < recSymptom.GetUpperBound(0) AndAlso recSymptom(CInt(lIndex)).lOrdRef < nXRRub
                                     lIndex = lIndex + 1
                                 End While
                                 .VScrollBar1.Value = CInt(lIndex)
@@ -410,7 +412,7 @@ Partial Module modMain
                         index = Array.BinarySearch(recSymptom, nXRRub, compObj2001)
                         If index >= 0 Then
                             .FindRubricinHierarchXRef(recSymptom(index))
-                        Else
+                        ElseIf tXRefData(asList(nSelected).nIndex).nSymRef <= recSymptom.GetUpperBound(0) Then
                             .FindRubricinHierarchXRef(recSymptom(CInt(tXRefData(asList(nSelected).nIndex).nSymRef)))
                         End If
                     End If
@@ -429,14 +431,14 @@ Partial Module modMain
         Dim aMenuItem As MenuItem
         aMenuItem = Nothing
         With fDRAVIRIO
+            ' Cuts the name at the first null character.
+            If InStr(SaveFileName, vbNullChar, CompareMethod.Text) > 0 Then SaveFileName = SaveFileName.Substring(0, SaveFileName.IndexOf(ControlChars.NullChar))
             s = System.IO.Path.GetDirectoryName(SaveFileName)
             If Not s.EndsWith("\") Then s = s & "\"
             ' SaveDir takes the case file's folder only when that folder exists. It always ends in
             ' a backslash.
             If Len(Dir(s, FileAttribute.Directory)) > 0 And Len(s) > 0 Then SaveDir = s
             If Not SaveDir.EndsWith("\") Then SaveDir = SaveDir & "\"
-            ' Cuts the name at the first null character.
-            If InStr(SaveFileName, vbNullChar, CompareMethod.Text) > 0 Then SaveFileName = SaveFileName.Substring(0, SaveFileName.IndexOf(ControlChars.NullChar))
             If IO.File.Exists(TempSaveDir & sTempFile) Then IO.File.Delete(TempSaveDir & sTempFile)
 
             .PicClips.Refresh()
