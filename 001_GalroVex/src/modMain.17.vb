@@ -139,10 +139,10 @@ Partial Module modMain
         nHt = cht
         ' Assigning this result to an Integer rounds to even: a 1000-wide window on a 1921-wide
         ' desktop gives 460.5, stored as 460. A 2000-wide window on a 1920-wide desktop gives -40,
-        ' so the width becomes 1960 and the left edge is the desktop's.
+        ' so the width becomes 1920 and the left edge is the desktop's.
         cwid = (DeskTopRct.Width - cwid) / 2
         If cwid < 0 Then
-            nWid = nWid + cwid
+            nWid = DeskTopRct.Width
             cwid = 0
         End If
         nLeft = DeskTopRct.Left + cwid
@@ -193,8 +193,8 @@ Partial Module modMain
         Dim br As New BinaryReader(fs, fEnc)
         Try
             Dim lLength As Long = br.BaseStream.Length
-            cRec.Initialize()
             Do While br.BaseStream.Position < lLength
+                cRec.Initialize()
                 cRec.lOrdRef = Convert.ToInt64(br.ReadUInt32())
                 ' The rubric is a fixed 100-character field, and its padding stays in strRubric.
                 cRec.strRubric = New String(br.ReadChars(100))
@@ -316,8 +316,7 @@ Partial Module modMain
                             strRec = strRec.Replace(strRec.Substring(j, 1), " ")
                         End If
                     Next
-                    strRec = Convert.ToString(cRec.strRubric)
-                    bw.Write(Mid(strRec, 1, Len(strRec) - 1))
+                    bw.Write(strRec)
                 End If
 
                 lenx = Convert.ToInt32(cRec.iBkPt)
@@ -412,9 +411,9 @@ Partial Module modMain
                 MsgBox("Error array size")
             End If
             For nRow = 0 To recRemedy.GetUpperBound(0)
-                ' An element is reported only when both its remedy code and its source code differ
-                ' from the file.
-                If recRemedy(nRow).iCodeRem <> rec(nRow).iCodeRem And recRemedy(nRow).iCodeSrc <> rec(nRow).iCodeSrc Then
+                ' An element is reported when its remedy code or its source code differs from the
+                ' file.
+                If recRemedy(nRow).iCodeRem <> rec(nRow).iCodeRem Or recRemedy(nRow).iCodeSrc <> rec(nRow).iCodeSrc Then
                     MsgBox("Error element " & nRow & " " & recRemedy(nRow).iCodeRem)
                 End If
             Next
@@ -479,6 +478,7 @@ Partial Module modMain
         If fR.PicAna.Width + 24 + nRemWid > fR.Width Then
             ' The first remedy whose Val0 is 0 ends the list, so nC becomes nRemWid times the
             ' number of remedies before it. From here on, nC holds a width, not a height.
+            nC = nRemWid * (fR.assort.GetUpperBound(0) + 1)
             For j = 0 To fR.assort.GetUpperBound(0)
                 If fR.assort(j).Val0 = 0 Then
                     nC = nRemWid * j
