@@ -144,12 +144,13 @@ Public Class AnalysisJobTests
     ''' <summary>
     ''' Anxiety combined with a second rubric: all their remedies or only those of both, each at
     ''' grade 1, the highest or the lowest of its grades; with no remedy in common the code says so
-    ''' and leaves the clipboard as it was.
+    ''' and leaves the clipboards as they were.
     ''' </summary>
     <Theory, MemberData(NameOf(Combinations))>
     Public Sub CombinedRubric_TakesTheChosenRemediesAndGrades(ByVal bCommon As Boolean, ByVal sGrade As String, ByVal sSecond As String, ByVal sRemedies As String)
         Program()
         fDRAVIRIO.Newcase(False, True)
+        If sRemedies = "" Then CaseClipboard(1, 901, "Anxiety", "Fear", "Irritability")
         Dim fc As FrmClip = CaseClipboard(0, 901, "Anxiety", sSecond)
         fc.MnuSelAll.PerformClick()
         Using answers As New DialogAnswers With {.FormAnswer = Function(f)
@@ -164,6 +165,7 @@ Public Class AnalysisJobTests
         End Using
         If sRemedies = "" Then
             Assert.Equal("Anxiety 1, " & sSecond & " 1", Rubrics(0))
+            Assert.Equal("Anxiety 1, Fear 1, Irritability 1", Rubrics(1)) ' another clipboard keeps its rubrics
         Else
             Assert.Equal("Anxiety/" & sSecond & " 1", Rubrics(0))
             Dim l As New List(Of String)

@@ -293,12 +293,18 @@ Partial Module modMain
                 If Index2 < rems.GetUpperBound(0) Then
                     ReDim Preserve rems(Index2)
                 End If
-                ' With no common remedy, the second dimension of ClipData and ClipSymp is cut to
-                ' the o slots before the first free one, and no combined rubric is added.
+                ' With no common remedy, the second dimension of ClipData and ClipSymp is cut
+                ' after the last slot in use in any row, and no combined rubric is added.
                 If Index2 = -1 Then
                     MsgBox(LocGetStr(ELocGuruStringID.LocGuru_str))
+                    For k = 0 To ClipData.GetUpperBound(0)
+                        For m = o To ClipData.GetUpperBound(1)
+                            If ClipData(k, m).Counter <> 0 Then o = m + 1
+                        Next m
+                    Next k
                     ReDim Preserve ClipData(UBound(ClipData, 1), o - 1)
                     ReDim Preserve ClipSymp(ClipSymp.GetUpperBound(0), o - 1)
+                    PatientData.Dispose()
                     Exit Sub
                 Else
                     ' i was reused as a rubric count, so the write position is taken again from
@@ -504,6 +510,7 @@ Partial Module modMain
             Next
         End If
         rems = Nothing
+        PatientData.Dispose()
         Exit Sub
 
 Horst:
@@ -513,8 +520,9 @@ Horst:
             Resume Next
         End If
         MsgBox(Err.Number & ": " & Err.Description, , "Vision")
-        ' Resume runs the failing statement again after the message.
-        Resume
+        ' The routine ends after the message.
+        PatientData.Dispose()
+        Exit Sub
 
     End Sub
 #End Region
