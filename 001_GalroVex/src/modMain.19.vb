@@ -128,7 +128,9 @@ Partial Module modMain
         ' The fifth point repeats the first to close the tick outline; the shape spans x+1 to x+15
         ' and y+2 to y+16.
         tickPoint(4).X = x + 1
-        eg.FillPolygon(New SolidBrush(Colour), tickPoint) 'needs to be drawn from points
+        Using tickBrush As New SolidBrush(Colour)
+            eg.FillPolygon(tickBrush, tickPoint) 'needs to be drawn from points
+        End Using
     End Sub
     Public Sub ReadChapters2(FileName As String, ByRef Axt As TreeView, ByRef eNode As TreeNode, Optional bSelectOne As Boolean = False)
         Dim Addnode As TreeNode
@@ -346,6 +348,7 @@ Partial Module modMain
         ElseIf File.Exists(sAppPath & "MyNotes.ini") Then
             Dim fOpen As New FileStream(sAppPath & "MyNotes.ini", FileMode.Open)
             Dim fBinRead As New BinaryReader(fOpen, fEncA)
+            Try
             g_asBook.Clear()
             Do While fBinRead.BaseStream.Position < fBinRead.BaseStream.Length
                 aBook = fBinRead.ReadString.Split("\")
@@ -359,8 +362,10 @@ Partial Module modMain
                 End If
                 g_asBook.Add(oA)
             Loop
+            Finally
             fBinRead.Close()
             fOpen.Close()
+            End Try
         End If
     End Sub
 
