@@ -195,7 +195,7 @@ Partial Module modMain
         fntPane(2) = Color.FromArgb(GetDefaultLng("Pane", "Dictionary Heading Colour", 0))
         fntPane(3) = Color.FromArgb(GetDefaultLng("Pane", "Dictionary Colour", Color.White.ToArgb))
         fntPane(5) = Color.FromArgb(GetDefaultLng("Pane", "Rep Explorer Colour", 0))
-        If fntPane(1) = Color.Black Then fntPane(1) = Color.White
+        If fntPane(1).ToArgb = Color.Black.ToArgb Then fntPane(1) = Color.White
 
         ' Section names are one-based, so i = 0 reads "Clipboard 1 Bgd". A missing value gives
         ' white.
