@@ -54,12 +54,12 @@ Partial Module modMain
                             fDRAVIRIO.LoadDisplay(CType(fDRAVIRIO.TreeView1.SelectedNode.Tag, RepData).ChapterCode)
                         End If
                         ' Exit For here leaves only the inner loop; the outer loop stops on the
-                        ' SelectedNode test that follows.
+                        ' inner-loop index test that follows.
                         Exit For
                     End If
                 Next nNd2
                 '
-                If Not IsNothing(fDRAVIRIO.TreeView1.SelectedNode) Then Exit For
+                If nNd2 < fDRAVIRIO.TreeView1.Nodes(nNd1).GetNodeCount(False) Then Exit For
             Next nNd1
             ' With no match, compressed mode falls back to the first child of the first top-level
             ' node. The other mode leaves the selection unchanged.
@@ -91,7 +91,7 @@ Partial Module modMain
                     End If
                 Next nNd2
                 '
-                If Not IsNothing(fDRAVIRIO.TreeView1.SelectedNode) Then Exit For
+                If nNd2 < fDRAVIRIO.TreeView1.Nodes(nNd1).GetNodeCount(False) Then Exit For
             Next nNd1
         End If
     End Sub
@@ -356,6 +356,7 @@ Partial Module modMain
             If IsNothing(RegistryKey) Then
                 ' add the missing key
                 RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.CreateSubKey(sRegistryKeyName)
+                If RegistryKey IsNot Nothing Then RegistryKey.Close()
                 RegistryKey = Global.Microsoft.Win32.Registry.LocalMachine.OpenSubKey(sRegistryKeyName, True)
             End If
             ' write the value
