@@ -403,15 +403,17 @@ Partial Module modMain
                     sFileName = sFileName.Replace(sFileName.Substring(sFileName.IndexOfAny(sInvalids), 1), " ")
 
                     'Test if the file name is in g_asBook
-                    mNote = New MyNoteBook With {.SFile = Path.GetFileNameWithoutExtension(sFile)}
+                    mNote = New MyNoteBook With {.SFile = Path.GetFileNameWithoutExtension(sFile), .SFolder = ""}
                     nPos = g_asBook.IndexOf(mNote)
 
                     'Store the note again if found
                     If nPos > -1 Then
+                        mNote.SFile = sFileName
                         g_asBook(nPos) = mNote
                     End If
 
                     File.Move(sFile, sAppPath & "My Notes\" & sFileName & Path.GetExtension(sFile))
+                    sFile = sAppPath & "My Notes\" & sFileName & Path.GetExtension(sFile)
                 Loop
             End If
         Next
@@ -436,16 +438,18 @@ Partial Module modMain
                         'Find my note's index
                         mNote = New MyNoteBook With {.SFile = Path.GetFileNameWithoutExtension(sFile)}
                         ' The entry is looked up by the old name. When found, it is replaced by a
-                        ' new MyNoteBook whose SFile is the cleaned name.
+                        ' new MyNoteBook whose SFile is the cleaned name, in the same folder.
                         nPos = GetMyNotesIndex(mNote.SFile)
 
                         'Assign the valid file name if found
                         If nPos > -1 Then
                             mNote.SFile = sFileName
+                            mNote.SFolder = g_asBook(nPos).SFolder
                             g_asBook(nPos) = mNote
                         End If
 
                         File.Move(sFile, sDir & "\" & sFileName & Path.GetExtension(sFile))
+                        sFile = sDir & "\" & sFileName & Path.GetExtension(sFile)
                     Loop
                 End If
             Next
@@ -483,8 +487,8 @@ Partial Module modMain
         'Variables
         Dim aFiles As String()
         Dim sKeyword As String
-        Dim fs As FileStream
-        Dim br As BinaryReader
+        Dim fs As FileStream = Nothing
+        Dim br As BinaryReader = Nothing
         Dim cnt As Integer
         Dim rec As Integer
         Dim fsPos As Long
@@ -616,7 +620,8 @@ Partial Module modMain
             Next
         Catch
         Finally
-
+            If br IsNot Nothing Then br.Close()
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
@@ -688,9 +693,11 @@ Partial Module modMain
                         CInt(szCaraBlock.Width), CInt(nHeight), _
                         CInt((szCaraBlock.Width + szCaraBlock.Height) / 8))
 
-                    DrawRoundRect(g, New Pen(Color.Black, 1), CInt(r.Left + (r.Width - szCaraBlock.Width) / 2), CInt(nVert), _
-                        CInt(szCaraBlock.Width), CInt(nHeight), _
-                        CInt((szCaraBlock.Width + szCaraBlock.Height) / 8))
+                    Using pBlack As New Pen(Color.Black, 1)
+                        DrawRoundRect(g, pBlack, CInt(r.Left + (r.Width - szCaraBlock.Width) / 2), CInt(nVert), _
+                            CInt(szCaraBlock.Width), CInt(nHeight), _
+                            CInt((szCaraBlock.Width + szCaraBlock.Height) / 8))
+                    End Using
 
                 End If
 
@@ -711,9 +718,11 @@ Partial Module modMain
                             CInt(szRxCaraBlock.Width), CInt(nHeight), _
                             CInt((szRxCaraBlock.Width + szRxCaraBlock.Height) / 8))
 
-                    DrawRoundRect(g, New Pen(Color.Black, 1), CInt(r.Left + (r.Width - szRxCaraBlock.Width) / 2), CInt(nVert), _
-                            CInt(szRxCaraBlock.Width), CInt(nHeight), _
-                            CInt((szRxCaraBlock.Width + szRxCaraBlock.Height) / 8))
+                    Using pBlack As New Pen(Color.Black, 1)
+                        DrawRoundRect(g, pBlack, CInt(r.Left + (r.Width - szRxCaraBlock.Width) / 2), CInt(nVert), _
+                                CInt(szRxCaraBlock.Width), CInt(nHeight), _
+                                CInt((szRxCaraBlock.Width + szRxCaraBlock.Height) / 8))
+                    End Using
 
                 End If
             End If
