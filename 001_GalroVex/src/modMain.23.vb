@@ -392,6 +392,7 @@ Partial Module modMain
                 & "Data Source=""" & sDataBaseFolder & "cases.mdb"";Password=;Jet OLEDB:Engine Type=4;Jet OLEDB:Global Bulk Transactions=1;Provider=""Microsoft.Jet.OLEDB.4.0"";Jet OLEDB:System database=;Jet OLEDB:SFP=False;Extended Properties=;Mode=Share Deny None;" _
                 & "Jet OLEDB:New Database Password=;Jet OLEDB:Create System Database=False;Jet OLEDB:Don't Copy Locale on Compact=False;Jet OLEDB:Compact Without Replica Repair=False;User ID=Admin;Jet OLEDB:Encrypt Database=False"
             oledbConnection2.Open()
+            Try
 
             OledbCommand1 = New OleDbCommand("SELECT * FROM Consultation;", oledbConnection2)
 
@@ -446,7 +447,9 @@ Partial Module modMain
                 Next
 
             End If
-            oledbConnection2.Close()
+            Finally
+                oledbConnection2.Close()
+            End Try
         End If
     End Sub
 
@@ -555,11 +558,11 @@ Partial Module modMain
 
     Public Sub StartSplash(ByVal lpFileCt As Integer)
 
-        fSpl.ShowDialog()
-        fSpl.Refresh()
-
         fSpl.ProgressBar1.Maximum = 10 + lpFileCt
         fSpl.Timer1.Start()
+
+        fSpl.ShowDialog()
+        fSpl.Refresh()
 
     End Sub
 
