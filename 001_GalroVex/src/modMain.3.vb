@@ -268,6 +268,9 @@ Partial Module modMain
 
             Catch ex As Exception
                 'if it goes BANG, it just goes
+            Finally
+                aBReader.Close()
+                aFstream.Close()
             End Try
 
         End If
@@ -320,9 +323,12 @@ Partial Module modMain
 
                         ' BinarySearch needs a sorted list, which is why the list is sorted in the
                         ' Finally after every file. Words added while reading the current file are
-                        ' not yet in sorted order.
-                        If sWord.Trim.Length > 0 AndAlso aAthIndex.BinarySearch(sWord) < 0 Then
-                            aAthIndex.Add(sWord)
+                        ' inserted at their sorted position.
+                        If sWord.Trim.Length > 0 Then
+                            nPos = aAthIndex.BinarySearch(sWord)
+                            If nPos < 0 Then
+                                aAthIndex.Insert(Not nPos, sWord)
+                            End If
                         End If
                     Loop
                 Catch ex As Exception
@@ -407,8 +413,11 @@ NextGSFile:
 
                         End Try
 
-                        If sWord.Trim.Length > 0 AndAlso aAthIndex.BinarySearch(sWord) < 0 Then
-                            aAthIndex.Add(sWord)
+                        If sWord.Trim.Length > 0 Then
+                            nPos = aAthIndex.BinarySearch(sWord)
+                            If nPos < 0 Then
+                                aAthIndex.Insert(Not nPos, sWord)
+                            End If
                         End If
                     Loop
                 Catch ex As Exception
@@ -533,6 +542,7 @@ NextGSFile:
                 End If
                 Dim Fstream2 As New FileStream(lpString, FileMode.CreateNew)
                 Dim BWriter2 As New BinaryWriter(Fstream2, fEnc)
+                Try
                 AthSetIndexFilePath(sAppPath & "Index\")
                 AthSetCurrentIndexFile(-1)
                 nWordPos = 0
@@ -572,13 +582,19 @@ NextGSFile:
                     ' writes nothing and leaves the position unchanged.
                     nWordPos = BWriter2.BaseStream.Position
                 Next
-                BWriter2.Close()
-                Fstream2.Close()
-                BWriter.Close()
-                Fstream.Close()
+                Finally
+                    BWriter2.Close()
+                    Fstream2.Close()
+                    BWriter.Close()
+                    Fstream.Close()
+                End Try
             Catch ex As Exception
+                Exit Sub
+            Finally
+                aBReader.Close()
+                aFstream.Close()
             End Try
-            ' This runs even when the build above failed. After the rename, LoadAthInd no longer
+            ' This runs only when the build above succeeded. After the rename, LoadAthInd no longer
             ' finds ATHIDX1Ordered and builds its list from the .1 files only, Classic.1 included.
             ' A second call finds no file and does nothing.
             File.Move(sAppPath & "Index\ATHIDX1Ordered", sAppPath & "Index\ATHIDX1Ordered.old")
