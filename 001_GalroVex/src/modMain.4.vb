@@ -230,6 +230,7 @@ Partial Module modMain
                     End If
                 Else
                     nRow = dv.Find(aKeys(0).Trim)
+                    If nRow > -1 Then asAuthEx.Add(CInt(dv(nRow)("Author Number")))
                 End If
                 nIndex += 1
                 sItem = GetStringValue("Author", nIndex, "")
