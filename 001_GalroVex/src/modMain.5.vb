@@ -37,6 +37,11 @@ Partial Module modMain
         Catch ex As Exception
             MsgBox(ex.Message, 0, "WriteMMSrchOrder")
         Finally
+            Try
+                If bReader IsNot Nothing Then bReader.Close()
+                If bFile IsNot Nothing Then bFile.Close()
+            Catch
+            End Try
 
         End Try
 
@@ -79,6 +84,8 @@ Partial Module modMain
         Catch ex As Exception
             MsgBox(ex.Message, 0, "ReadRepExcl")
         Finally
+            If bReader IsNot Nothing Then bReader.Close()
+            If bFile IsNot Nothing Then bFile.Close()
             ' FreeFile never returns 0, so a nonzero number means the text file was opened.
             If iFileNum > 0 Then
                 FileClose(iFileNum)
@@ -125,6 +132,8 @@ Partial Module modMain
         Catch ex As Exception
             MsgBox(ex.Message, 0, "ReadMMExcl")
         Finally
+            If bReader IsNot Nothing Then bReader.Close()
+            If bFile IsNot Nothing Then bFile.Close()
             If iFileNum > 0 Then
                 FileClose(iFileNum)
             End If
@@ -239,7 +248,8 @@ Partial Module modMain
         Catch ex As Exception
             MsgBox(ex.Message, 0, "ReadMMSrchExcl")
         Finally
-
+            If bReader IsNot Nothing Then bReader.Close()
+            If bFile IsNot Nothing Then bFile.Close()
         End Try
     End Sub
 
