@@ -105,6 +105,7 @@ Partial Module modSearch
                                         ' rubric contains a hit word, ContainsHitWord stops any
                                         ' further replacement, so the first hit in that order is
                                         ' kept.
+                                        Dim rLookup As Symptom = r
                                         For s = sl.nSc To sl.nSc - 5 Step -1 'Get previous rubrics until match found
                                             If Not ContainsHitWord(r) Then
                                                 r = GetRepertory(s, CType(srchLookup(nTmp), SLU).nCh, False)
@@ -116,6 +117,7 @@ Partial Module modSearch
                                                 r = GetRepertory(s, CType(srchLookup(nTmp), SLU).nCh, False)
                                             End If
                                         Next
+                                        If Not ContainsHitWord(r) Then r = rLookup
                                         ' In this chapter branch t is only a counter. It is reset
                                         ' below, and the result size comes from al.Count, so these
                                         ' decrements do not remove entries from the result.
@@ -207,11 +209,12 @@ Partial Module modSearch
 
                                     If SrchSymp(t).lOrdRef \ 1000000 <> CType(srchLookup(s), SLU).nCh Then SrchSymp(t).lOrdRef = CType(srchLookup(s), SLU).nCh * 1000000L + SrchSymp(t).lOrdRef Mod 1000000
 
-                                    ' Only lCrossRef is tested in this branch; remedies are not
-                                    ' looked at.
+                                    ' Rubrics with neither a cross reference nor a remedy are
+                                    ' dropped.
                                     If bSuppressRubNoRemSrchByAll Then
-                                        If SrchSymp(t).lCrossRef = 0 Then
+                                        If SrchSymp(t).lCrossRef = 0 AndAlso (IsNothing(SrchSymp(t).uRem) OrElse SrchSymp(t).uRem.Count = 0) Then
                                             t -= 1
+                                            Continue For
                                         End If
                                     End If
 
@@ -415,6 +418,7 @@ SkipIt:
                                     If bSuppressRubNoRemSrchByAll Then
                                         If SrchSymp(t).lCrossRef = 0 Then
                                             t -= 1
+                                            Continue For
                                         End If
                                     End If
 
