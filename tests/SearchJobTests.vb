@@ -402,6 +402,7 @@ Public Class SearchJobTests
     <InlineData("fear disease", "51.3 52.3")>
     <InlineData("weeping=anxiety", "51.3")>
     <InlineData("weeping#anxiety", "")>
+    <InlineData("and hands", "51.4")>
     Public Sub MateriaMedicaSearch_FindsTheWordsInTheSamePlace(ByVal sQuery As String, ByVal sHits As String)
         OpenSearch(1)
         Dim messages As List(Of String) = Search(sQuery)

@@ -513,7 +513,7 @@ Partial Module modSearch
                             Dim d2() As String = d1(b).Split(" ")
                             For a = 0 To d2.GetUpperBound(0)
                                 If parstr.IndexOf(d2(a)) > -1 Then
-                                    sSearch = sSearch.Replace(d2(a), "")
+                                    sSearch = Regex.Replace(sSearch, "(?<![^ \r\n])" & Regex.Escape(d2(a)) & "(?![^ \r\n])", "")
                                 End If
                             Next a
                         Next b
@@ -785,11 +785,11 @@ Partial Module modSearch
                             FileClose(fileVar)
 
                         ElseIf Directory.Exists(sAppPath & "My Notes") Then
-                            ' Without MyIndex.txt, every .rtf in My Notes is keyed by its full
-                            ' path, with its 1-based position as the value.
+                            ' Without MyIndex.txt, every .rtf in My Notes is keyed by its file
+                            ' name, with its 1-based position as text as the value.
                             AddFiles = Directory.GetFiles(sAppPath & "My Notes", "*.rtf")
                             For a = 0 To AddFiles.GetUpperBound(0)
-                                lstAddFiles.Add(AddFiles(a), a + 1)
+                                lstAddFiles.Add(Path.GetFileName(AddFiles(a)), (a + 1).ToString)
                             Next
                         End If
 
@@ -1069,7 +1069,7 @@ Partial Module modSearch
                             If Not LastBk = dd.nBk Then
 
                                 If rfkBk.IndexOf(dd.nBk) = -1 Then
-                                    If dd.nBk = 1817 And dt = 0 Then
+                                    If dd.nBk = 1817 And dd.nCh = 0 Then
 
                                     Else
                                         rfkBk.Add(dd.nBk)
@@ -1094,6 +1094,7 @@ Partial Module modSearch
 
                             Else
                                 srchLookup.Add(dd)
+                                If rfkBk.IndexOf(dd.nBk) = -1 Then rfkBk.Add(dd.nBk)
                             End If
                         Next
                     End If
@@ -1444,6 +1445,7 @@ Partial Module modSearch
                 End Try
                 Dim SearchKey(1) As String
                 dd = New SLU
+                srchPix = New ArrayList
 
                 For d = 0 To srchLookup.Count - 1
                     Try
