@@ -64,6 +64,8 @@ Partial Module modSearch
                 For Each iCode In arrHighlight
                     ' copy highlighted rubrics and display in drug clipboard
                     Index = iCode ' select clipboard giving index number
+                    ReDim ClipTemp(0)
+                    iTemp = -1
 
                     If fDRAVIRIO.picrowindex < 0 Then fDRAVIRIO.picrowindex = 0
                     For i = 0 To ClipData.GetUpperBound(1)
@@ -77,7 +79,7 @@ Partial Module modSearch
                     If j > ClipData.GetUpperBound(1) And ClipData(Index, ClipData.GetUpperBound(1)).Counter <> 0 Then
                         ReDim Preserve ClipData(ClipData.GetUpperBound(0), j)
                     Else
-                        j = j - 1 : If j < 0 Then j = 0
+                        j = i
                     End If
 
                     ClipData(Index, j).Counter = i + 1
