@@ -80,7 +80,7 @@ Partial Module modSearch
                     If y > ClipData.GetUpperBound(1) And ClipData(Index, ClipData.GetUpperBound(1)).Counter <> 0 Then
                         ReDim Preserve ClipData(ClipData.GetUpperBound(0), y)
                     Else
-                        y = y - 1
+                        y = l
                         If y < 0 Then y = 0
                     End If
                     ClipData(Index, y).Counter = l + 1
@@ -280,7 +280,8 @@ Partial Module modSearch
                     End With
                 Next iAuth
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Copy Search")
         Finally
             ' This runs on every exit, including cancel and errors, and uses whatever Index holds
             ' at that point.
