@@ -132,6 +132,7 @@ Public Class SearchJobTests
         Assert.Empty(Search(""))
         Assert.Equal(sTree, ResultTree())
         If sLastChapter.Length > 0 Then
+            Assert.Equal("Combined, " & sPicks, fDRAVIRIO.SRepLabel.Text) ' the book shown, then what was searched
             fDRAVIRIO.TreeView5.SelectedNode = fDRAVIRIO.TreeView5.Nodes(0).LastNode
             Assert.Equal(sLastChapter.Split("|"c), Shown())
         End If

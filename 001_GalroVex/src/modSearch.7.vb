@@ -235,16 +235,16 @@ Partial Module modSearch
             keep = ""
 
             For nnp = 0 To fSrch.TvSelThemes.GetNodeCount(False) - 1
-                ' Each theme is prefixed with ", ". For example, chapter "Mind" with themes
-                ' "Anger" and "Fear" gives "Mind, Anger, Fear".
+                ' Each theme is prefixed with ", ". For example, chapter "Mind" of "Combined" with
+                ' themes "Anger" and "Fear" gives "Combined, Mind, Anger, Fear".
                 keep = keep & ", " & fSrch.TvSelThemes.Nodes.Item(nnp).Text
             Next
 
             If CType(fDRAVIRIO.TreeView5.SelectedNode.Tag, RepData).ChapterCode > -1 Then
-                fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Text & keep
+                fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Parent.Text & ", " & fDRAVIRIO.TreeView5.SelectedNode.Text & keep
 
             Else
-                fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Parent.Text & ", " & fDRAVIRIO.TreeView5.SelectedNode.Text & keep
+                fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Text & keep
 
             End If
 

@@ -107,7 +107,7 @@ Partial Module modSearch
 															Exit For
 														End If
 													Next 
-													If Not isRubHit Then acConnections(ndx).strRubric = rRub.strRubric
+													If Not isRubHit AndAlso ndx = l Then acConnections(ndx).strRubric = rRub.strRubric
 												Next 
 												'fix error in text.
 												If (InStr(acConnections(l).strRubric, vbNullChar, CompareMethod.Text) > 0) Then
@@ -268,9 +268,9 @@ Partial Module modSearch
 				sRubric = sRubric & ", " & fSrch.TvSelThemes.Nodes.Item(i).Text
 			Next 
 			If (CType(fDRAVIRIO.TreeView5.SelectedNode.Tag, RepData).ChapterCode > -1) Then
-				fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Text & sRubric
-			Else
 				fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Parent.Text & ", " & fDRAVIRIO.TreeView5.SelectedNode.Text & sRubric
+			Else
+				fDRAVIRIO.SRepLabel.Text = fDRAVIRIO.TreeView5.SelectedNode.Text & sRubric
 			End If
 			srchHit = True
 		Else
@@ -343,6 +343,10 @@ Partial Module modSearch
 				If k < acConnections.GetUpperBound(0) Then ReDim Preserve acConnections(k)
 			Catch ex As Exception
 				MessageBox.Show(ex.Message, "Connection Loader")
+				If conFile Is Nothing Then
+					ReDim acConnections(0)
+					acConnections(0).Initialize()
+				End If
 			Finally
 				If conFile IsNot Nothing Then conFile.Close()
 				System.Windows.Forms.Cursor.Current = ofcurs
@@ -425,6 +429,10 @@ Partial Module modSearch
 				If lis < acConnections.GetUpperBound(0) Then ReDim Preserve acConnections(lis)
 			Catch ex As Exception
 				MessageBox.Show(ex.Message, "Connection Reader")
+				If conFile Is Nothing Then
+					ReDim acConnections(0)
+					acConnections(0).Initialize()
+				End If
 			Finally
 				If conFile IsNot Nothing Then conFile.Close()
 				System.Windows.Forms.Cursor.Current = ofcurs
