@@ -21,9 +21,11 @@ Partial Module modSearch
         With aHyp(aHyp.GetUpperBound(0))
           .Rect.Y = Y
           ' b is 1-based, so the first b - 1 characters are the text to the left of the match.
-          .Rect.X = X + fDRAVIRIO.PicDisplay.CreateGraphics.MeasureString(strText.Substring(0, b - 1), fFont).Width
-          .Rect.Height = fDRAVIRIO.PicDisplay.CreateGraphics.MeasureString(strText, fFont).Height
-          .Rect.Width = X + fDRAVIRIO.PicDisplay.CreateGraphics.MeasureString(strText.Substring(b - 1), fFont).Width
+          Using gr As System.Drawing.Graphics = fDRAVIRIO.PicDisplay.CreateGraphics
+            .Rect.X = X + gr.MeasureString(strText.Substring(0, b - 1), fFont).Width
+            .Rect.Height = gr.MeasureString(strText, fFont).Height
+            .Rect.Width = gr.MeasureString(strText.Substring(b - 1), fFont).Width
+          End Using
           .hypertext = strText
           .bXRef = False
           .nMkr = nctr
@@ -105,7 +107,7 @@ Partial Module modSearch
 ' After any hit, this steps back to the first node of the matching run.
 FindRest:
     'Find first entry in array
-    Do While Middle > 0
+    Do While Middle >= 0
       If tvw.Nodes(Middle).Text.Length >= LSrch Then
         If StrComp(tvw.Nodes(Middle).Text.Substring(0, LSrch), Searched, CompareMethod.Text) = -1 Then
           Middle += 1
@@ -119,6 +121,7 @@ FindRest:
       End If
       Middle -= 1
     Loop
+    If Middle < 0 Then Middle = 0
 
     If Middle <= tvw.GetNodeCount(False) - 1 Then FindFirstNode = Middle
   End Function
@@ -488,7 +491,7 @@ FindRest:
     Dim i As Integer
     Dim j As Integer
     Dim wordoldpos As Integer
-    Dim strline() As String = sTB.ToString.Split(vbCr)
+    Dim strline() As String = sTB.ToString.Replace(vbLf, vbCr).Split(vbCr)
     newword = newword.Trim
     Dim words() As String
     Dim sLeft, sRight As String
