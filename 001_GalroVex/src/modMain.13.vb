@@ -120,6 +120,8 @@ Partial Module modMain
                 ' search from start, maybe too slow.
                 If intStartAt = 0 Then intStartAt = FindRubricPartialSeq(recSymptom, fs.Text0.Text, 0)
                 If intStartAt < 0 Then intStartAt = 0
+                ' Past the last rubric no rubric starts with box 0, so a backward search has none to scan.
+                If Srchorder < 0 AndAlso intStartAt > recSymptom.GetUpperBound(0) Then intStartAt = -1
 
                 'intstartat is the index of the symptom record to be checked
                 For intIndex = intStartAt To intSymptoms Step Srchorder
@@ -237,6 +239,7 @@ Partial Module modMain
                 If intStartAt = 0 Then intStartAt = FindRubricPartialSeq(recSymptom, strSrch(0), 0)
 
                 If intStartAt < 0 Then intStartAt = 0
+                If Srchorder < 0 AndAlso intStartAt > recSymptom.GetUpperBound(0) Then intStartAt = -1
 
                 For intIndex = intStartAt To intSymptoms Step Srchorder
 

@@ -35,7 +35,7 @@ Partial Module modSearch
         If imin > imax Then Return -1
         ' Walks back to the entry just before the run of equal keys, and adding 1 gives the run's
         ' first index. For a, b, b, b, c and key b, the probe at 2 walks to 0 and 1 is returned.
-        Do While imid > 0
+        Do While imid >= 0
             If System.String.Compare(CStr(modDeclare.aAthIndex(imid)), Searched, True) = 0 Then
                 imid -= 1
             Else
@@ -80,7 +80,7 @@ Partial Module modSearch
             End If
         Loop
         If imin > imax Then Return -1
-        Do While imid > 0
+        Do While imid >= 0
             ' A shorter entry ends the run of prefix matches.
             If CStr(modDeclare.aAthIndex(imid)).Length >= Searched.Length Then
                 If System.String.Compare(CStr(modDeclare.aAthIndex(imid)).Substring(0, l), Searched, True) = 0 Then
@@ -122,7 +122,7 @@ Partial Module modSearch
             End Select
         Loop
         If imin > imax Then Return -1
-        Do While imid > 0
+        Do While imid >= 0
             If System.String.Compare(CStr(modDeclare.aMMIndex(imid)).Trim(), Searched, True) = 0 Then
                 imid -= 1
             Else
@@ -163,7 +163,7 @@ Partial Module modSearch
             End If
         Loop
         If imin > imax Then Return -1
-        Do While imid > 0
+        Do While imid >= 0
             If CStr(modDeclare.aMMIndex(imid)).Length >= Searched.Length Then
                 If System.String.Compare(CStr(modDeclare.aMMIndex(imid)).Substring(0, l), Searched, True) = 0 Then
                     imid -= 1
@@ -196,7 +196,7 @@ Partial Module modSearch
         End If
 
         imin = CInt(IIf(IsNothing(StartingIndex), 0, StartingIndex))
-        imax = CInt(IIf(IsNothing(Endingindex), fMMIndex.Count - 1, Endingindex))
+        imax = CInt(IIf(Endingindex <= 0, fMMIndex.Count - 1, Endingindex))
         l = Len(Searched)
         Do While imin <= imax
             imid = (imin + imax) \ 2
@@ -517,7 +517,7 @@ Partial Module modSearch
                         ' one unknown word does not empty the combined search for the line. The
                         ' result is freed after every probe, before the next search.
                         If SearchIndexRemoveDuplicatesMem(Str.Split(" "c)(j), False, False, False, 0) = 0 Then
-                            Str = Str.Replace(Str.Split(" "c)(j), "")
+                            Str = RemoveWordAt(Str, j)
                         End If
                         FreeSearchResult()
                     Next
@@ -552,7 +552,7 @@ Partial Module modSearch
                     nWordNo = Str.Split(" "c).GetUpperBound(0)
                     For j = 0 To nWordNo
                         If SearchIndexRemoveDuplicatesMem(Str.Split(" "c)(j), False, False, False, 0) = 0 Then
-                            Str = Str.Replace(Str.Split(" "c)(j), "")
+                            Str = RemoveWordAt(Str, j)
                         End If
                         FreeSearchResult()
                     Next
@@ -734,6 +734,12 @@ Partial Module modSearch
     End Sub
 
 
+    Private Function RemoveWordAt(ByVal s As String, ByVal index As Integer) As String
+        Dim w As String() = s.Split(" "c)
+        w(index) = ""
+        Return String.Join(" ", w)
+    End Function
+
     Sub ReadChapSearch(ByRef FileName As String, ByRef achap As System.Collections.Generic.List(Of String))
 
         Try
@@ -750,8 +756,8 @@ Partial Module modSearch
             ' chapter is later named by its number.
             If (FileName.IndexOf(".nma") > 0) Then
                 If File.Exists(FileName) Then
-                    Dim fs_chap As New FileStream(FileName, FileMode.Open, FileAccess.Read)
-                    Dim br_chap As New BinaryReader(fs_chap, fEnc)
+                    Using fs_chap As New FileStream(FileName, FileMode.Open, FileAccess.Read)
+                    Using br_chap As New BinaryReader(fs_chap, fEnc)
 
                     Do While br_chap.BaseStream.Position < br_chap.BaseStream.Length
                         ' ReadString reads a length-prefixed string in the fEnc encoding, and the
@@ -763,6 +769,8 @@ Partial Module modSearch
 
                     br_chap.Close()
                     fs_chap.Close()
+                    End Using
+                    End Using
 
                 End If
             End If
