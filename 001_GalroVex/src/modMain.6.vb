@@ -146,7 +146,10 @@ Partial Module modMain
         End If
         ' Chapter 2600 being loaded forces 20-byte records even when no SDA file exists. The
         ' header check below can still reset this.
-        If nLoadedChapter = 2600 Then nRmoff = 20
+        If nLoadedChapter = 2600 Then
+            bV2 = True
+            nRmoff = 20
+        End If
         Try
             If bV2 Then
                 ' The 20-byte layout is accepted only when the file starts with the header -1, 2.
@@ -330,7 +333,7 @@ Partial Module modMain
                                         ii = dvChapter.Find(aSymptom(h).lOrdRef \ 1000000)
 
                                         If ii = -1 Then
-                                            .Chapter = sArr(2)
+                                            .Chapter = ""
                                             .Book = sArr(1)
                                         Else
                                             .Chapter = dvChapter(ii)(2)
@@ -341,8 +344,13 @@ Partial Module modMain
                                 Else
 
                                     ii = dvChapter.Find(aSymptom(h).lOrdRef \ 1000000)
-                                    .Chapter = dvChapter(ii)(2)
-                                    .Book = dvChapter(ii)(1)
+                                    If ii = -1 Then
+                                        .Chapter = ""
+                                        .Book = ""
+                                    Else
+                                        .Chapter = dvChapter(ii)(2)
+                                        .Book = dvChapter(ii)(1)
+                                    End If
 
                                 End If
                                 ' Remedies for this row take the slice Firstrem..Lastrem of the
@@ -507,7 +515,7 @@ Partial Module modMain
             ' when the copy stopped partway.
             fDRAVIRIO.PicDisplay.Refresh()
             bChangedClipboards = True
-            If CClipform.WindowState <> System.Windows.Forms.FormWindowState.Maximized Then
+            If Not IsNothing(CClipform) AndAlso CClipform.WindowState <> System.Windows.Forms.FormWindowState.Maximized Then
                 ' The clipboard form grows to its painted content height plus window borders and
                 ' 10 pixels, then is clamped so it does not pass the desktop bottom.
                 Using gPaint As Graphics = CClipform.PicDisplay.CreateGraphics
@@ -517,7 +525,7 @@ Partial Module modMain
                     CClipform.Height = DeskTopRct.Height - CClipform.Top
                 End If
             End If
-            CClipform.Visible = False
+            If Not IsNothing(CClipform) Then CClipform.Visible = False
             If bAutoRepert Then
                 Dim refclip As FrmRepert = Nothing
                 ' Each clipboard has at most one repertorisation form, matched by clipindex. A new
