@@ -289,7 +289,7 @@ Partial Module modMain
             ' The Finally block runs even when copying fails part-way. The clipboard is still
             ' marked changed and resized, and the analysis is still refreshed.
             bChangedClipboards = True
-            If fc.WindowState <> FormWindowState.Maximized Then
+            If fc IsNot Nothing AndAlso fc.WindowState <> FormWindowState.Maximized Then
                 ' PaintPage returns the height of the painted content. The window is sized to that
                 ' plus its non-picture area plus 10. With Height 400, picture 300 and nTot 500,
                 ' the result is 610.
@@ -301,7 +301,7 @@ Partial Module modMain
                 ' This keeps the window's bottom edge inside the desktop.
                 If fc.Bottom > DeskTopRct.Bottom Then fc.Height = DeskTopRct.Height - fc.Top
             End If
-            fc.Visible = False
+            If fc IsNot Nothing Then fc.Visible = False
             If bAutoRepert Then
                 Dim fr As FrmRepert = Nothing
                 Dim bFound As Boolean = False
