@@ -193,8 +193,13 @@ Partial Module modMain
                             End If
                         Else
                             Dim LoadedChapterRow = dvChapter.Find(aSymptom.lOrdRef \ 1000000)
-                            ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
-                            ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
+                            If LoadedChapterRow = -1 Then
+                                ClipData(frmC.clipindex, llRubricCtr).Chapter = ""
+                                ClipData(frmC.clipindex, llRubricCtr).Book = ""
+                            Else
+                                ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
+                                ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
+                            End If
                         End If
 
                         ' The rubric's remedies are appended as one contiguous run at the end of
@@ -243,13 +248,13 @@ Partial Module modMain
         Catch ex As Exception
 
         Finally
-            ' This runs even after an exception. It relies on ActivateClipboard having set frmC,
-            ' since frmC is used without a check below.
+            ' This runs even after an exception. frmC is only used below when ActivateClipboard
+            ' has set it.
             fDRAVIRIO.PicDisplay.Refresh()
             fDRAVIRIO.PicClips.Refresh() '06/11/09 adding a rubric does not change the ClipData array
             bChangedClipboards = True
             '26/08/05 changed the clipboard resize so it fits on the screen
-            If frmC.WindowState <> FormWindowState.Maximized Then
+            If Not IsNothing(frmC) AndAlso frmC.WindowState <> FormWindowState.Maximized Then
                 ' The new height is the painted content height plus the form's non-picture border
                 ' plus 10. For example, content 300, form 400 and picture 350 give 300 + 50 + 10 =
                 ' 360.
@@ -259,7 +264,7 @@ Partial Module modMain
                 ' This clamps the height so the clipboard's bottom edge stays on the desktop.
                 If frmC.Bottom > DeskTopRct.Bottom Then frmC.Height = DeskTopRct.Height - frmC.Top '27/06/06 sort out clipboard bottom margin on large screens
             End If
-            frmC.Visible = False
+            If Not IsNothing(frmC) Then frmC.Visible = False
 
             '24/03/06 allow for the fact that a repert form may not exist
             '21/03/18 Autorepert problems in multiple clipboards
@@ -456,8 +461,12 @@ Partial Module modMain
                             Else
                                 Dim LoadedChapterRow = dvChapter.Find(aSymptom.lOrdRef \ 1000000)
                                 If LoadedChapterRow = -1 Then
-                                    ClipData(frmC.clipindex, llRubricCtr).Chapter = strNodes(2)
-                                    ClipData(frmC.clipindex, llRubricCtr).Book = strNodes(1)
+                                    ClipData(frmC.clipindex, llRubricCtr).Chapter = ""
+                                    If strNodes.GetUpperBound(0) >= 1 Then
+                                        ClipData(frmC.clipindex, llRubricCtr).Book = strNodes(1)
+                                    Else
+                                        ClipData(frmC.clipindex, llRubricCtr).Book = ""
+                                    End If
                                 Else
                                     ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
                                     ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
@@ -465,8 +474,13 @@ Partial Module modMain
                             End If
                         Else
                             Dim LoadedChapterRow = dvChapter.Find(aSymptom.lOrdRef \ 1000000)
-                            ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
-                            ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
+                            If LoadedChapterRow = -1 Then
+                                ClipData(frmC.clipindex, llRubricCtr).Chapter = ""
+                                ClipData(frmC.clipindex, llRubricCtr).Book = ""
+                            Else
+                                ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
+                                ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
+                            End If
                         End If
 
                         'To speed up review of this rubric - copy the remedies into a seperate array
@@ -475,9 +489,9 @@ Partial Module modMain
                         ReDim Preserve ClipRem(UBound(ClipRem) + aSymptom.lCrossRef)
                         For lRemCtr = 0 To aSymptom.lCrossRef - 1
                             nRubCtr = nRubCtr + 1
-                            ' Remedies are read from nLoadedChapter here, while the polarity
-                            ' lookup above uses the chapter taken from lOrdRef.
-                            ClipRem(nRubCtr) = GetRemedies(aSymptom.iNumRem, lRemCtr, nLoadedChapter, False) '23/02/06
+                            ' Remedies are read from the chapter taken from lOrdRef, as the
+                            ' polarity lookup above is.
+                            ClipRem(nRubCtr) = GetRemedies(aSymptom.iNumRem, lRemCtr, aSymptom.lOrdRef \ 1000000, False) '23/02/06
                         Next
                         ClipData(frmC.clipindex, llRubricCtr).Lastrem = nRubCtr
 
@@ -496,13 +510,13 @@ Partial Module modMain
         Finally
             bChangedClipboards = True
             '26/08/05 changed the clipboard resize so it fits on the screen
-            If frmC.WindowState <> FormWindowState.Maximized Then
+            If Not IsNothing(frmC) AndAlso frmC.WindowState <> FormWindowState.Maximized Then
                 Using gPaint As Graphics = frmC.PicDisplay.CreateGraphics
                     frmC.Height = frmC.PaintPage(frmC.PicDisplay, New System.Windows.Forms.PaintEventArgs(gPaint, New Rectangle(0, 0, frmC.PicDisplay.Width, frmC.PicDisplay.Height))) + frmC.Height - frmC.PicDisplay.Height + 10
                 End Using
                 If frmC.Bottom > DeskTopRct.Bottom Then frmC.Height = DeskTopRct.Height - frmC.Top '27/06/06 sort out clipboard bottom margin on large screens
             End If
-            frmC.Visible = False
+            If Not IsNothing(frmC) Then frmC.Visible = False
 
             '24/03/06 allow for the fact that a repert form may not exist
             '21/03/18 Autorepert problems in multiple clipboards
