@@ -217,7 +217,7 @@ Partial Module modMain
                     If .Bold Then nStyle = nStyle + FontStyle.Bold
                     If .Italic Then nStyle = nStyle + FontStyle.Italic
                     If .Underline Then nStyle = nStyle + FontStyle.Underline
-                    Dim fReading As New Font(.Name, .Size)
+                    Dim fReading As New Font(.Name, .Size, nStyle)
                     Dim gReading As Graphics = f.PicDisplay.CreateGraphics
                     For i = 0 To ClipSymp.GetUpperBound(1)
                         ' Rubrics that are Nothing are skipped, but empty strings are still
