@@ -390,7 +390,6 @@ Partial Module modMain
 
             'check if a match has been found
             If intFirst >= 0 Then
-                If intFirst < 0 Then intFirst = 0
                 ' ScrollBar.Value throws outside Minimum..Maximum, so intFirst is clamped to that
                 ' range.
                 If intFirst <= fDRAVIRIO.VScrollBar1.Maximum Then
@@ -606,7 +605,6 @@ Partial Module modMain
             End If
 
             If intFirst >= 0 Then
-                If intFirst < 0 Then intFirst = 0
                 If intFirst <= fDRAVIRIO.VScrollBar1.Maximum Then
                     fDRAVIRIO.VScrollBar1.Value = intFirst
                 Else

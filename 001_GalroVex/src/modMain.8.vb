@@ -193,13 +193,8 @@ Partial Module modMain
                             End If
                         Else
                             Dim LoadedChapterRow = dvChapter.Find(aSymptom.lOrdRef \ 1000000)
-                            If LoadedChapterRow = -1 Then
-                                ClipData(frmC.clipindex, llRubricCtr).Chapter = ""
-                                ClipData(frmC.clipindex, llRubricCtr).Book = ""
-                            Else
-                                ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
-                                ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
-                            End If
+                            ClipData(frmC.clipindex, llRubricCtr).Chapter = If(LoadedChapterRow = -1, "", CStr(dvChapter(LoadedChapterRow)(2))) '23/02/06 Chapter name
+                            ClipData(frmC.clipindex, llRubricCtr).Book = If(LoadedChapterRow = -1, "", CStr(dvChapter(LoadedChapterRow)(1))) '23/02/06 book name
                         End If
 
                         ' The rubric's remedies are appended as one contiguous run at the end of
@@ -462,11 +457,7 @@ Partial Module modMain
                                 Dim LoadedChapterRow = dvChapter.Find(aSymptom.lOrdRef \ 1000000)
                                 If LoadedChapterRow = -1 Then
                                     ClipData(frmC.clipindex, llRubricCtr).Chapter = ""
-                                    If strNodes.GetUpperBound(0) >= 1 Then
-                                        ClipData(frmC.clipindex, llRubricCtr).Book = strNodes(1)
-                                    Else
-                                        ClipData(frmC.clipindex, llRubricCtr).Book = ""
-                                    End If
+                                    ClipData(frmC.clipindex, llRubricCtr).Book = If(strNodes.GetUpperBound(0) >= 1, strNodes(1), "")
                                 Else
                                     ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
                                     ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
@@ -474,13 +465,8 @@ Partial Module modMain
                             End If
                         Else
                             Dim LoadedChapterRow = dvChapter.Find(aSymptom.lOrdRef \ 1000000)
-                            If LoadedChapterRow = -1 Then
-                                ClipData(frmC.clipindex, llRubricCtr).Chapter = ""
-                                ClipData(frmC.clipindex, llRubricCtr).Book = ""
-                            Else
-                                ClipData(frmC.clipindex, llRubricCtr).Chapter = CStr(dvChapter(LoadedChapterRow)(2)) '23/02/06 Chapter name
-                                ClipData(frmC.clipindex, llRubricCtr).Book = CStr(dvChapter(LoadedChapterRow)(1)) '23/02/06 book name
-                            End If
+                            ClipData(frmC.clipindex, llRubricCtr).Chapter = If(LoadedChapterRow = -1, "", CStr(dvChapter(LoadedChapterRow)(2))) '23/02/06 Chapter name
+                            ClipData(frmC.clipindex, llRubricCtr).Book = If(LoadedChapterRow = -1, "", CStr(dvChapter(LoadedChapterRow)(1))) '23/02/06 book name
                         End If
 
                         'To speed up review of this rubric - copy the remedies into a seperate array

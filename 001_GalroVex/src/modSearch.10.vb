@@ -197,10 +197,10 @@ Partial Module modSearch
                     asSearch = sSearchstring(nDelCount).Split(CType(" ", Char))
                     For x = 0 To asSearch.GetUpperBound(0)
                         If anoise.IndexOf(asSearch(x)) > -1 Then
-                            ' Replace removes the noise word, as a whole word, from the whole search
-                            ' text, not just this line. The spaces left behind are tidied only where
-                            ' they precede a line break.
-                            sSearch = System.Text.RegularExpressions.Regex.Replace(sSearch, "(?<![^ \r\n])" & System.Text.RegularExpressions.Regex.Escape(asSearch(x)) & "(?![^ \r\n])", "")
+                            ' The noise word goes, as a whole word, from the whole search text, not
+                            ' just this line. The spaces left behind are tidied only where they
+                            ' precede a line break.
+                            sSearch = RemoveWholeWord(sSearch, asSearch(x))
                         End If
                     Next
                 Next

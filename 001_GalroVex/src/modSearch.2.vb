@@ -513,7 +513,7 @@ Partial Module modSearch
                             Dim d2() As String = d1(b).Split(" ")
                             For a = 0 To d2.GetUpperBound(0)
                                 If parstr.IndexOf(d2(a)) > -1 Then
-                                    sSearch = Regex.Replace(sSearch, "(?<![^ \r\n])" & Regex.Escape(d2(a)) & "(?![^ \r\n])", "")
+                                    sSearch = RemoveWholeWord(sSearch, d2(a))
                                 End If
                             Next a
                         Next b
@@ -1654,5 +1654,12 @@ Partial Module modSearch
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' Removes sWord from s wherever it stands whole, between spaces or line breaks.
+    ''' </summary>
+    Private Function RemoveWholeWord(ByVal s As String, ByVal sWord As String) As String
+        Return Regex.Replace(s, "(?<![^ \r\n])" & Regex.Escape(sWord) & "(?![^ \r\n])", "")
+    End Function
 
 End Module
