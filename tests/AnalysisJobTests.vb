@@ -20,7 +20,7 @@ Public Class AnalysisJobTests
     ''' <summary>The remedies and grades of a rubric, read from the sample repertory's source text.</summary>
     Private Shared Function SampleGrades(ByVal chapter As Integer, ByVal rubric As String) As Dictionary(Of String, Integer)
         Dim bIn As Boolean = False
-        For Each line As String In File.ReadLines(Path.Combine(TestApp.BuildDir, "..", "001_GalroVex", "data", "gen", "rubrics.txt"))
+        For Each line As String In File.ReadLines(Path.Combine(TestApp.BuildDir, "..", "GalroVex", "data", "gen", "rubrics.txt"))
             If line.StartsWith("chapter ") Then bIn = (line.Substring(8).Trim() = chapter.ToString()) : Continue For
             Dim p() As String = line.Split(ControlChars.Tab)
             If bIn AndAlso p.Length > 1 AndAlso p(0) = rubric Then Return p(1).Split(","c).Select(Function(r) r.Trim().Split(" "c)).ToDictionary(Function(r) r(0), Function(r) CInt(r(1)))

@@ -3,7 +3,7 @@ Imports System.Threading
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
 
-' The setup program (002_part/src/Program.cs): SetupForm's private Install, run on the form's own
+' The setup program (GalroVexSetup/src/Program.cs): SetupForm's private Install, run on the form's own
 ' message loop. A timer answers each message box (Mono's MessageBox.MessageBoxForm, whose text is its
 ' private field msgbox_text) and records what it said.
 Public Class SetupTests
