@@ -134,7 +134,7 @@ Public Class JetTests
         End Using
     End Sub
 
-    ' The clipboard's kingdom filter (FrmRepert.10.vb:438, frmRepAnalyse.vb:1092) finds a sub class
+    ' The clipboard's kingdom filter (FrmRepert.RemedyFilters.vb:438, frmRepAnalyse.vb:1092) finds a sub class
     ' by a part of its name with Instr([...], ?) > 0, which ignores case in Jet.
     <Theory>
     <InlineData("Carbon", "Carbon series")>
@@ -175,7 +175,7 @@ Public Class JetTests
     End Sub
 
     ' Jet compares and sorts text without regard to case: the patient list is in name order and
-    ' WHERE Abbreviation=? (FrmClip.11.vb:58) finds "Sulph." from "sulph.".
+    ' WHERE Abbreviation=? (FrmClip.TranslationMenu.vb:58) finds "Sulph." from "sulph.".
     <Fact>
     Public Sub Text_IsComparedAndSortedWithoutRegardToCase()
         Using answers As New DialogAnswers

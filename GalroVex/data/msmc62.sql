@@ -4,7 +4,7 @@
 -- Text columns are COLLATE NOCASE because Jet compares and sorts text without regard to case.
 -- Language columns: ordinal 1 (English) is the one the code names; German and Italian follow.
 
--- Ordinals 0-22 are fixed; from 23 on, every YESNO column is a licence feature (modMain.23.vb).
+-- Ordinals 0-22 are fixed; from 23 on, every YESNO column is a licence feature (modMain.LicenceChecks.vb).
 CREATE TABLE [Books] (
   [Book Code] LONG,
   [Book Name] TEXT(255) COLLATE NOCASE,
@@ -189,7 +189,7 @@ CREATE TABLE [MM Browse] (
 -- the quick repertory 17 (its chapter in 1700-1799, as the program's quick-repertory code takes it),
 -- My Repertory 0 (chapter 38), materia medica books 51 and 52 and the dictionary 1000 (the program's
 -- code for it), each Books\<MatMedFilePrefix>.txt (text) and .nma (chapter names).
--- The repertory names are among those the program lists for a full licence (modMain.2.vb).
+-- The repertory names are among those the program lists for a full licence (modMain.StartupConfiguration.vb).
 INSERT INTO [Books] ([Book Code], [Book Name], [Book Screen Display Order], [Book Type], [RepDongleType], [MatMedFilePrefix], [MMType], [MM Rhodium Library], [Copyable?], [NonContiguous], [Text Amount], [Book Author], [Book Year], [Book Language], [Book Abbreviation], [Book Sort Name]) VALUES
   (9, 'Combined', 1, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, 'A. Example', 2001, 'English', 'Comb', 'Combined'),
   (10, 'Practical', 2, 'Repertory', 0, NULL, NULL, 0, 1, 0, NULL, 'B. Sample', 2005, 'English', 'Pract', 'Practical'),

@@ -1,9 +1,9 @@
-' Stand-in for BookParserLocal.exe, the indexer that ReIndexMyNotes (modMain.24.vb) runs over My
+' Stand-in for BookParserLocal.exe, the indexer that ReIndexMyNotes (modMain.ThemingAndLayout.vb) runs over My
 ' Notes when the program ends:
 '   BookParserLocal addpath -p "<notes folder>" -i <name> -o "<index folder>" -a "<list file>"
 ' It indexes the .rtf notes in the notes folder (not in its subfolders: ReIndexMyNotes copies those
 ' up first), numbered from 1 in the order of their names, and writes what the program reads back:
-' the list file, "number,file name" a line (the MM search, modSearch.2.vb); <name>.ix1, the word
+' the list file, "number,file name" a line (the MM search, modSearch.MateriaMedicaSearch.vb); <name>.ix1, the word
 ' list (word, hit count, first hit line, as LoadPrimaryMMInd reads it); and <name>.ix2, the hits,
 ' "word<TAB>book<TAB>chapter<TAB>section<TAB>paragraph<TAB>sentence<TAB>word" a line with the
 ' note's number as the book and each note its chapter 1, as stubs/IndexSearch.vb searches them.
