@@ -341,6 +341,53 @@ Public Class AnalysisJobTests
         fm.Close()
     End Sub
 
+    ''' <summary>A column of the clipboard's multi-analysis: each remedy scored there and its score.</summary>
+    Private Shared Function Column(ByVal fc As FrmClip, ByVal sField As String, ByVal v As Func(Of FrmRepAnalyse.SortData, Single)) As String
+        ProgramCopy.Invoke(fc, "TsbFamChart_Click", fc, EventArgs.Empty)
+        Dim fa As FrmRepAnalyse = CType(cRepAnForm("R0"), FrmRepAnalyse)
+        Return String.Join(", ", CType(ProgramCopy.GetField(fa, sField), FrmRepAnalyse.SortData()).Where(Function(s) v(s) > 0).Select(Function(s) s.sname & " " & v(s)))
+    End Function
+
+    ' A remedy of no size is weighed by the expert analysis as one of an unknown size, in the chart
+    ' and in the multi-analysis.
+    <Fact>
+    Public Sub ExpertAnalysis_TakesARemedyOfNoSize()
+        Program()
+        Dim size As Object = ProgramCopy.Query("SELECT [Size] FROM Remedies WHERE Abbreviation=?;", OledbConnection1, "Lil-n").Rows(0)(0)
+        Dim setSize = Sub(v As String)
+                          OledbConnection1.Open()
+                          Activator.CreateInstance(GetType(FrmCVMain).Assembly.GetType("System.Data.OleDb.OleDbCommand"), "UPDATE Remedies SET [Size] = " & v & " WHERE Abbreviation = 'Lil-n'", OledbConnection1).ExecuteNonQuery()
+                          OledbConnection1.Close()
+                      End Sub
+        setSize("NULL")
+        Try
+            Dim fc As FrmClip = Nothing
+            Dim fr As FrmRepert = Repertorised(fc)
+            fr.Combo1.SelectedIndex = 3
+            Assert.Equal("Sep-al 2/156, Apis-c 1/48, Calx-v 1/48, Ferr-r 2/30, Ros-a 1/12, Lac-v 1/6, Ros-m 1/3, Lil-n 1/1", Shown(fr))
+            Assert.Contains("Lil-n", Column(fc, "aExpert", Function(s) s.nExpert))
+        Finally
+            setSize(size.ToString())
+        End Try
+    End Sub
+
+    ' The multi-analysis' eliminating column leaves out a remedy that the eliminating rubric lists
+    ' only under an excluded author, as FrmRepert's elimination does.
+    <Fact>
+    Public Sub EliminatingColumn_LeavesOutARemedyListedOnlyByAnExcludedAuthor()
+        Program()
+        fDRAVIRIO.Newcase(False, True)
+        Dim fc As FrmClip = CaseClipboard(0, 901, "Anxiety; about health", "Fear; of disease")
+        ClickRubric(fc, 1)
+        fc.MnuElim.PerformClick()
+        asAuthEx.Add(1)
+        Try
+            Assert.Equal("Lac-v 2", Column(fc, "aElim", Function(s) s.nElim))
+        Finally
+            asAuthEx.Clear()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CopyAndPrintJob_CopiesTheRubricsAndSavesTheChart_WithoutAPrinter()
         Program()

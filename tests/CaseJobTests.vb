@@ -304,6 +304,46 @@ Public Class CaseJobTests
         End Using
     End Sub
 
+    ' J30: a case of the headerless layout opened: its rubric, its combined symptoms (a count
+    ' below 1 reads none, so two) and its combined data, which are read as the other layouts' are.
+    <Fact>
+    Public Sub HeaderlessCaseFile_IsOpenedWithItsCombinedData()
+        Using mdi As MDIForm = Program(), answers As New DialogAnswers
+            Dim rubric As String = TwoRubrics()(0)
+            Dim nOrd As Integer = CInt(ClipSymp(0, 0).lOrdRef), sBook As String = ClipData(0, 0).Book
+            Dim sFile As String = Path.Combine(sAppPath.TrimEnd("\"c), "Cases", "Old.cdt")
+            Using w As New BinaryWriter(File.Create(sFile), fEnc)
+                ' Text with an Int16 count; a rubric's five values, eleven themes and four references; a 16-bit flag.
+                Dim text = Sub(s As String)
+                               w.Write(CShort(s.Length)) : w.Write(s.ToCharArray())
+                           End Sub
+                Dim symptom = Sub(sCombine As String)
+                                  w.Write(nOrd) : text(rubric)
+                                  For k As Integer = 1 To 20 : w.Write(0) : Next
+                                  w.Write(0S) : text(sCombine)
+                                  For k As Integer = 1 To 5 : w.Write(0) : Next
+                              End Sub
+                ' One clipboard of one rubric (the counts are upper bounds), the combination of two.
+                w.Write(0) : w.Write(0) : symptom("0;1")
+                ' Its data: counter, book, chapter, first and last remedy, weight and three flags, Y.
+                w.Write(0) : w.Write(0) : w.Write(0S) : text(sBook) : text("Mind") : w.Write(0) : w.Write(0)
+                For k As Integer = 1 To 4 : w.Write(0S) : Next
+                w.Write(0.0F)
+                ' One remedy; then the combined symptoms and their data, this with ReadString and 1-byte flags.
+                w.Write(0) : w.Write(0) : w.Write(0)
+                w.Write(1) : symptom("") : symptom("")
+                w.Write(0) : w.Write(0) : w.Write(0S) : w.Write(sBook) : w.Write("Mind") : w.Write(0) : w.Write(0) : w.Write(0S)
+                w.Write(False) : w.Write(False) : w.Write(False) : w.Write(0.0F)
+            End Using
+            LoadFile(sFile)
+            Assert.Equal({rubric}, Clipboard0())
+            Assert.Equal("0;1", ClipSymp(0, 0).combine)
+            Assert.Equal({rubric, rubric}, aCombinedSymp.Select(Function(s) s.strRubric))
+            Assert.Equal(sBook, Assert.Single(aCombinedData).Book)
+            Assert.Empty(answers.Messages)
+        End Using
+    End Sub
+
     ' J30: the case autosaved by the main form's timer (VisionSave.tmp) is offered again when the
     ' program starts after it ended without closing, and reloaded.
     <Fact>

@@ -195,6 +195,12 @@ Public Class RoutineTests
         Assert.Equal({"anxiety", "chill", "fever", "headache", "thirst"}, aMMIndex.Cast(Of String)().ToArray())
     End Sub
 
+    ' A chapter name is capitalised word by word, also where a word holds the next one.
+    <Fact>
+    Public Sub ChapterName_IsCapitalisedWordByWord()
+        Assert.Equal("Pain In The Head, Heat Eat", Capitalise("pain in the head, heat eat"))
+    End Sub
+
     <Fact>
     Public Sub StructuredSearch_ClearsEveryHighlightOfTheChapter()
         ReDim recSymptom(2)

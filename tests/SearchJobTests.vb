@@ -110,6 +110,7 @@ Public Class SearchJobTests
     <Theory>
     <InlineData("Themes", "Sensitivity", "Combined:Mind;Practical:;Sherr Qrep:", "Anxiety; about health|Weeping; consolation agg.")>
     <InlineData("Themes", "Anticipation", "Combined:Mind,Sleep;Practical:;Sherr Qrep:", "Dreams; of falling")>
+    <InlineData("Themes", "Anticipation|Sensitivity", "Combined:Mind,Sleep;Practical:;Sherr Qrep:", "")>
     <InlineData("Connections", "accompanied by", "Combined:Mind,Sleep;Practical:;Sherr Qrep:", "Sleeplessness")>
     <InlineData("ChkRxFamilies", "Insects|Lilies", "Remedy Search:Apis-c,Lil-n", "")>
     <InlineData("ChkRxKingdoms", "Arthropods", "Remedy Search:Apis-c", "")>
@@ -136,6 +137,31 @@ Public Class SearchJobTests
             fDRAVIRIO.TreeView5.SelectedNode = fDRAVIRIO.TreeView5.Nodes(0).LastNode
             Assert.Equal(sLastChapter.Split("|"c), Shown())
         End If
+    End Sub
+
+    ' A connection whose rubric was renamed is repaired when the user agrees; the search goes on
+    ' through the file written again, which leaves out an entry with no links left.
+    <Fact>
+    Public Sub ConnectionsSearch_GoesOnAfterARepair()
+        OpenSearch(0)
+        Dim sFile As String = Path.Combine(sAppPath.TrimEnd("\"c), "Data", "CON00901.bin")
+        Dim old As Byte() = File.ReadAllBytes(sFile)
+        Try
+            Dim c(1) As Connection
+            c(0).Initialize() : c(0).strRubric = "Anxiety" : c(0).sConnection = Enumerable.Repeat(vbNullChar, 11).ToArray()
+            c(1).Initialize() : c(1).nIndex = 8 : c(1).strRubric = "Weeping, old name" : c(1).sConnection(0) = "accompanied by"
+            acConnections = c
+            StreamWriteConnections(CShort(901))
+            fSrch.OptConnections.Checked = True
+            Pick(fSrch.TvThemes, "TvThemes_DoubleClick", "accompanied by")
+            Using answers As New DialogAnswers With {.Answer = "Yes"}
+                fSrch.Command12.PerformClick()
+                Assert.Single(answers.Messages)
+            End Using
+            Assert.Equal("Combined:Mind,Sleep;Practical:;Sherr Qrep:", ResultTree())
+        Finally
+            File.WriteAllBytes(sFile, old)
+        End Try
     End Sub
 
     ' J4: the materia medica search lists the books and their chapters found; with auto-combine

@@ -137,6 +137,11 @@ Public Class UserContentJobTests
             fDRAVIRIO.MnuRubricNotes.PerformClick()
             Assert.Equal("Ask about dreams.", sNote)
             Assert.DoesNotContain(answers.Messages, Function(m) m.Contains("unexpected") OrElse m.Contains("failed"))
+            ' A note of the root named as a book's chapter stays when the notes are indexed again.
+            Dim sRoot As String = Path.Combine(sAppPath.TrimEnd("\"c), "My Notes", "First visit.rtf")
+            File.WriteAllText(sRoot, "Root note.")
+            ReIndexMyNotes()
+            Assert.Equal("Root note.", File.ReadAllText(sRoot))
             mdi.Dispose()
         End Using
     End Sub
@@ -323,6 +328,9 @@ Public Class UserContentJobTests
                                                         m.LstConnections.SelectedItem = sWord
                                                         m.CmdAddlst.PerformClick()
                                                     Next
+                                                    ' A repaint leaves the links to be connected.
+                                                    m.Refresh()
+                                                    Assert.True(m.CmdConnect.Enabled)
                                                     m.CmdConnect.PerformClick()
                                                     m.Close()
                                                 End Sub
@@ -347,6 +355,36 @@ Public Class UserContentJobTests
     End Sub
 
     ' J26: a word connected to the first rubric of a chapter that had no connections is found.
+    ' A rubric's remedies in the old Windows files (UserSym and UserSDL) are taken over, from the
+    ' remedies' older and newer records.
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub OldUserFiles_AreTakenOverWithTheRubricsRemedies(ByVal bNewRecords As Boolean)
+        Using answers As New DialogAnswers
+            Dim mdi As MDIForm = TestApp.LoadProgram()
+            Dim sUser As String = Path.Combine(sAppPath.TrimEnd("\"c), "User")
+            Directory.CreateDirectory(sUser)
+            Using w As New BinaryWriter(File.Create(Path.Combine(sUser, "UserSym00901.bin")), fEncU)
+                w.Write(CUInt(901000004)) : w.Write("Fear")
+                For k As Integer = 1 To 20 ' five values, eleven themes and four flags
+                    w.Write(0)
+                Next
+            End Using
+            Using w As New BinaryWriter(File.Create(Path.Combine(sUser, "UserSDL00901.bin")))
+                w.Write(901000004L) : w.Write(29000) : w.Write(1)
+                If bNewRecords Then w.Write(New Byte(15) {})
+            End Using
+            bVersion2 = bNewRecords
+            Dim l As New List(Of Symptom)
+            UserRepReader(901, l)
+            bVersion2 = False
+            Assert.Equal({29000}, UserCodes(l.Single()))
+            Assert.Empty(answers.Messages)
+            mdi.Dispose()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Connections_OfTheFirstRubricOfANewChapter_AreFoundBySearch()
         Using answers As New DialogAnswers
@@ -368,6 +406,11 @@ Public Class UserContentJobTests
             ProgramCopy.Invoke(fSrch, "TvThemes_DoubleClick", fSrch.TvThemes, EventArgs.Empty)
             fSrch.Command12.PerformClick()
             Assert.Contains("Head", fDRAVIRIO.TreeView5.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+            ' The words of an older list, padded with null characters, are read as the words.
+            File.WriteAllBytes(Path.Combine(sAppPath.TrimEnd("\"c), "Connections.dta"), fEncU.GetBytes("Grief".PadRight(40, ChrW(0))))
+            LoadConnWords()
+            Assert.Equal({"Grief"}, aConnWords.Cast(Of String)())
+            Assert.Empty(answers.Messages)
             mdi.Dispose()
         End Using
     End Sub

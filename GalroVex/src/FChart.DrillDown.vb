@@ -1276,8 +1276,8 @@ Partial Public Class FChart
                         .nChartMax = 0
 
                         ' Chains without a clip index: 0→1→2→10, 3→10, 4→5→6→9, 7→9,
-                        ' 101→102→103→10, 104→10, 1002→1003→1004→10, 1005→10. Levels 10, 11 and
-                        ' 1001 open the materia medica.
+                        ' 101→102→103→10, 104→10, 1002→1003→1004→10, 1005→10. Levels 9, 10, 11
+                        ' and 1001 open the materia medica.
                         If Plot1.Tag = 0 Then
                             nChartCategory = 1
                             ' Unlike the clip branch, this query also requires each remedy's
@@ -2214,7 +2214,7 @@ Partial Public Class FChart
 
                             ShowGraph(frmDrillDownChart)
 
-                        ElseIf Plot1.Tag = 10 Or Plot1.Tag = 11 Or Plot1.Tag = 1001 Then
+                        ElseIf Plot1.Tag = 9 Or Plot1.Tag = 10 Or Plot1.Tag = 11 Or Plot1.Tag = 1001 Then
                             nChartCategory = 4 'Remedy
                             lngPosMM = 0
                             lngPos(0).nCodeNo = 0

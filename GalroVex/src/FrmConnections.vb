@@ -202,7 +202,7 @@ Friend Class FrmConnections
 		Dim strTmp As String
 		
 		SetLocalText(Me)
-		
+		CmdConnect.Enabled = False
 		
 		For n = 0 To aConnWords.Count - 1
 			If VB.Len(aConnWords(n)) > 0 Then LstConnections.Items.Add(aConnWords(n))
@@ -260,8 +260,6 @@ Friend Class FrmConnections
 
         eventArgs.Graphics.DrawString(strTmp, fFont, bBr, 150, 10)
 
-        CmdConnect.Enabled = False
-		
 	End Sub
 	
 	Private Sub LstConnections_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LstConnections.DoubleClick

@@ -349,7 +349,7 @@ Partial Friend Class FrmRSDisp
 		Exit Sub
 err_: 
 		MsgBox(Err.Number & ": " & Err.Description, MsgBoxStyle.OkOnly, "Vision")
-		Resume 
+		Exit Sub
 	End Sub
 	
 	''' <summary>

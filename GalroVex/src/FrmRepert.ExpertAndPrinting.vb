@@ -210,9 +210,9 @@ Partial Friend Class FrmRepert
                                     ' factor becomes 1. Otherwise the factor comes from the size
                                     ' value for the remedy's Size code. A code whose type text
                                     ' matched none of the five known names gives 0, which leaves
-                                    ' Val2 unchanged. A Size code missing from Sizes makes the
-                                    ' Collection lookup throw and ends the calculation.
-                                    If g_sngExpSmall <> 1 Then
+                                    ' Val2 unchanged. A null Size, or a code missing from Sizes,
+                                    ' gives 1, as when the pass is off.
+                                    If g_sngExpSmall <> 1 AndAlso sizens.Contains(dcs(remfound).Item("Size").ToString()) Then
                                         drgval = sizens(CStr(dcs(remfound).Item("Size"))) * g_sngFactorSmall * g_sngExpSmall
                                     Else
                                         drgval = 1

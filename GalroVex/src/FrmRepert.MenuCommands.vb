@@ -426,7 +426,7 @@ Partial Friend Class FrmRepert
             ' In that case the item handler is called directly so the remedy is still shown.
             If Not IsNothing(tn) AndAlso tv.SelectedNode IsNot tn Then
                 tv.SelectedNode = tn
-            ElseIf Not IsNothing(tv.SelectedNode) Then
+            ElseIf Not IsNothing(tn) Then
                 fDravirio.Treeview3_ItemClick(fDravirio.TreeView3, New TreeViewEventArgs(fDravirio.TreeView3.SelectedNode))
             End If
             tv = Nothing

@@ -514,7 +514,7 @@ Public Class FrmRepAnalyse
                                     If ClipSymp(clipindex, loop3).lCrossRef > 0 Then
                                         For loop4 = ClipData(clipindex, loop3).Firstrem To ClipData(clipindex, loop3).Lastrem
                                             [rem] = ClipRem(loop4)
-                                            If NotExcludedAuthor(rem1) Then
+                                            If NotExcludedAuthor([rem]) Then
                                                 If (rem1.iCodeRem Mod 10000) = ([rem].iCodeRem Mod 10000) Then
                                                     nGrade += 1
                                                     Exit For
@@ -1348,11 +1348,9 @@ Public Class FrmRepAnalyse
                                     End If
                                 Next
                             End If
-                            If g_sngExpSmall <> 1 Then
-                                ' A Size with no matching Type Code in the collection, or a null
-                                ' Size, throws here. There is no local Try, so the exception ends
-                                ' the whole Repertorise run in its Catch, and the window keeps its
-                                ' previous results.
+                            ' A Size with no matching Type Code in the collection, or a null
+                            ' Size, gets no size weighting (1), as when the pass is off.
+                            If g_sngExpSmall <> 1 AndAlso pbArrowCollection.Contains(vDv(remix).Item("Size").ToString()) Then
                                 szVal = (pbArrowCollection(CStr(vDv(remix).Item("Size"))) * g_sngFactorSmall) * g_sngExpSmall
                             Else
                                 szVal = 1

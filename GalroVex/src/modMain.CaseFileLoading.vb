@@ -1762,8 +1762,8 @@ Finished12:
                             nIndex1 = br.ReadInt32
                             iSymps = br.ReadInt32
                             ReDim aCombinedData(CountInStream(br, iSymps))
-                            For nIndex1 = 0 To aCombinedData.GetUpperBound(0)
-                                For nIndex2 = 0 To aCombinedData.GetUpperBound(1)
+                            For nIndex1 = 0 To nIndex1
+                                For nIndex2 = 0 To iSymps
                                     oNewClip.Counter = br.ReadInt16
                                     oNewClip.Book = br.ReadString
                                     oNewClip.Chapter = br.ReadString
@@ -1775,7 +1775,7 @@ Finished12:
                                     bHighlight = br.ReadBoolean
                                     oNewClip.Y = br.ReadSingle
                                     If bHighlight Then aCombinedSymp(nIndex1).bHighlight = True
-                                    If oNewClip.Book.Length > 0 And aCombinedData(nIndex2).Book.Length = 0 Then aCombinedData(nIndex2) = oNewClip
+                                    If oNewClip.Book.Length > 0 And Len(aCombinedData(nIndex2).Book) = 0 Then aCombinedData(nIndex2) = oNewClip
                                 Next nIndex2
                             Next nIndex1
                         End If

@@ -201,9 +201,9 @@ Partial Module modMain
     End Sub
 
     Friend Sub UserRepWriter(nBk As Integer, ByRef LRC As Symptom())
-        ' FileMode.Create truncates any existing file, so the seek lands at 0 and the file is
-        ' always rewritten.
-        Dim fstUSERSYM As New IO.FileStream(sAppPath & "User\UserSym" & Format(nBk, "00000") & ".bin", IO.FileMode.Create)
+        ' The records are written to memory first, and the file is rewritten only once all of
+        ' them are written, so a failed write leaves any existing file as it was.
+        Dim fstUSERSYM As New IO.MemoryStream
         Dim brUsrSym As New IO.BinaryWriter(fstUSERSYM, fEncU)
         brUsrSym.BaseStream.Seek(0, IO.SeekOrigin.End)
         Try
@@ -211,8 +211,7 @@ Partial Module modMain
             ' This sorts the caller's array in place.
             Array.Sort(LRC, New SymptomSorter())
             For n = 0 To LRC.GetUpperBound(0)
-                ' A negative value throws OverflowException, and the file then keeps only the
-                ' records written before it.
+                ' A negative value throws OverflowException, and the file is then left as it was.
                 brUsrSym.Write(Convert.ToUInt32(LRC(n).lOrdRef))
                 brUsrSym.Write(Convert.ToString(LRC(n).strRubric))
                 brUsrSym.Write(Convert.ToInt32(LRC(n).iBkPt))
@@ -230,6 +229,8 @@ Partial Module modMain
                 brUsrSym.Write(Convert.ToInt32(LRC(n).lVidRef))
                 brUsrSym.Write(Convert.ToInt32(LRC(n).isrch))
             Next
+            brUsrSym.Flush()
+            IO.File.WriteAllBytes(sAppPath & "User\UserSym" & Format(nBk, "00000") & ".bin", fstUSERSYM.ToArray)
         Catch ex As Exception
             MsgBox("Write Exception in User Repertory Writer: " & vbCr &
                    "The information you want to write cannot be written in the format requested.")

@@ -15,14 +15,13 @@ Partial Module modMain
         Dim al As New List(Of String)
         For Each d In IO.Directory.GetDirectories(sAppPath & "My Notes\")
             For Each f In IO.Directory.GetFiles(d)
-                ' Names are collected whether or not a copy is made, and each one is deleted from
-                ' the root once indexing ends.
-                al.Add(Path.GetFileName(f))
                 ' Maps a subfolder file to the same name in the root. For example, My
                 ' Notes\Sub\a.rtf becomes My Notes\a.rtf. A root file that already has that name
-                ' is kept, not overwritten.
+                ' is kept, not overwritten. Only the names of copies made are collected, and each
+                ' one is deleted from the root once indexing ends.
                 If Not IO.File.Exists(f.Replace(d, sAppPath & "My Notes")) Then
                     FileIO.FileSystem.CopyFile(f, f.Replace(d, sAppPath & "My Notes"))
+                    al.Add(Path.GetFileName(f))
                 End If
             Next
         Next

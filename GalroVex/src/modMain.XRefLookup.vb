@@ -37,9 +37,9 @@ Partial Module modMain
                 stext = stext.Substring(0, intIndex) & words(intWord) & _
                     stext.Substring(intIndex + words(intWord).Length)
                 If intWord < words.GetUpperBound(0) Then
-                    ' Searching from the start of the current word keeps the position moving
-                    ' forward through repeated words.
-                    intIndex = stext.IndexOf(words(intWord + 1), intIndex)
+                    ' Searching from the end of the current word keeps the position moving
+                    ' forward through repeated words and words held inside the current one.
+                    intIndex = stext.IndexOf(words(intWord + 1), intIndex + words(intWord).Length)
                 End If
             Next
             Return stext

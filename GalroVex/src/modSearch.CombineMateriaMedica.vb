@@ -209,9 +209,9 @@ Partial Module modSearch
                                         coll1.Sort(HoMa)
                                     End If
                                 Else 'at this point, try to locate it within full rubrics
-                                    ' This branch finds the book by the entry's nCh. The rubric
-                                    ' branch below uses nBk.
-                                    nFound = bview3.Find(stlu.nCh) ' find desired mm file
+                                    ' This branch finds the book by the entry's nBk, as the
+                                    ' rubric branch below does.
+                                    nFound = bview3.Find(stlu.nBk) ' find desired mm file
                                     If nFound > -1 Then
                                         ChapNume = bview3.Item(nFound).Item("MatMedFilePrefix") 'ok, found mm file, search desired rubric in it
                                         ' The filter limits GenMMrubr to that book's rows. The
@@ -461,9 +461,10 @@ Partial Module modSearch
                 ' The main clipboard is activated before the target clipboard.
                 ActivateClipboard(index, New FrmClip)
             Next
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
         Finally
-            ' Every error is caught silently, and any remaining target clipboards are skipped.
+            ' Every error is shown, and any remaining target clipboards are skipped.
             ' This block still hides the progress window and redraws both pictures.
             If Not IsNothing(MMRemView) Then
                 MMRemView.Dispose()

@@ -372,8 +372,9 @@ Partial Module modSearch
             If IsNothing(fSrch) Then
                 fSrch = New FrmSearch
             End If
-        Catch
+        Catch ex As Exception
             ' Fichier non trouvé...
+            MessageBox.Show(ex.Message)
         Finally
             If Not IsNothing(ChapterFilter) Then
                 ChapterFilter.Dispose()

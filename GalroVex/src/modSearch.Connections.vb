@@ -17,8 +17,8 @@ Partial Module modSearch
 		Dim bpttr As RepData
 		Dim SearchResultNode As RepData
 		Dim ndx, nBookCode, iBookCode, CCod, h, iFListIndex As Integer
-		Dim j, l, iNode, ndx2 As Short
-		Dim isRubHit As Boolean
+		Dim j, l, iNode, ndx2, nDrop As Short
+		Dim isRubHit, bDropped As Boolean
 		Dim sRubric, srchValue As String
 		Dim newTreeNod As System.Windows.Forms.TreeNode
 		Dim rRub As Symptom
@@ -77,6 +77,8 @@ Partial Module modSearch
 						If (System.IO.File.Exists(sAppPath & "\Data\CON" & VB.Format(CCod, "00000") & ".bin")) Or (System.IO.File.Exists(sAppPath & "\Data\CON" & VB.Format(CCod, "00000") & ".wcx")) Then
 							StreamReadConnections(CCod)
 							For l = 0 To acConnections.GetUpperBound(0)
+								' A repair below can re-read fewer entries than the loop was set up for.
+								If l > acConnections.GetUpperBound(0) Then Exit For
 								isRubHit = False
 								' Text is cut at the first null character. Text with no null
 								' character is trimmed instead.
@@ -91,6 +93,7 @@ Partial Module modSearch
 										If StrComp(rRub.strRubric, sRubric, CompareMethod.Text) <> 0 Then
 											If (MsgBox(LocGetStr(ELocGuruStringID.Hardcode113_str), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
 												RepReader(CCod, srep, True)
+												nDrop = 0
 												'update all names as they may have changed names/indexes
 												For ndx = 0 To acConnections.GetUpperBound(0)
 													isRubHit = False
@@ -108,6 +111,8 @@ Partial Module modSearch
 														End If
 													Next 
 													If Not isRubHit AndAlso ndx = l Then acConnections(ndx).strRubric = rRub.strRubric
+													' The write below leaves out entries whose connections are all empty; those up to l are counted.
+													If ndx <= l AndAlso String.Concat(acConnections(ndx).sConnection).Length = 0 Then nDrop = nDrop + 1
 												Next 
 												'fix error in text.
 												If (InStr(acConnections(l).strRubric, vbNullChar, CompareMethod.Text) > 0) Then
@@ -115,11 +120,16 @@ Partial Module modSearch
 												Else
 													sRubric = acConnections(l).strRubric.Trim
 												End If
+												bDropped = (String.Concat(acConnections(l).sConnection).Length = 0)
 												' Writing to .bin and reading it back means later
 												' entries of this chapter use the repaired indexes
-												' and names.
+												' and names. The re-read array lacks the left-out
+												' entries, so l steps back over them; if entry l
+												' itself was left out, it has nothing to search.
 												StreamWriteConnections(CCod)
 												StreamReadConnections(CCod)
+												l = l - nDrop
+												If bDropped Then Continue For
 											End If
 										End If
 										' Find depends on the sort by "Chapter Code" set above. If

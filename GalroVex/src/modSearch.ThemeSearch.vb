@@ -152,7 +152,7 @@ Partial Module modSearch
                                                     Else
                                                         ' note that Src Array is indexed by ichp
                                                         ' SSt Array is indexed by isrch
-                                                        If SrchSympStore(lColFList.Item(asFList(isrch) & ":" & chpcde)).lOrdRef \ 1000000 <> ThemeList.Item(ikeep).Item("ChapterCode") Then
+                                                        If SrchSympStore(lColFList.Item(asFList(isrch))).lOrdRef \ 1000000 <> ThemeList.Item(ikeep).Item("Chapter Code") Then
                                                             ichp += 1
                                                             ReDim Preserve asFList(ichp)
                                                             asFList(ichp) = keep & ":" & chpcde
@@ -280,8 +280,7 @@ doErr:
                 Do While .BaseStream.Position < .BaseStream.Length
                     keep = New String(.ReadChars(40))
                     If keep.IndexOf(Chr(0)) > 0 Then
-                        keep = keep.Substring(keep.IndexOf(Chr(0)))
-                        MessageBox.Show(keep)
+                        keep = keep.Substring(0, keep.IndexOf(Chr(0)))
                     End If
                     If keep.Length > 0 Then aConnWords.Add(keep.Trim)
                 Loop
@@ -300,8 +299,7 @@ doErr:
                 Do While .BaseStream.Position < .BaseStream.Length
                     keep = New String(.ReadChars(40))
                     If keep.IndexOf(Chr(0)) > 0 Then
-                        keep = keep.Substring(keep.IndexOf(Chr(0)))
-                        MessageBox.Show(keep)
+                        keep = keep.Substring(0, keep.IndexOf(Chr(0)))
                     End If
                     If keep.Length > 0 Then aConnWords.Add(keep.Trim)
                 Loop

@@ -280,7 +280,7 @@ Module modUser
             Else
                 While br.BaseStream.Position < fileLength  'set up limit & read
                     oDr.nOrdRef = br.ReadInt64() : oDr.iCodeRem = br.ReadInt32()
-                    oDr.iCodeSrc = br.ReadInt32() : recRem.Add(oDr)
+                    oDr.iCodeSrc = br.ReadInt32() : oDr.nOldOR = oDr.nOrdRef : recRem.Add(oDr)
                 End While
             End If
         Catch ex As Exception
@@ -389,10 +389,10 @@ Module modUser
             If IsNothing(s.uRem) Then s.uRem = New List(Of Drug)
             For Each [rem] In remx
                 ' Remedies are matched to rubrics through the OrdRef they were saved under.
-                ' Chapter 38 also matches on the current OrdRef and marks its remedies as user
-                ' added.
+                ' Chapter 38 also matches on the current OrdRef. Every matched remedy is marked user
+                ' added, so that UserRepWriter keeps it.
                 If s.lOrdRef = [rem].nOldOR OrElse nChCode = 38 AndAlso s.lOrdRef = [rem].nOrdRef Then
-                    If nChCode = 38 Then [rem].bUserAdded = True
+                    [rem].bUserAdded = True
                     s.uRem.Add([rem].ToDrug)
                     If [rem].nOrdRef = [rem].nOldOR Then s.lOrdRefAdd = 1
                 End If

@@ -173,7 +173,9 @@ public sealed class SetupForm : Form
         using var stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(name)
             ?? throw new InvalidOperationException("Missing installer image: " + name);
 
-        var image = new Bitmap(stream);
+        // A Bitmap made from a stream needs the stream for its whole life, so a copy is returned.
+        using var loaded = new Bitmap(stream);
+        var image = new Bitmap(loaded);
 
         if (transparent)
         {
@@ -203,22 +205,23 @@ public sealed class SetupForm : Form
         progress.Visible = true;
         status.Text = "Installing files...";
 
+        var target = folder.Text;
         try
         {
             await Task.Run(() =>
             {
-                Directory.CreateDirectory(folder.Text);
+                Directory.CreateDirectory(target);
 
                 using var stream = Assembly.GetExecutingAssembly().GetManifestResourceStream("Payload.zip")!;
                 using var zip = new ZipArchive(stream);
 
-                var root = Path.GetFullPath(folder.Text);
+                var root = Path.GetFullPath(target);
                 if (!root.EndsWith(Path.DirectorySeparatorChar.ToString()) && !root.EndsWith(Path.AltDirectorySeparatorChar.ToString()))
                     root += Path.DirectorySeparatorChar;
 
                 foreach (var entry in zip.Entries)
                 {
-                    var destination = Path.GetFullPath(Path.Combine(folder.Text, entry.FullName));
+                    var destination = Path.GetFullPath(Path.Combine(target, entry.FullName));
                     if (!destination.StartsWith(root,
                         StringComparison.OrdinalIgnoreCase))
                         throw new InvalidOperationException("Invalid file in installer.");
