@@ -10,26 +10,17 @@ Public Class FrmTxtView
     Friend sFilename As String = ""
     Friend WithEvents RichTextBox1 As New RichTextBoxEx With {.Dock = DockStyle.Fill, .ReadOnly = True, .BackColor = Color.White}
     Friend WithEvents PrintDocument1 As New PrintDocument
-    Private nPrintFrom As Integer
 
     Public Sub New()
         Me.Size = New Size(800, 600)
         Me.StartPosition = FormStartPosition.CenterScreen
         Me.Controls.Add(RichTextBox1)
+        RichTextBox1.PrintPages(PrintDocument1)
     End Sub
 
     Private Sub FrmTxtView_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Me.Text = IO.Path.GetFileNameWithoutExtension(sFilename)
         RichTextBox1.BringToFront()
         If IO.File.Exists(sFilename) Then RichTextBox1.LoadFile(sFilename, RichTextBoxStreamType.RichText)
-    End Sub
-
-    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
-        nPrintFrom = 0
-    End Sub
-
-    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        nPrintFrom = RichTextBox1.FormatRange(False, e, nPrintFrom, RichTextBox1.TextLength, 0)
-        e.HasMorePages = nPrintFrom < RichTextBox1.TextLength
     End Sub
 End Class

@@ -23,6 +23,16 @@ Public Class RichTextBoxEx
         Return charFrom + Math.Max(nChars, 1)
     End Function
 
+    ''' <summary>Has the document print the whole text, page by page, from its start at each print.</summary>
+    Public Sub PrintPages(ByVal doc As PrintDocument)
+        Dim nPrintFrom As Integer
+        AddHandler doc.BeginPrint, Sub(s, e) nPrintFrom = 0
+        AddHandler doc.PrintPage, Sub(s, e)
+                                      nPrintFrom = FormatRange(False, e, nPrintFrom, TextLength, 0)
+                                      e.HasMorePages = nPrintFrom < TextLength
+                                  End Sub
+    End Sub
+
     Public Sub FormatRangeDone()
     End Sub
 End Class

@@ -10,15 +10,6 @@ Imports System.IO
 ''' </summary>
 Public Class Toolbar
 
-    ''' <summary>Lays the text box's text onto the printed pages, as many as it fills.</summary>
-    Private Shared Sub PrintPages(ByVal RTB As RichTextBoxEx, ByVal docPrint As PrintDocument)
-        Dim nPrintFrom As Integer = 0
-        AddHandler docPrint.PrintPage, Sub(s, e)
-                                           nPrintFrom = RTB.FormatRange(False, e, nPrintFrom, RTB.TextLength, 0)
-                                           e.HasMorePages = nPrintFrom < RTB.TextLength
-                                       End Sub
-    End Sub
-
     ''' <summary>
     ''' Toolbar for the keynotes and relationships panes of a remedy. nFileSource decides which user
     ''' file Save and Reset act on, so it has to be set before those buttons are used.
@@ -284,7 +275,7 @@ Public Class Toolbar
             ' Tying the document to the dialog passes the chosen printer settings to it before
             ' Print.
             dlgPrint.Document = docPrint
-            PrintPages(RTB, docPrint)
+            RTB.PrintPages(docPrint)
 
             If dlgPrint.ShowDialog(RTB.FindForm()) = DialogResult.OK Then
                 docPrint.Print()
@@ -799,7 +790,7 @@ Public Class Toolbar
             Dim dlgPrint As New PrintDialog()
             Dim docPrint As New Printing.PrintDocument()
             dlgPrint.Document = docPrint
-            PrintPages(RTB, docPrint)
+            RTB.PrintPages(docPrint)
 
             If dlgPrint.ShowDialog(RTB.FindForm()) = DialogResult.OK Then
                 docPrint.Print()
@@ -1328,7 +1319,7 @@ Public Class Toolbar
             Dim dlgPrint As New PrintDialog()
             Dim docPrint As New Printing.PrintDocument()
             dlgPrint.Document = docPrint
-            PrintPages(RTB, docPrint)
+            RTB.PrintPages(docPrint)
 
             If dlgPrint.ShowDialog(RTB.FindForm()) = DialogResult.OK Then
                 docPrint.Print()
