@@ -245,9 +245,9 @@ Public Class AnalysisJobTests
     ''' <summary>Ticks the items of a filter dialog (FrmClass or FrmFrequency) and presses Filter.</summary>
     Private Shared Function Tick(ByVal f As Form, ByVal items() As String) As Boolean
         If TypeOf f Is FrmClass Then
-            For Each t As TreeNode In CType(ProgramCopy.GetField(f, "_Treeview1"), TreeView).Nodes(0).Nodes
-                t.Checked = items.Contains(t.Text)
-            Next
+            TickNodes(CType(ProgramCopy.GetField(f, "_Treeview1"), TreeView).Nodes(0).Nodes, items)
+        ElseIf TypeOf f Is FrmPT Then
+            ProgramCopy.Invoke(f, "PicPT_MouseDown", CType(f, FrmPT).PicPT, New MouseEventArgs(MouseButtons.Left, 1, CInt(items(0)), CInt(items(1)), 0))
         Else
             Dim l As CheckedListBox = CType(f, FrmFrequency).List1
             For k As Integer = 0 To l.Items.Count - 1
@@ -258,8 +258,17 @@ Public Class AnalysisJobTests
         Return True
     End Function
 
+    ''' <summary>Ticks the items named at every level of FrmClass' tree.</summary>
+    Private Shared Sub TickNodes(ByVal nodes As TreeNodeCollection, ByVal items() As String)
+        For Each t As TreeNode In nodes
+            t.Checked = items.Contains(t.Text)
+            TickNodes(t.Nodes, items)
+        Next
+    End Sub
+
     Public Shared ReadOnly Filters As New TheoryData(Of Integer, String, String) From {
         {1, "Plants", "Lil-n, Ros-a, Ros-m"},
+        {1, "Animals;Dicots", "Apis-c, Lac-v, Ros-a, Ros-m, Sep-al"},
         {2, "Roses;Metals", "Calx-v, Ferr-r, Ros-a, Ros-m"},
         {4, "Frequent", "Apis-c, Ferr-r"},
         {5, "Sycosis", "Apis-c, Lil-n, Ros-m, Sep-al"},
@@ -283,6 +292,28 @@ Public Class AnalysisJobTests
         End Using
         Assert.Equal(sKept, String.Join(", ", fr.assort.Where(Function(a) a.Val0 > 0).Select(Function(a) a.sAbb).OrderBy(Function(s) s, StringComparer.CurrentCulture)))
         If nFilter <= 2 Then Assert.EndsWith(String.Join(", ", ticked.OrderBy(Function(s) s)), fr.Text)
+        ' The clipboard's multi-analysis keeps the same remedies.
+        ProgramCopy.Invoke(fc, "TsbFamChart_Click", fc, EventArgs.Empty)
+        Dim aTot() As FrmRepAnalyse.SortData = CType(ProgramCopy.GetField(cRepAnForm("R0"), "aTot"), FrmRepAnalyse.SortData())
+        Assert.Equal(sKept, String.Join(", ", aTot.Where(Function(a) a.nCount > 0).Select(Function(a) a.sname).OrderBy(Function(s) s, StringComparer.CurrentCulture)))
+    End Sub
+
+    ' A periodic table element whose stage is no sub class (Stage 5 in the sample): its series is
+    ' the filter.
+    <Fact>
+    Public Sub Filter_OfAnElementWhoseStageIsNoSubClass_KeepsItsSeries()
+        Program()
+        Dim execute = Sub(sql As String)
+                          OledbConnection1.Open()
+                          Activator.CreateInstance(GetType(FrmCVMain).Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, OledbConnection1).ExecuteNonQuery()
+                          OledbConnection1.Close()
+                      End Sub
+        execute("INSERT INTO [Period] ([Period Code], [Period Description]) VALUES (23, 'Stage 5: Iron series')")
+        Try
+            Filter_KeepsTheRemediesOfWhatIsTicked(3, "298;230", "Calx-v, Ferr-r")
+        Finally
+            execute("DELETE FROM [Period] WHERE [Period Code] = 23")
+        End Try
     End Sub
 
     ''' <summary>A saved blend (analysis and filters) comes back after both were changed.</summary>

@@ -104,6 +104,17 @@ Public Class RemedyJobTests
             ShowRemedyOf("Ros-a")
             ClickRemedyPage(lngPosMM)
             Assert.Equal({"My Notes: Observations, Clinic"}, Tree(fDRAVIRIO.TreeView6))
+            ' A user with no notes: the book's chapters, none shown yet.
+            Dim notes As New List(Of MyNoteBook)(g_asBook)
+            g_asBook.Clear()
+            Try
+                ShowRemedyOf("Ros-m")
+                ClickRemedyPage(lngPosMM)
+                Assert.Equal({"My Notes: ", "Sample Provings: Rosa Montana"}, Tree(fDRAVIRIO.TreeView6))
+                Assert.Equal("", fDRAVIRIO.RtbMM1.Text)
+            Finally
+                g_asBook.AddRange(notes)
+            End Try
             Assert.Empty(answers.Messages)
         End Using
     End Sub

@@ -471,6 +471,7 @@ Public Class RepertoryJobTests
     <InlineData("abou", False, True, False, -1)>
     <InlineData("weep", False, False, True, 8)>
     <InlineData("morning", False, False, True, -1)>
+    <InlineData("about", False, True, True, 3)>
     Public Sub FindInPage_Options(ByVal sText As String, ByVal bCase As Boolean, ByVal bWhole As Boolean, ByVal bStart As Boolean, ByVal nFound As Integer)
         Program()
         Using answers As New DialogAnswers

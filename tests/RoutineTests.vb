@@ -188,11 +188,11 @@ Public Class RoutineTests
         Directory.CreateDirectory(Path.Combine(dir, "Index"))
         Directory.CreateDirectory(Path.Combine(dir, "Index32"))
         WriteIndexWords(Path.Combine(dir, "Index", "Classic1.ix1"), "headache", "(fever", "chill;")
-        WriteIndexWords(Path.Combine(dir, "Index", "Classic2.ix1"), "fever", "thirst")
+        WriteIndexWords(Path.Combine(dir, "Index", "Classic2.ix1"), "fever", "(", "nausea", "thirst")
         WriteIndexWords(Path.Combine(dir, "Index32", "Mm1.ix1"), "anxiety", "thirst")
         aMMIndex.Add("stale")
         LoadMMWords()
-        Assert.Equal({"anxiety", "chill", "fever", "headache", "thirst"}, aMMIndex.Cast(Of String)().ToArray())
+        Assert.Equal({"anxiety", "chill", "fever", "headache", "nausea", "thirst"}, aMMIndex.Cast(Of String)().ToArray())
     End Sub
 
     ' A chapter name is capitalised word by word, also where a word holds the next one.

@@ -1185,7 +1185,8 @@ Public Class FrmDRAVIRIOMain
     Friend Sub Treeview2_ItemClick(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeView2.AfterSelect, TreeView6.AfterSelect
         If nodeloading Then Exit Sub
         SaveOpenNote()
-        If e Is Nothing OrElse e.Node Is Nothing OrElse Not TypeOf e.Node.Tag Is MMData Then
+        ' A node no longer in the tree (Mono keeps the selected node when the tree is cleared) is none.
+        If e Is Nothing OrElse e.Node Is Nothing OrElse e.Node.TreeView Is Nothing OrElse Not TypeOf e.Node.Tag Is MMData Then
             RtbMM1.Clear()
             MyFile = ""
             Exit Sub

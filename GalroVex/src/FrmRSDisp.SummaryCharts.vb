@@ -289,7 +289,7 @@ Partial Friend Class FrmRSDisp
 					
 					If bAccept Then
 						cr = .aChData(un)
-						cr.Count = cr.Count + 1
+						cr.Count = cr.Count + CInt(CStr(sort(0, lMod)))
 					Else
 						cr = New RCRemedy
 						cr.Count = CInt(CStr(sort(0, lMod)))

@@ -444,7 +444,7 @@ Partial Friend Class FrmRepert
                 OledbDataAdapter1.Fill(ds)
 
                 qu2 = New DataView(ds)
-                If qu2.Count > 0 Then str2 = str2 & " AND [Sub-Class 1]=" & qu2.Item(0).Item("Sub Class 1 Ref")
+                If qu2.Count > 0 Then str2 = str2 & If(str2.Length > 0, " AND ", "") & "[Sub-Class 1]=" & qu2.Item(0).Item("Sub Class 1 Ref")
 
             ElseIf InStr(asPer(clipindex).Str, GetLocalString("Stage"), CompareMethod.Text) > 0 Then
                 ' Without a colon, text containing the localized word for "Stage" is an exact Sub

@@ -1038,9 +1038,8 @@ Public Class FrmRepAnalyse
                     End If
                 Next
                 ReDim Preserve aryClass(loop1 - 1)
-                ' temp holds the column of the last class key only. Only that column is fetched
-                ' here and compared with aryClass below.
-                OledbCommand1 = New OleDbCommand("SELECT Remedies.[" & temp & "], Abbreviation FROM Remedies", OledbConnection1)
+                ' All three class columns are fetched, as the filter may name any of them.
+                OledbCommand1 = New OleDbCommand("SELECT Remedies.Classification, Remedies.[Sub-Class 1], Remedies.[Sub-Class 2], Abbreviation FROM Remedies", OledbConnection1)
                 oRem = New DataTable
                 OledbDataAdapter1 = New OleDbDataAdapter(OledbCommand1)
                 OledbDataAdapter1.Fill(oRem)
@@ -1055,12 +1054,15 @@ Public Class FrmRepAnalyse
                     If i > -1 Then
                         bMatch = False
                         For loop4 = 0 To UBound(aryClass, 1)
-                            ' A remedy is kept if its class value equals any of the selected
-                            ' classes.
-                            If Not IsDBNull(vRemFilter(i).Item(temp)) AndAlso aryClass(loop4) = vRemFilter(i).Item(temp) Then
-                                bMatch = True
-                                Exit For
-                            End If
+                            ' A remedy is kept if one of its class values equals any of the
+                            ' selected classes.
+                            For Each temp In {"Classification", "Sub-Class 1", "Sub-Class 2"}
+                                If Not IsDBNull(vRemFilter(i).Item(temp)) AndAlso aryClass(loop4) = vRemFilter(i).Item(temp) Then
+                                    bMatch = True
+                                    Exit For
+                                End If
+                            Next
+                            If bMatch Then Exit For
                         Next
                         If bMatch = False Then
                             assort(loop1).nCount = 0
@@ -1099,7 +1101,7 @@ Public Class FrmRepAnalyse
 
                 vRemFilter = New DataView(oRem)
                 If vRemFilter.Count > 0 Then
-                    temp = temp & " AND [Sub-Class 1]=" & vRemFilter(0).Item("Sub Class 1 Ref")
+                    temp = temp & If(Len(temp) > 0, " AND ", "") & "[Sub-Class 1]=" & vRemFilter(0).Item("Sub Class 1 Ref")
                 End If
             ElseIf asPer(clipindex).Str.IndexOf(GetLocalString("Stage")) > -1 Then
                 OledbCommand1 = New OleDbCommand("SELECT * FROM [Sub Class 2] WHERE [" & sSubClass2Name & "]=?;", OledbConnection1)

@@ -509,10 +509,10 @@ Partial Module modMain
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         Finally
-            ' Finally also runs after a swallowed exception, so redraw and flagging happen even
-            ' when the copy stopped partway.
+            ' Finally also runs after an error, so redraw and flagging happen even when the copy
+            ' stopped partway.
             fDRAVIRIO.PicDisplay.Refresh()
             bChangedClipboards = True
             If Not IsNothing(CClipform) AndAlso CClipform.WindowState <> System.Windows.Forms.FormWindowState.Maximized Then

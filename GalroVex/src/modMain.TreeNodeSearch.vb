@@ -480,8 +480,7 @@ Partial Module modMain
 
     ''' <summary>
     ''' Merges keywords from the *.IX1 files in Index, then in Index32, into aMMIndex and keeps it
-    ''' sorted. Any file or read error ends the whole merge through the empty Catch, with no
-    ''' message.
+    ''' sorted. Any file or read error ends the whole merge, and its message is shown.
     ''' </summary>
     Public Sub LoadPrimaryMMInd(ByRef aMMIndex As ArrayList)
         'Variables
@@ -525,7 +524,7 @@ Partial Module modMain
                         If ValidChars.IndexOf(sKeyword.Substring(0, 1)) = -1 Then
                             sKeyword = sKeyword.Substring(1)
                         End If
-                        If ValidChars.IndexOf(sKeyword.Substring(sKeyword.Length - 1, 1)) = -1 Then
+                        If sKeyword.Length > 0 AndAlso ValidChars.IndexOf(sKeyword.Substring(sKeyword.Length - 1, 1)) = -1 Then
                             sKeyword = sKeyword.Substring(0, sKeyword.Length - 1)
                         End If
                         If sKeyword.IndexOf(ControlChars.NullChar) > -1 Then
@@ -585,7 +584,7 @@ Partial Module modMain
                         If ValidChars.IndexOf(sKeyword.Substring(0, 1)) = -1 Then
                             sKeyword = sKeyword.Substring(1)
                         End If
-                        If ValidChars.IndexOf(sKeyword.Substring(sKeyword.Length - 1, 1)) = -1 Then
+                        If sKeyword.Length > 0 AndAlso ValidChars.IndexOf(sKeyword.Substring(sKeyword.Length - 1, 1)) = -1 Then
                             sKeyword = sKeyword.Substring(0, sKeyword.Length - 1)
                         End If
                         If sKeyword.IndexOf(ControlChars.NullChar) > -1 Then
@@ -618,7 +617,8 @@ Partial Module modMain
                 br.Close()
                 fs.Close()
             Next
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
         Finally
             If br IsNot Nothing Then br.Close()
             If fs IsNot Nothing Then fs.Close()

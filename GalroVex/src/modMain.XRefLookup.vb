@@ -161,7 +161,7 @@ Partial Module modMain
                         fDRAVIRIO.TreeView6.SelectedNode = fDRAVIRIO.TreeView6.Nodes.Item(0).Nodes.Item(0).Nodes.Item(0)
                     End If
                 End If
-            Else
+            ElseIf fDRAVIRIO.TreeView6.Nodes.Item(0).Nodes.Count > 0 Then
                 fDRAVIRIO.TreeView6.SelectedNode = fDRAVIRIO.TreeView6.Nodes.Item(0).Nodes.Item(0)
             End If
             fDRAVIRIO.Treeview2_ItemClick(fDRAVIRIO.TreeView6, New System.Windows.Forms.TreeViewEventArgs(fDRAVIRIO.TreeView6.SelectedNode))
@@ -277,11 +277,11 @@ Partial Module modMain
                             Call Moveentry(recFind) : FindString = True : Exit Function
                         End If
                     ElseIf lngRecord = recSymptom(recFind).strRubric.Length - strSearch.Length And lngRecord > -1 Then
-                        If Mid(recSymptom(recFind).strRubric, lngRecord - 1, 1) = " " Then
+                        If Mid(recSymptom(recFind).strRubric, lngRecord, 1) = " " Then
                             Call Moveentry(recFind) : FindString = True : Exit Function
                         End If
                     ElseIf lngRecord > -1 Then
-                        If Mid(recSymptom(recFind).strRubric, lngRecord - 1, 1) = " " And Mid(recSymptom(recFind).strRubric, lngRecord + Len(strSearch) + 1, 1) = " " Then
+                        If Mid(recSymptom(recFind).strRubric, lngRecord, 1) = " " And Mid(recSymptom(recFind).strRubric, lngRecord + Len(strSearch) + 1, 1) = " " Then
                             Call Moveentry(recFind) : FindString = True : Exit Function
                         End If
                     End If
