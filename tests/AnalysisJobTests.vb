@@ -242,7 +242,20 @@ Public Class AnalysisJobTests
         Assert.Equal(sShown, Shown(fr))
     End Sub
 
-    ''' <summary>Ticks the items of a filter dialog (FrmClass or FrmFrequency) and presses Filter.</summary>
+    ''' <summary>
+    ''' Runs a statement on the program's reference database (OledbConnection1) with the program's
+    ''' OleDbCommand, which the test project names by reflection.
+    ''' </summary>
+    Private Shared Sub Execute(ByVal sql As String)
+        OledbConnection1.Open()
+        Activator.CreateInstance(GetType(FrmCVMain).Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, OledbConnection1).ExecuteNonQuery()
+        OledbConnection1.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Ticks the items of a filter dialog (FrmClass or FrmFrequency), or clicks the periodic table
+    ''' (FrmPT) at the x and y given as items, and presses Filter.
+    ''' </summary>
     Private Shared Function Tick(ByVal f As Form, ByVal items() As String) As Boolean
         If TypeOf f Is FrmClass Then
             TickNodes(CType(ProgramCopy.GetField(f, "_Treeview1"), TreeView).Nodes(0).Nodes, items)
@@ -303,16 +316,11 @@ Public Class AnalysisJobTests
     <Fact>
     Public Sub Filter_OfAnElementWhoseStageIsNoSubClass_KeepsItsSeries()
         Program()
-        Dim execute = Sub(sql As String)
-                          OledbConnection1.Open()
-                          Activator.CreateInstance(GetType(FrmCVMain).Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, OledbConnection1).ExecuteNonQuery()
-                          OledbConnection1.Close()
-                      End Sub
-        execute("INSERT INTO [Period] ([Period Code], [Period Description]) VALUES (23, 'Stage 5: Iron series')")
+        Execute("INSERT INTO [Period] ([Period Code], [Period Description]) VALUES (23, 'Stage 5: Iron series')")
         Try
             Filter_KeepsTheRemediesOfWhatIsTicked(3, "298;230", "Calx-v, Ferr-r")
         Finally
-            execute("DELETE FROM [Period] WHERE [Period Code] = 23")
+            Execute("DELETE FROM [Period] WHERE [Period Code] = 23")
         End Try
     End Sub
 
@@ -385,11 +393,7 @@ Public Class AnalysisJobTests
     Public Sub ExpertAnalysis_TakesARemedyOfNoSize()
         Program()
         Dim size As Object = ProgramCopy.Query("SELECT [Size] FROM Remedies WHERE Abbreviation=?;", OledbConnection1, "Lil-n").Rows(0)(0)
-        Dim setSize = Sub(v As String)
-                          OledbConnection1.Open()
-                          Activator.CreateInstance(GetType(FrmCVMain).Assembly.GetType("System.Data.OleDb.OleDbCommand"), "UPDATE Remedies SET [Size] = " & v & " WHERE Abbreviation = 'Lil-n'", OledbConnection1).ExecuteNonQuery()
-                          OledbConnection1.Close()
-                      End Sub
+        Dim setSize = Sub(v As String) Execute("UPDATE Remedies SET [Size] = " & v & " WHERE Abbreviation = 'Lil-n'")
         setSize("NULL")
         Try
             Dim fc As FrmClip = Nothing
